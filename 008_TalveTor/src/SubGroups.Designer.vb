@@ -1,0 +1,318 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class SubGroups
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(SubGroups))
+        Me.Label21 = New System.Windows.Forms.Label()
+        Me.lblFormName = New System.Windows.Forms.Label()
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.Button2 = New System.Windows.Forms.Button()
+        Me.Button1 = New System.Windows.Forms.Button()
+        Me.pnlSQL = New System.Windows.Forms.Panel()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.txtUnitDesc = New System.Windows.Forms.TextBox()
+        Me.lblGroup = New System.Windows.Forms.Label()
+        Me.cmbGroup = New System.Windows.Forms.ComboBox()
+        Me.lblLastModification = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.txtSrNo = New System.Windows.Forms.TextBox()
+        Me.txtRecordId = New System.Windows.Forms.TextBox()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.txtCode = New System.Windows.Forms.TextBox()
+        Me.txtName = New System.Windows.Forms.TextBox()
+        Me.Label18 = New System.Windows.Forms.Label()
+        Me.cmbImageClass = New System.Windows.Forms.ComboBox()
+        Me.pnlSQL.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Label21
+        '
+        Me.Label21.BackColor = System.Drawing.Color.Black
+        Me.Label21.Location = New System.Drawing.Point(4, 89)
+        Me.Label21.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label21.Name = "Label21"
+        Me.Label21.Size = New System.Drawing.Size(1345, 1)
+        Me.Label21.TabIndex = 96
+        Me.Label21.Text = "Label21"
+        '
+        'lblFormName
+        '
+        Me.lblFormName.Font = New System.Drawing.Font("Microsoft Sans Serif", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFormName.Location = New System.Drawing.Point(16, 11)
+        Me.lblFormName.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.lblFormName.Name = "lblFormName"
+        Me.lblFormName.Size = New System.Drawing.Size(417, 70)
+        Me.lblFormName.TabIndex = 95
+        Me.lblFormName.Text = "Tag Path*"
+        Me.lblFormName.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'Button2
+        '
+        Me.Button2.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center
+        Me.Button2.FlatAppearance.BorderSize = 0
+        Me.Button2.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button2.Image = CType(resources.GetObject("Button2.Image"), System.Drawing.Image)
+        Me.Button2.Location = New System.Drawing.Point(583, 127)
+        Me.Button2.Margin = New System.Windows.Forms.Padding(4)
+        Me.Button2.Name = "Button2"
+        Me.Button2.Size = New System.Drawing.Size(33, 28)
+        Me.Button2.TabIndex = 5
+        Me.ToolTip1.SetToolTip(Me.Button2, "ENTER CODE FOR  SUB GROUP (CODE HAS TO UNIQUE FOR INTERNAL IDENTIFICATION")
+        Me.Button2.UseVisualStyleBackColor = True
+        '
+        'Button1
+        '
+        Me.Button1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center
+        Me.Button1.FlatAppearance.BorderSize = 0
+        Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button1.Image = CType(resources.GetObject("Button1.Image"), System.Drawing.Image)
+        Me.Button1.Location = New System.Drawing.Point(583, 89)
+        Me.Button1.Margin = New System.Windows.Forms.Padding(4)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(33, 28)
+        Me.Button1.TabIndex = 3
+        Me.ToolTip1.SetToolTip(Me.Button1, "ENTER NAME FOR SUB GROUP MASTER e.g. REACTOR, EQUIPMENT, VESSEL etc")
+        Me.Button1.UseVisualStyleBackColor = True
+        '
+        'pnlSQL
+        '
+        Me.pnlSQL.Controls.Add(Me.Label18)
+        Me.pnlSQL.Controls.Add(Me.cmbImageClass)
+        Me.pnlSQL.Controls.Add(Me.Label2)
+        Me.pnlSQL.Controls.Add(Me.txtUnitDesc)
+        Me.pnlSQL.Controls.Add(Me.lblGroup)
+        Me.pnlSQL.Controls.Add(Me.cmbGroup)
+        Me.pnlSQL.Controls.Add(Me.lblLastModification)
+        Me.pnlSQL.Controls.Add(Me.Label1)
+        Me.pnlSQL.Controls.Add(Me.txtSrNo)
+        Me.pnlSQL.Controls.Add(Me.txtRecordId)
+        Me.pnlSQL.Controls.Add(Me.Button2)
+        Me.pnlSQL.Controls.Add(Me.Button1)
+        Me.pnlSQL.Controls.Add(Me.Label6)
+        Me.pnlSQL.Controls.Add(Me.Label5)
+        Me.pnlSQL.Controls.Add(Me.txtCode)
+        Me.pnlSQL.Controls.Add(Me.txtName)
+        Me.pnlSQL.Location = New System.Drawing.Point(0, 90)
+        Me.pnlSQL.Margin = New System.Windows.Forms.Padding(4)
+        Me.pnlSQL.Name = "pnlSQL"
+        Me.pnlSQL.Size = New System.Drawing.Size(1281, 253)
+        Me.pnlSQL.TabIndex = 0
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label2.Location = New System.Drawing.Point(20, 169)
+        Me.Label2.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(95, 20)
+        Me.Label2.TabIndex = 137
+        Me.Label2.Text = "Description"
+        '
+        'txtUnitDesc
+        '
+        Me.txtUnitDesc.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.txtUnitDesc.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtUnitDesc.Location = New System.Drawing.Point(127, 166)
+        Me.txtUnitDesc.Margin = New System.Windows.Forms.Padding(4)
+        Me.txtUnitDesc.MaxLength = 500
+        Me.txtUnitDesc.Name = "txtUnitDesc"
+        Me.txtUnitDesc.Size = New System.Drawing.Size(629, 26)
+        Me.txtUnitDesc.TabIndex = 6
+        '
+        'lblGroup
+        '
+        Me.lblGroup.AutoSize = True
+        Me.lblGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblGroup.Location = New System.Drawing.Point(5, 16)
+        Me.lblGroup.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.lblGroup.Name = "lblGroup"
+        Me.lblGroup.Size = New System.Drawing.Size(110, 20)
+        Me.lblGroup.TabIndex = 135
+        Me.lblGroup.Text = "Group Name*"
+        '
+        'cmbGroup
+        '
+        Me.cmbGroup.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.cmbGroup.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbGroup.FormattingEnabled = True
+        Me.cmbGroup.Items.AddRange(New Object() {"Select Tags Count", "15", "25", "35", "50", "75", "100", "125", "150", "175", "200", "225", "250", "350", "500", "1000"})
+        Me.cmbGroup.Location = New System.Drawing.Point(127, 12)
+        Me.cmbGroup.Margin = New System.Windows.Forms.Padding(4)
+        Me.cmbGroup.Name = "cmbGroup"
+        Me.cmbGroup.Size = New System.Drawing.Size(448, 28)
+        Me.cmbGroup.TabIndex = 0
+        '
+        'lblLastModification
+        '
+        Me.lblLastModification.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblLastModification.Location = New System.Drawing.Point(843, 12)
+        Me.lblLastModification.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.lblLastModification.Name = "lblLastModification"
+        Me.lblLastModification.Size = New System.Drawing.Size(428, 20)
+        Me.lblLastModification.TabIndex = 122
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Location = New System.Drawing.Point(53, 55)
+        Me.Label1.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(62, 20)
+        Me.Label1.TabIndex = 120
+        Me.Label1.Text = "Sr. No*"
+        '
+        'txtSrNo
+        '
+        Me.txtSrNo.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.txtSrNo.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtSrNo.Location = New System.Drawing.Point(127, 52)
+        Me.txtSrNo.Margin = New System.Windows.Forms.Padding(4)
+        Me.txtSrNo.MaxLength = 5
+        Me.txtSrNo.Name = "txtSrNo"
+        Me.txtSrNo.Size = New System.Drawing.Size(111, 26)
+        Me.txtSrNo.TabIndex = 1
+        '
+        'txtRecordId
+        '
+        Me.txtRecordId.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.txtRecordId.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtRecordId.Location = New System.Drawing.Point(646, 124)
+        Me.txtRecordId.Margin = New System.Windows.Forms.Padding(4)
+        Me.txtRecordId.MaxLength = 10
+        Me.txtRecordId.Name = "txtRecordId"
+        Me.txtRecordId.Size = New System.Drawing.Size(51, 26)
+        Me.txtRecordId.TabIndex = 118
+        Me.txtRecordId.Visible = False
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = True
+        Me.Label6.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label6.Location = New System.Drawing.Point(61, 130)
+        Me.Label6.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(54, 20)
+        Me.Label6.TabIndex = 115
+        Me.Label6.Text = "Code*"
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label5.Location = New System.Drawing.Point(56, 94)
+        Me.Label5.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(59, 20)
+        Me.Label5.TabIndex = 114
+        Me.Label5.Text = "Name*"
+        '
+        'txtCode
+        '
+        Me.txtCode.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.txtCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtCode.Location = New System.Drawing.Point(127, 128)
+        Me.txtCode.Margin = New System.Windows.Forms.Padding(4)
+        Me.txtCode.MaxLength = 50
+        Me.txtCode.Name = "txtCode"
+        Me.txtCode.Size = New System.Drawing.Size(448, 26)
+        Me.txtCode.TabIndex = 4
+        '
+        'txtName
+        '
+        Me.txtName.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.txtName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtName.Location = New System.Drawing.Point(127, 90)
+        Me.txtName.Margin = New System.Windows.Forms.Padding(4)
+        Me.txtName.MaxLength = 50
+        Me.txtName.Name = "txtName"
+        Me.txtName.Size = New System.Drawing.Size(448, 26)
+        Me.txtName.TabIndex = 2
+        '
+        'Label18
+        '
+        Me.Label18.AutoSize = True
+        Me.Label18.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label18.Location = New System.Drawing.Point(69, 210)
+        Me.Label18.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label18.Name = "Label18"
+        Me.Label18.Size = New System.Drawing.Size(46, 20)
+        Me.Label18.TabIndex = 339
+        Me.Label18.Text = "Icon*"
+        '
+        'cmbImageClass
+        '
+        Me.cmbImageClass.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.cmbImageClass.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbImageClass.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbImageClass.FormattingEnabled = True
+        Me.cmbImageClass.Location = New System.Drawing.Point(127, 207)
+        Me.cmbImageClass.Margin = New System.Windows.Forms.Padding(4)
+        Me.cmbImageClass.Name = "cmbImageClass"
+        Me.cmbImageClass.Size = New System.Drawing.Size(420, 28)
+        Me.cmbImageClass.TabIndex = 338
+        '
+        'SubGroups
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(1283, 346)
+        Me.Controls.Add(Me.pnlSQL)
+        Me.Controls.Add(Me.Label21)
+        Me.Controls.Add(Me.lblFormName)
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Margin = New System.Windows.Forms.Padding(4)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "SubGroups"
+        Me.Text = "UNIT MASTER"
+        Me.pnlSQL.ResumeLayout(False)
+        Me.pnlSQL.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents Label21 As Label
+    Friend WithEvents lblFormName As Label
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents pnlSQL As Panel
+    Friend WithEvents txtRecordId As TextBox
+    Friend WithEvents Button2 As Button
+    Friend WithEvents Button1 As Button
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents txtCode As TextBox
+    Friend WithEvents txtName As TextBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents txtSrNo As TextBox
+    Friend WithEvents lblLastModification As Label
+    Friend WithEvents lblGroup As Label
+    Friend WithEvents cmbGroup As ComboBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents txtUnitDesc As TextBox
+    Friend WithEvents Label18 As Label
+    Friend WithEvents cmbImageClass As ComboBox
+End Class

@@ -1,0 +1,4 @@
+Partial Class Configure
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class Report_Module_Setup
+    Inherits System.Windows.Forms.Form
+
+End Class
