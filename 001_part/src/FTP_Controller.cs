@@ -80,6 +80,7 @@ public class FTP_Controller
                 try
                 {
                     ftpClient.Host = URL;
+                    ftpClient.Port = ftpPort;
 
                     if (ftpUserID != string.Empty)
                         ftpClient.Credentials = new NetworkCredential(ftpUserID, ftpPassword);
@@ -98,7 +99,7 @@ public class FTP_Controller
                         try
                         {
                             Temp_str = File_DT.Rows[i]["FTPFilePath"].ToString();
-                            ftpClient.UploadFile((File_DT.Rows[i]["LocalFilePath"].ToString() + "\\" + File_DT.Rows[i]["FileName"].ToString()),
+                            ftpClient.UploadFile(System.IO.Path.Combine(File_DT.Rows[i]["LocalFilePath"].ToString(), File_DT.Rows[i]["FileName"].ToString()),
                                (File_DT.Rows[i]["FtpFilePath"].ToString() + "\\" + File_DT.Rows[i]["FileName"].ToString()),
                                FtpRemoteExists.Overwrite, true);
                             System.Threading.Thread.Sleep(200);
@@ -143,6 +144,7 @@ public class FTP_Controller
                 try
                 {
                     ftpClient.Host = URL;
+                    ftpClient.Port = ftpPort;
 
                     if (ftpUserID != string.Empty)
                         ftpClient.Credentials = new NetworkCredential(ftpUserID, ftpPassword);
@@ -160,11 +162,11 @@ public class FTP_Controller
                     {
                         try
                         {
-                            Temp_str = File_DT.Rows[i]["FileDownloadPath"].ToString();
+                            Temp_str = File_DT.Rows[i]["FileLocalPath"].ToString();
                             FilePath = File_DT.Rows[i]["FilePath"].ToString();
                             Functions.DeleteFile(Temp_str, File_DT.Rows[i]["FileName"].ToString());
 
-                            ftpClient.DownloadFile(Temp_str + "\\" + File_DT.Rows[i]["FileName"].ToString(), FilePath + File_DT.Rows[i]["FileName"].ToString(),
+                            ftpClient.DownloadFile(System.IO.Path.Combine(Temp_str, File_DT.Rows[i]["FileName"].ToString()), FilePath + File_DT.Rows[i]["FileName"].ToString(),
                                 FtpLocalExists.Resume, FtpVerify.Retry);
                             System.Threading.Thread.Sleep(200);
                         }
@@ -204,6 +206,7 @@ public class FTP_Controller
             try
             {
                 ftpClient.Host = URL;
+                ftpClient.Port = ftpPort;
 
                 if (ftpUserID != string.Empty)
                     ftpClient.Credentials = new NetworkCredential(ftpUserID, ftpPassword);

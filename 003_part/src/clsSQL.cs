@@ -16,7 +16,7 @@ public class clsSQL
     /// <param name="SQlConnectionString">Connection string to test Connection</param>
     /// <param name="exception">Returns Exception</param>
     /// <returns>Boolean value as true or flase as SQL Database exists</returns>
-    public bool SQL_Connection_Check(string SQlConnectionString, out Exception exception)
+    public bool SQL_Connection_Check(string SQlConnectionString, ref Exception exception)
     {
         SqlConnection sqlConn = null;
         exception = null;
@@ -54,7 +54,7 @@ public class clsSQL
     /// <param name="SQlConnectionString">Connection string to create SQLConnection</param>
     /// <param name="exception">Returns Exceptions</param>
     /// <returns>Returns SQLConnection</returns>
-    public SqlConnection SQL_Connection(string SQlConnectionString, out Exception exception)
+    public SqlConnection SQL_Connection(string SQlConnectionString, ref Exception exception)
     {
         exception = null;
         try
@@ -81,7 +81,7 @@ public class clsSQL
     /// <param name="SQLConnection">Provide SQLConnection object to execute (optional, Use)</param>
     /// <param name="exception">Returns Exception</param>
     /// <returns>Returns Sql Server Paramaters</returns>
-    public SqlParameter[] SQL_ExecuteSP(string SQlConnectionString, string strStoredProc, SqlParameter[] sqlParams,out Exception exception, SqlConnection? SQLConnection=null)
+    public SqlParameter[] SQL_ExecuteSP(string SQlConnectionString, string strStoredProc, SqlParameter[] sqlParams,ref Exception exception, SqlConnection? SQLConnection=null)
     {
         int i = 0;
         SqlConnection SQLConn = null;
@@ -96,7 +96,7 @@ public class clsSQL
         else
         {
             //Open SQL Connection
-            SQLConn = SQL_Connection(SQlConnectionString,out exception);
+            SQLConn = SQL_Connection(SQlConnectionString,ref exception);
             // SQL_Connection returns null whenever it sets an exception, so only the null result
             // is returned here.
             if (exception!=null)
@@ -198,14 +198,14 @@ public class clsSQL
     /// <param name="SQLConnection">SQLConnection object</param>
     /// <param name="exception">Returns Exception</param>
     /// <returns>Returns if Query was successful (1) or Unsuccessful (0)</returns>
-    public int SQL_ExcuteQuery(string SQlConnectionString, string sql, out Exception exception, SqlConnection? SQLConnection = null)
+    public int SQL_ExcuteQuery(string SQlConnectionString, string sql, ref Exception exception, SqlConnection? SQLConnection = null)
     {
         int status = 0;
         SqlConnection SQLConn = null;
         if (SQLConnection != null) SQLConn = SQLConnection;
         else
         {
-            SQLConn = SQL_Connection(SQlConnectionString, out exception);
+            SQLConn = SQL_Connection(SQlConnectionString, ref exception);
             if (exception != null)
             {
                 // The connection string is written into the error message, so any password it
@@ -258,7 +258,7 @@ public class clsSQL
     /// <param name="SQLConnection">SQLConnection object</param>
     /// <param name="exception">Returns Exception</param>
     /// <returns>Returns DataTable</returns>
-    public DataTable SQL_DataTable(string SQlConnectionString, string StrQry, out Exception exception, SqlConnection? SQLConnection = null)
+    public DataTable SQL_DataTable(string SQlConnectionString, string StrQry, ref Exception exception, SqlConnection? SQLConnection = null)
     {
         DataTable DT = new DataTable();
         SqlConnection SQLConn = null;
@@ -270,7 +270,7 @@ public class clsSQL
             if (SQLConnection != null) SQLConn = SQLConnection;
             else
             {
-                SQLConn = SQL_Connection(SQlConnectionString, out exception);
+                SQLConn = SQL_Connection(SQlConnectionString, ref exception);
                 if (exception!=null)
                 {
                     exception = new Exception("SQL_Connection:- " + SQlConnectionString + Environment.NewLine + exception.Message);
@@ -322,7 +322,7 @@ public class clsSQL
     /// <param name="SQLConnection">SQLConnection object</param>
     /// <param name="exception">Returns Exception</param>
     /// <returns>Returns DataTable</returns>
-    public DataTable SQL_DataTable_Parameters(string SQlConnectionString, string strStoredProc, SqlParameter[] sqlParams, out Exception exception, SqlConnection? SQLConnection = null)
+    public DataTable SQL_DataTable_Parameters(string SQlConnectionString, string strStoredProc, SqlParameter[] sqlParams, ref Exception exception, SqlConnection? SQLConnection = null)
     {
         DataTable DT = new DataTable();
         SqlConnection SQLConn = null;
@@ -335,7 +335,7 @@ public class clsSQL
             if (SQLConnection != null) SQLConn = SQLConnection;
             else
             {
-                SQLConn = SQL_Connection(SQlConnectionString, out exception);
+                SQLConn = SQL_Connection(SQlConnectionString, ref exception);
                 if (exception != null)
                 {
                     exception = new Exception("SQL_Connection:- " + SQlConnectionString + Environment.NewLine + exception.Message);
@@ -392,7 +392,7 @@ public class clsSQL
     /// <param name="SQLConnection">SQLConnection object</param>
     /// <param name="exception">Returns Exception</param>
     /// <returns>Returns DataSet filled</returns>
-    public DataSet SQL_DataSet(string SQlConnectionString, string StrQry, out Exception exception, SqlConnection? SQLConnection = null)
+    public DataSet SQL_DataSet(string SQlConnectionString, string StrQry, ref Exception exception, SqlConnection? SQLConnection = null)
     {
         DataSet DS1 = new DataSet();
         SqlConnection SQLConn = null;
@@ -404,7 +404,7 @@ public class clsSQL
             if (SQLConnection != null) SQLConn = SQLConnection;
             else
             {
-                SQLConn = SQL_Connection(SQlConnectionString, out exception);
+                SQLConn = SQL_Connection(SQlConnectionString, ref exception);
                 if (exception != null)
                 {
                     exception = new Exception("SQL_Connection:- " + SQlConnectionString + Environment.NewLine + exception.Message);
@@ -453,7 +453,7 @@ public class clsSQL
     /// <param name="SQLConnection">SQLConnection object</param>
     /// <param name="exception">Returns Exception</param>
     /// <returns>Returns DataSet</returns>
-    public DataSet SQL_DataSet_Parameters(string SQlConnectionString, string strStoredProc, SqlParameter[] sqlParams, out Exception exception, SqlConnection? SQLConnection = null)
+    public DataSet SQL_DataSet_Parameters(string SQlConnectionString, string strStoredProc, SqlParameter[] sqlParams, ref Exception exception, SqlConnection? SQLConnection = null)
     {
         DataSet DS1 = new DataSet();
         SqlConnection SQLConn = null;
@@ -466,7 +466,7 @@ public class clsSQL
             if (SQLConnection != null) SQLConn = SQLConnection;
             else
             {
-                SQLConn = SQL_Connection(SQlConnectionString, out exception);
+                SQLConn = SQL_Connection(SQlConnectionString, ref exception);
                 if (exception != null)
                 {
                     exception = new Exception("SQL_Connection:- " + SQlConnectionString + Environment.NewLine + exception.Message);
@@ -522,7 +522,7 @@ public class clsSQL
     /// <param name="exception">Returns Exceptions (out)</param>
     /// <param name="ConnectionString">Connection string for SQL Connection</param>
     /// <returns>Returns resultant string of query executed</returns>
-    public string ExecuteScalar(string strQuery, SqlParameter[] sqlParams, out Exception exception, string ConnectionString)
+    public string ExecuteScalar(string strQuery, SqlParameter[] sqlParams, ref Exception exception, string ConnectionString)
     {
         exception = null;
         SqlConnection myConnection = null;
@@ -566,7 +566,7 @@ public class clsSQL
     /// Gets the list of local MS SQL Server instance names.
     /// </summary>
     /// <returns>Returns List of SQL Server Instances Available</returns>
-    public String[]? GetLocalSqlServerInstances(out Exception exception)
+    public String[]? GetLocalSqlServerInstances(ref Exception exception)
     {
         exception = null;
         String[] instanceNames;

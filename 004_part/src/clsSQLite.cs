@@ -38,7 +38,7 @@ public class clsSQLite
     /// Returns the query result, or null with the error in exception. The error text gets ":-" and
     /// the full path appended, and only the message is kept.
     /// </summary>
-    public DataTable GetSQLiteDataTable(string strQuery, SQLiteParameter[] sqlParams, out Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
+    public DataTable GetSQLiteDataTable(string strQuery, SQLiteParameter[] sqlParams, ref Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
     {
         SQLiteConnection conn = null;
         SQLiteCommand cmd = null;
@@ -90,7 +90,7 @@ public class clsSQLite
     /// <summary>
     /// Unlike the table variant, the caught exception is returned unwrapped, without the path.
     /// </summary>
-    public DataSet GetSQLiteDataSet(string strQuery, SQLiteParameter[] sqlParams, out Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
+    public DataSet GetSQLiteDataSet(string strQuery, SQLiteParameter[] sqlParams, ref Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
     {
         SQLiteConnection conn = null;
         SQLiteCommand cmd = null;
@@ -139,7 +139,7 @@ public class clsSQLite
     /// <summary>
     /// Returns 1 on success and 0 on failure. The value is not a count of affected rows.
     /// </summary>
-    public int UpdateSQLLiteTabelQuery(string strQuery, SQLiteParameter[] sqlParams, out Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
+    public int UpdateSQLLiteTabelQuery(string strQuery, SQLiteParameter[] sqlParams, ref Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
     {
         SQLiteConnection conn = null;
         SQLiteCommand cmd = null;
@@ -187,7 +187,7 @@ public class clsSQLite
     /// Returns the rowid of the last row inserted on this new connection, or 0 on failure. A
     /// statement that inserts nothing also gives 0.
     /// </summary>
-    public long InsertSQLLiteRecordQuery(string strQuery, SQLiteParameter[] sqlParams, out Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
+    public long InsertSQLLiteRecordQuery(string strQuery, SQLiteParameter[] sqlParams, ref Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
     {
         SQLiteConnection conn = null;
         SQLiteCommand cmd = null;
@@ -242,7 +242,7 @@ public class clsSQLite
     /// A null or DBNull result converts to "", the same value returned on failure. Callers must
     /// check exception to tell them apart.
     /// </summary>
-    public string ExecuteScalar(string strQuery, SQLiteParameter[] sqlParams, out Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
+    public string ExecuteScalar(string strQuery, SQLiteParameter[] sqlParams, ref Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
     {
         SQLiteConnection conn = null;
         SQLiteCommand cmd = null;
@@ -289,7 +289,7 @@ public class clsSQLite
     /// filling exception. Only a failure after the transaction begins is reported through exception
     /// and rolled back.
     /// </summary>
-    public int InsertTransactionQuery(string strQuery, SQLiteParameter[] sqlParams, out Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
+    public int InsertTransactionQuery(string strQuery, SQLiteParameter[] sqlParams, ref Exception exception, string strDbPath, string strActiveDB, string strDBPassword = "")
     {
         exception = null;
         SQLiteConnection conn = null;

@@ -2,7 +2,6 @@ Imports RalraVan.modSQLite
 Imports System.Data.SqlClient
 Imports System.IO
 Imports Microsoft.Win32
-Imports System.Web.HttpContext
 Imports System
 Imports System.Net
 Imports System.Diagnostics

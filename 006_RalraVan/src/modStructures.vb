@@ -175,6 +175,10 @@ Public Module modStructures
         Avg_Value = 21
         Count_Value = 22
         CurrentRow_Value = 23
+        First_Row = 24
+        Formula_Row = 25
+        Range = 26
+        Tag_Name = 27
     End Enum
 
     Public Structure Report_Application_Version
@@ -272,6 +276,37 @@ Public Module modStructures
         Unit_Name = 400
         Unit_Code
         Unit_Desc
+        ''' <summary>
+        ''' Controls of the report designer that have no member above (cell contents other than tag values).
+        ''' </summary>
+        DatesTable = 500
+        Text_Month_Year
+        Status
+        Picture_Header
+        Logo_Control
+        Horizantal_lines
+        Comparison_Header
+        Classic_Methanol_Table_Cell
+        Evio_Methanol_Table_Cell
+        Methanol_Table_Cell
+        Date_Control
+        Fixed_Date_Control
+        Choice
+        TextBox
+        Image
+    End Enum
+
+    ''' <summary>
+    ''' Report sections in drawing order; GetReportSection turns each into its code (PH, PHL, PHR, RH, DS, RF, PF).
+    ''' </summary>
+    Public Enum Section As Integer
+        PageHeader = 0
+        PageHeaderLeft = 1
+        PageHeaderRight = 2
+        ReportHeader = 3
+        Details = 4
+        ReportFooter = 5
+        PageFooter = 6
     End Enum
 
     Public ReportFormDataTable As DataTable

@@ -181,7 +181,7 @@ Public NotInheritable Class Report_Schedule
                             ReportFormDataTable.Rows(0)("Unit_Name") = String.Empty
                             ReportFormDataTable.Rows(0)("Unit_Code") = String.Empty
                             ReportFormDataTable.Rows(0)("Unit_Desc") = String.Empty
-                            If Reports_Schedule_Details_DT.Rows(0)("UnitId") & "" <> String.Empty AndAlso Reports_Schedule_Details_DT.Rows(0)("UnitId") > 0 Then
+                            If Reports_Schedule_Details_DT.Rows(intLoop)("UnitId") & "" <> String.Empty AndAlso Reports_Schedule_Details_DT.Rows(intLoop)("UnitId") > 0 Then
                                 ReportFormDataTable.Rows(0)("UnitId") = Reports_Schedule_Details_DT.Rows(intLoop)("UnitId") & ""
                                 Temp_DT = GetSQLiteDataTable("SELECT * FROM Units WHERE UnitId=" & Reports_Schedule_Details_DT.Rows(intLoop)("UnitId"), strConfigDBName, True)
                                 If Not Temp_DT Is Nothing AndAlso Temp_DT.Rows.Count > 0 Then
@@ -196,7 +196,7 @@ Public NotInheritable Class Report_Schedule
                             ReportFormDataTable.Rows(0)("Sub_Unit_Name") = String.Empty
                             ReportFormDataTable.Rows(0)("Sub_Unit_Code") = String.Empty
                             ReportFormDataTable.Rows(0)("Sub_Unit_Desc") = String.Empty
-                            If Reports_Schedule_Details_DT.Rows(0)("Sub_UnitId") & "" <> String.Empty AndAlso Reports_Schedule_Details_DT.Rows(0)("Sub_UnitId") > 0 Then
+                            If Reports_Schedule_Details_DT.Rows(intLoop)("Sub_UnitId") & "" <> String.Empty AndAlso Reports_Schedule_Details_DT.Rows(intLoop)("Sub_UnitId") > 0 Then
                                 ReportFormDataTable.Rows(0)("Sub_UnitId") = Reports_Schedule_Details_DT.Rows(intLoop)("Sub_UnitId") & ""
                                 Temp_DT = GetSQLiteDataTable("SELECT * FROM Units WHERE UnitId=" & Reports_Schedule_Details_DT.Rows(intLoop)("Sub_UnitId"), strConfigDBName, True)
                                 If Not Temp_DT Is Nothing AndAlso Temp_DT.Rows.Count > 0 Then
@@ -211,7 +211,7 @@ Public NotInheritable Class Report_Schedule
                             ReportFormDataTable.Rows(0)("ProductId") = String.Empty
                             ReportFormDataTable.Rows(0)("ProductName") = String.Empty
                             ReportFormDataTable.Rows(0)("ProductCode") = String.Empty
-                            If Reports_Schedule_Details_DT.Rows(intLoop)("ProductId") & "" <> String.Empty AndAlso Reports_Schedule_Details_DT.Rows(0)("ProductId") > 0 Then
+                            If Reports_Schedule_Details_DT.Rows(intLoop)("ProductId") & "" <> String.Empty AndAlso Reports_Schedule_Details_DT.Rows(intLoop)("ProductId") > 0 Then
                                 ReportFormDataTable.Rows(0)("ProductId") = Reports_Schedule_Details_DT.Rows(intLoop)("ProductId") & ""
                                 Temp_DT = GetSQLiteDataTable("SELECT * FROM Products WHERE ProductId=" & Reports_Schedule_Details_DT.Rows(intLoop)("ProductId"), strConfigDBName, True)
                                 If Not Temp_DT Is Nothing AndAlso Temp_DT.Rows.Count > 0 Then
@@ -257,28 +257,28 @@ Public NotInheritable Class Report_Schedule
                             End Try
                             'Log and Log Interval
                             If strArguments(0) <> "ES" Then
-                                If Reports_Schedule_Details_DT.Rows(0)("LogIntervalType") & "" = "M" Then
-                                    ReportFormDataTable.Rows(0)("LogIntervalType") = Reports_Schedule_Details_DT.Rows(0)("LogIntervalType").ToString
-                                    ReportFormDataTable.Rows(0)("LogInterval") = Reports_Schedule_Details_DT.Rows(0)("LogInterval")
-                                    intLogInterval = Val(Reports_Schedule_Details_DT.Rows(0)("LogInterval")) * 60
-                                ElseIf Reports_Schedule_Details_DT.Rows(0)("LogIntervalType") & "" = "S" Then
-                                    ReportFormDataTable.Rows(0)("LogIntervalType") = Reports_Schedule_Details_DT.Rows(0)("LogIntervalType").ToString
-                                    ReportFormDataTable.Rows(0)("LogInterval") = Reports_Schedule_Details_DT.Rows(0)("LogInterval")
-                                    intLogInterval = Reports_Schedule_Details_DT.Rows(0)("LogInterval")
+                                If Reports_Schedule_Details_DT.Rows(intLoop)("LogIntervalType") & "" = "M" Then
+                                    ReportFormDataTable.Rows(0)("LogIntervalType") = Reports_Schedule_Details_DT.Rows(intLoop)("LogIntervalType").ToString
+                                    ReportFormDataTable.Rows(0)("LogInterval") = Reports_Schedule_Details_DT.Rows(intLoop)("LogInterval")
+                                    intLogInterval = Val(Reports_Schedule_Details_DT.Rows(intLoop)("LogInterval")) * 60
+                                ElseIf Reports_Schedule_Details_DT.Rows(intLoop)("LogIntervalType") & "" = "S" Then
+                                    ReportFormDataTable.Rows(0)("LogIntervalType") = Reports_Schedule_Details_DT.Rows(intLoop)("LogIntervalType").ToString
+                                    ReportFormDataTable.Rows(0)("LogInterval") = Reports_Schedule_Details_DT.Rows(intLoop)("LogInterval")
+                                    intLogInterval = Reports_Schedule_Details_DT.Rows(intLoop)("LogInterval")
                                 Else
                                     ReportFormDataTable.Rows(0)("LogIntervalType") = "S"
                                     ReportFormDataTable.Rows(0)("LogInterval") = 1
                                     intLogInterval = 1
                                 End If
                             Else
-                                If Reports_Schedule_Details_DT.Rows(0)("LogInterval").ToString.Contains("Min") Then
+                                If Reports_Schedule_Details_DT.Rows(intLoop)("LogInterval").ToString.Contains("Min") Then
                                     ReportFormDataTable.Rows(0)("LogIntervalType") = "M"
-                                    ReportFormDataTable.Rows(0)("LogInterval") = Reports_Schedule_Details_DT.Rows(0)("LogInterval")
-                                    intLogInterval = (Val(Reports_Schedule_Details_DT.Rows(0)("LogInterval"))) * 60
-                                ElseIf Reports_Schedule_Details_DT.Rows(0)("LogInterval").ToString.Contains("Sec") Then
+                                    ReportFormDataTable.Rows(0)("LogInterval") = Reports_Schedule_Details_DT.Rows(intLoop)("LogInterval")
+                                    intLogInterval = (Val(Reports_Schedule_Details_DT.Rows(intLoop)("LogInterval"))) * 60
+                                ElseIf Reports_Schedule_Details_DT.Rows(intLoop)("LogInterval").ToString.Contains("Sec") Then
                                     ReportFormDataTable.Rows(0)("LogIntervalType") = "S"
-                                    ReportFormDataTable.Rows(0)("LogInterval") = Reports_Schedule_Details_DT.Rows(0)("LogInterval")
-                                    intLogInterval = Reports_Schedule_Details_DT.Rows(0)("LogInterval")
+                                    ReportFormDataTable.Rows(0)("LogInterval") = Reports_Schedule_Details_DT.Rows(intLoop)("LogInterval")
+                                    intLogInterval = Reports_Schedule_Details_DT.Rows(intLoop)("LogInterval")
                                 Else
                                     ReportFormDataTable.Rows(0)("LogIntervalType") = "S"
                                     ReportFormDataTable.Rows(0)("LogInterval") = 1
@@ -287,14 +287,14 @@ Public NotInheritable Class Report_Schedule
                             End If
 
                             ReportFormDataTable.Rows(0)("CurrentUser") = "Auto Schedule"
-                            ReportFormDataTable.Rows(0)("GraphFilterOption") = Reports_Schedule_Details_DT.Rows(0)("GraphFilterOption") & ""
-                            ReportFormDataTable.Rows(0)("AddOn1") = Reports_Schedule_Details_DT.Rows(0)("AddOn1") & ""
-                            ReportFormDataTable.Rows(0)("AddOn2") = Reports_Schedule_Details_DT.Rows(0)("AddOn2") & ""
-                            ReportFormDataTable.Rows(0)("AddOn3") = Reports_Schedule_Details_DT.Rows(0)("AddOn3") & ""
-                            ReportFormDataTable.Rows(0)("AddOn4") = Reports_Schedule_Details_DT.Rows(0)("AddOn4") & ""
-                            ReportFormDataTable.Rows(0)("AddOn5") = Reports_Schedule_Details_DT.Rows(0)("AddOn5") & ""
-                            ReportFormDataTable.Rows(0)("AddOn6") = Reports_Schedule_Details_DT.Rows(0)("AddOn6") & ""
-                            ReportFormDataTable.Rows(0)("AddOn7") = Reports_Schedule_Details_DT.Rows(0)("AddOn7") & ""
+                            ReportFormDataTable.Rows(0)("GraphFilterOption") = Reports_Schedule_Details_DT.Rows(intLoop)("GraphFilterOption") & ""
+                            ReportFormDataTable.Rows(0)("AddOn1") = Reports_Schedule_Details_DT.Rows(intLoop)("AddOn1") & ""
+                            ReportFormDataTable.Rows(0)("AddOn2") = Reports_Schedule_Details_DT.Rows(intLoop)("AddOn2") & ""
+                            ReportFormDataTable.Rows(0)("AddOn3") = Reports_Schedule_Details_DT.Rows(intLoop)("AddOn3") & ""
+                            ReportFormDataTable.Rows(0)("AddOn4") = Reports_Schedule_Details_DT.Rows(intLoop)("AddOn4") & ""
+                            ReportFormDataTable.Rows(0)("AddOn5") = Reports_Schedule_Details_DT.Rows(intLoop)("AddOn5") & ""
+                            ReportFormDataTable.Rows(0)("AddOn6") = Reports_Schedule_Details_DT.Rows(intLoop)("AddOn6") & ""
+                            ReportFormDataTable.Rows(0)("AddOn7") = Reports_Schedule_Details_DT.Rows(intLoop)("AddOn7") & ""
                             ReportFormDataTable.Rows(0)("LotNo") = String.Empty
                             ReportFormDataTable.Rows(0)("LotId") = String.Empty
                             ReportFormDataTable.Rows(0)("PrintDateTime") = TranslateDateTime(Now.ToString())
@@ -740,7 +740,7 @@ Public NotInheritable Class Report_Schedule
                     If strArguments(0) <> "ES" Then
                         UpdateScheduleLog("LOOP:- " & intLagLoop.ToString, "Schedule")
 
-                        If strArguments.Length > 1 Then
+                        If strArguments.Length > 2 Then
                             strReportFilterFromDateTime = TranslateDateTime(strArguments(1).ToString.Replace("#", " "))
                             strReportFilterToDateTime = TranslateDateTime(strArguments(2).ToString.Replace("#", " "))
                         Else

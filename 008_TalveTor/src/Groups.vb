@@ -26,7 +26,7 @@ Public Class Groups
         cmbImageClass.SelectedIndex = 0
     End Sub
 
-    Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdAdd_Click(sender As Object, e As EventArgs)
         Call ClearControls(Me)
         frmtoolBar.strMode = "A"
         frmtoolBar.SaveValidate()
@@ -42,7 +42,7 @@ Public Class Groups
         End If
     End Sub
 
-    Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdSave_Click(sender As Object, e As EventArgs)
         Try
             If txtSrNo.Text.Trim = String.Empty Then
                 MsgBox("PLEASE ENTER GROUP SR.NO", MsgBoxStyle.Information)
@@ -111,7 +111,7 @@ Public Class Groups
         End Try
     End Sub
 
-    Private Sub cmdDelete_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdDelete_Click(sender As Object, e As EventArgs)
         Try
             If txtRecordId.Text.Trim = String.Empty Then
                 MsgBox("SELECT RECORD TO DELETE", MsgBoxStyle.Information)
@@ -156,7 +156,7 @@ Public Class Groups
         End Try
     End Sub
 
-    Private Sub cmdFind_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdFind_Click(sender As Object, e As EventArgs)
         If MsgBox("ARE YOU SURE YOU WANT TO CHANGE TO FIND RECORDS MODE ", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         Else
@@ -197,7 +197,7 @@ Public Class Groups
 
     End Sub
 
-    Private Sub Navigation_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub Navigation_Click(sender As Object, e As EventArgs)
         DisplayOperation(frmtoolBar.myDataSet.Tables(0).Rows(frmtoolBar.lngRecordIndex)(0), frmtoolBar.myDataSet, frmtoolBar.lngRecordIndex)
     End Sub
 

@@ -13,38 +13,7 @@ Partial Public Class Manual_Source
 
 #Region "Declaration"
 
-    ''' <summary>
-    ''' Source type shown on this screen. It selects the validation, the update query and which
-    ''' combo is reloaded in cmdUpdate_Click. It must not be Nothing there, because the refresh
-    ''' after the Try calls strType.ToString.
-    ''' </summary>
-    Dim strType As String
-    Private DT_DisplayData As DataTable
-    Friend frmWait As ucWait
-    ''' <summary>
-    ''' Written by CheckSQLConnectivity and CheckSQLCSVConnectivity. It holds the last server name
-    ''' built, including any port.
-    ''' </summary>
-    Dim strServerName As String
-    ''' <summary>
-    ''' Starts False, so only the first tab selection goes through.
-    ''' </summary>
-    Dim checkCancel As Boolean
 
-    Public WithEvents cmbSourceType As System.Windows.Forms.ComboBox
-    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents txtPort As System.Windows.Forms.TextBox
-    Friend WithEvents cmbDatabase As System.Windows.Forms.ComboBox
-    Friend WithEvents txtSQLPassword As System.Windows.Forms.TextBox
-    Friend WithEvents txtSQLUserName As System.Windows.Forms.TextBox
-    Friend WithEvents cmbSQLServer As System.Windows.Forms.ComboBox
-    Friend WithEvents cmbAuthentication As System.Windows.Forms.ComboBox
-    Public WithEvents cmbSQLSourceConfig As ComboBox
-    Friend WithEvents txtOPCDAServer As TextBox
-    Friend WithEvents cmbOPCDAServer As ComboBox
-    Friend WithEvents txtOPCHDAServer As TextBox
-    Friend WithEvents cmbOPCHDAServer As ComboBox
-    Public WithEvents cmbProficyHistorian As ComboBox
 
 #End Region
 

@@ -1,19 +1,7 @@
 Partial Public Class Manual_Source
     Inherits System.Windows.Forms.Form
 
-    Dim SourceDetailsDT As DataTable
-    Dim objOPCHDA As TalveTor_Class.clsOPCHDA
 
-    Friend WithEvents cmbSQLDatabase As Button
-    Friend WithEvents lblSourcePassValue As Label
-    Friend WithEvents lblSourceUserValue As Label
-    Friend WithEvents lblSourceAuthValue As Label
-    Friend WithEvents lblSourceDataBaseValue As Label
-    Friend WithEvents lblSourceServerValue As Label
-    Friend WithEvents lblOPCDAServerName As Label
-    Public WithEvents cmbOPCDAHistorian As ComboBox
-    Friend WithEvents lblOPCHDAServerName As Label
-    Public WithEvents cmbOPCHDAHistorian As ComboBox
 
     Private Sub cmbSQLCSVDatabaseP_Click(sender As Object, e As EventArgs) Handles cmbSQLCSVDatabaseP.Click
         If cmbSQLCSVServer.Text = String.Empty Then

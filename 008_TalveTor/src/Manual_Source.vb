@@ -7,56 +7,6 @@ Imports Hist = Proficy.Historian.ClientAccess.API
 Partial Public Class Manual_Source
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents pnlProHistSourceDetails As Panel
-    Friend WithEvents cmdPFHUpdate As Button
-    Friend WithEvents Label8 As Label
-    Friend WithEvents txtPFHServer As TextBox
-    Friend WithEvents pnlProficyExistingSource As Panel
-    Friend WithEvents lblPFHServerName As Label
-    Friend WithEvents Label9 As Label
-    Friend WithEvents tblMS_ACCESS As TabPage
-    Friend WithEvents Panel3 As Panel
-    Friend WithEvents cmdMSAccessSource As ComboBox
-    Friend WithEvents Label14 As Label
-    Friend WithEvents cmdMSAccessUpdate As Button
-    Friend WithEvents txtMSAccessSourcePath As TextBox
-    Friend WithEvents lblMSAccessSourcePath As Label
-    Friend WithEvents cmdMSAccessSourcePath As Button
-    Friend WithEvents lblMSPassword As Label
-    Friend WithEvents txtMSAccessPass As TextBox
-    Friend WithEvents Panel4 As Panel
-    Friend WithEvents cmdSQLCSVUpdate As Button
-    Friend WithEvents Button3 As Button
-    Friend WithEvents Label30 As Label
-    Friend WithEvents txtSQLCSVPort As TextBox
-    Friend WithEvents cmbSQLCSVDatabaseP As Button
-    Friend WithEvents cmbSQLCSVDatabase As ComboBox
-    Friend WithEvents Label31 As Label
-    Friend WithEvents Label32 As Label
-    Friend WithEvents txtSQLCSVPassword As TextBox
-    Friend WithEvents Label33 As Label
-    Friend WithEvents txtSQLCSVUserName As TextBox
-    Friend WithEvents cmdConnectivityCSVSQL As Button
-    Friend WithEvents cmdSQLCSVServer As Button
-    Friend WithEvents cmbSQLCSVServer As ComboBox
-    Friend WithEvents Label34 As Label
-    Friend WithEvents Label35 As Label
-    Friend WithEvents cmbSQLCSVAuthentication As ComboBox
-    Friend WithEvents pnlSQLCSVExistingData As Panel
-    Friend WithEvents lblSQLCSVPassword As Label
-    Friend WithEvents Label21 As Label
-    Friend WithEvents lblSQLCSVUserName As Label
-    Friend WithEvents Label23 As Label
-    Friend WithEvents lblSQLCSVAuth As Label
-    Friend WithEvents Label25 As Label
-    Friend WithEvents lblSQLCSVDatabaseName As Label
-    Friend WithEvents Label27 As Label
-    Friend WithEvents lblSQLCSVServerName As Label
-    Friend WithEvents Label29 As Label
-    Friend WithEvents Label17 As Label
-    Public WithEvents cmbSQLCSVSourceConfig As ComboBox
-    Friend WithEvents ToolTip1 As ToolTip
-    Friend WithEvents cmdClose As Button
 
     Private Sub Manual_Source_Load(sender As Object, e As EventArgs)
         frmWait = AddPleaseWaitControl(Me)

@@ -42,7 +42,7 @@ Public Class Products
     End Sub
 #End Region
 #Region "Toolbar Events"
-    Private Sub cmdAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Click
+    Private Sub cmdAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         'Clear all the cntrols and make it ready for new record entry
         ClearControls(Me)
         lblProductId.Text = ""
@@ -59,7 +59,7 @@ Public Class Products
             End If
         End If
     End Sub
-    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Click
+    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         'If all the data present in the form is valid then save it to the database
         Try
             If txtName.Text.Trim = String.Empty Then
@@ -117,7 +117,7 @@ Public Class Products
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Click
+    Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             '===========>This Event Is Executed When Data To Be Deleted
 
@@ -152,7 +152,7 @@ Public Class Products
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub cmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Click
+    Private Sub cmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         '============>GO To Find Mode
         If MsgBox("ARE YOU SURE YOU WANT TO CHANGE TO FIND RECORDS MODE ", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
         Dim myOperatorSearch As New Search_Form
@@ -168,7 +168,7 @@ Public Class Products
         myOperatorSearch.Timer1.Enabled = True
         myOperatorSearch.ShowDialog()
     End Sub
-    Private Sub Navigation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Click
+    Private Sub Navigation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         DisplayOperation(frmtoolBar.myDataSet.Tables(0).Rows(frmtoolBar.lngRecordIndex)(0), frmtoolBar.myDataSet, frmtoolBar.lngRecordIndex)
     End Sub

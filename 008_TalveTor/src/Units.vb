@@ -37,7 +37,7 @@ Public Class Units
         '
     End Sub
 
-    Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdAdd_Click(sender As Object, e As EventArgs)
         ClearControls(Me)
         '
         lblUnitId.Text = ""
@@ -59,7 +59,7 @@ Public Class Units
         End Select
     End Sub
 
-    Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdSave_Click(sender As Object, e As EventArgs)
         Try
             '
             If txtSrNo.Text.Trim = String.Empty Then
@@ -146,7 +146,7 @@ Public Class Units
         End Try
     End Sub
 
-    Private Sub cmdDelete_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdDelete_Click(sender As Object, e As EventArgs)
         Try
             '
             If txtRecordId.Text.Trim = String.Empty Then
@@ -197,7 +197,7 @@ Public Class Units
         End Try
     End Sub
 
-    Private Sub cmdFind_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdFind_Click(sender As Object, e As EventArgs)
         '
         If MsgBox("ARE YOU SURE YOU WANT TO CHANGE TO FIND RECORDS MODE ", vbYesNo) = vbNo Then
             Exit Sub
@@ -246,7 +246,7 @@ Public Class Units
     End Sub
 
 
-    Private Sub Navigation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Click
+    Private Sub Navigation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         DisplayOperation(frmtoolBar.myDataSet.Tables(0).Rows(frmtoolBar.lngRecordIndex).Item(0), frmtoolBar.myDataSet, frmtoolBar.lngRecordIndex)
     End Sub
 End Class

@@ -48,7 +48,7 @@ Public Class Units_Sub
         cmbUnitGroup.SelectedIndex = 0
 
     End Sub
-    Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdAdd_Click(sender As Object, e As EventArgs)
         ClearControls(Me)
         lblSubUnitId.Text = ""
         cmbUnitGroup.SelectedIndex = 0
@@ -63,7 +63,7 @@ Public Class Units_Sub
             End If
         End If
     End Sub
-    Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdSave_Click(sender As Object, e As EventArgs)
         Try
             If Not (cmbUnitGroup.SelectedIndex > 0) Then
                 MsgBox("PLEASE SELECT " & strMenuName.ToUpper & " FROM LIST", MsgBoxStyle.Information)
@@ -155,7 +155,7 @@ Public Class Units_Sub
         End Try
     End Sub
 
-    Private Sub cmdDelete_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdDelete_Click(sender As Object, e As EventArgs)
         Try
             If txtRecordId.Text.Trim = String.Empty Then
                 MsgBox("SELECT RECORD TO DELETE", MsgBoxStyle.Information)
@@ -195,7 +195,7 @@ Public Class Units_Sub
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub cmdFind_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdFind_Click(sender As Object, e As EventArgs)
         Dim myForm As Search_Form
         If MsgBox("ARE YOU SURE YOU WANT TO CHANGE TO FIND RECORDS MODE ", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
@@ -239,7 +239,7 @@ Public Class Units_Sub
         frmtoolBar.EditOperation()
     End Sub
 
-    Private Sub Navigation_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub Navigation_Click(sender As Object, e As EventArgs)
         DisplayOperation(frmtoolBar.myDataSet.Tables(0).Rows(frmtoolBar.lngRecordIndex)(0), frmtoolBar.myDataSet, frmtoolBar.lngRecordIndex)
     End Sub
 

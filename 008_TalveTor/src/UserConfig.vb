@@ -34,7 +34,7 @@ Public Class UserConfig
         AddHandler frmtoolBar.cmdLast.Click, AddressOf Navigation_Click
 
     End Sub
-    Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles MyBase.Click
+    Private Sub cmdAdd_Click(sender As Object, e As EventArgs)
 
         ClearControls(Me)
         frmtoolBar.strMode = "A"
@@ -42,7 +42,7 @@ Public Class UserConfig
         txtUserName.Focus()
     End Sub
 
-    Private Sub cmdDelete_Click(sender As Object, e As EventArgs) Handles MyBase.Click
+    Private Sub cmdDelete_Click(sender As Object, e As EventArgs)
 
         If txtRecordId.Text = String.Empty Then
             MsgBox("PLEASE SELECT RECORD FOR DELETION", MsgBoxStyle.Information)
@@ -63,13 +63,13 @@ Public Class UserConfig
 
     End Sub
 
-    Private Sub Navigation_Click(sender As Object, e As EventArgs) Handles MyBase.Click
+    Private Sub Navigation_Click(sender As Object, e As EventArgs)
 
         DisplayOperation(frmtoolBar.myDataSet.Tables(0).Rows(frmtoolBar.lngRecordIndex)(0), frmtoolBar.myDataSet, frmtoolBar.lngRecordIndex)
 
     End Sub
 
-    Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles MyBase.Click
+    Private Sub cmdSave_Click(sender As Object, e As EventArgs)
 
         Dim strFlag As Integer
         If txtUserName.Text.Trim = String.Empty Then
@@ -192,7 +192,7 @@ Public Class UserConfig
 
     End Sub
 
-    Private Sub cmdFind_Click(sender As Object, e As EventArgs) Handles MyBase.Click
+    Private Sub cmdFind_Click(sender As Object, e As EventArgs)
 
         If MsgBox("ARE YOU SURE YOU WANT To CHANGE To FIND RECORDS MODE ", MsgBoxStyle.YesNo) = vbNo Then Exit Sub
         Dim SearchForm As New Search_Form() With {

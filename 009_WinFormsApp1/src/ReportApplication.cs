@@ -67,7 +67,7 @@ namespace WinFormsApp1
 
                 // For example, Tool.exe matches a process named "tool", and only the first match
                 // is killed.
-                Process am = Process.GetProcesses().Where(x => x.ProcessName.ToUpper() == strfilename.ToUpper()).FirstOrDefault();
+                Process am = Process.GetProcessesByName(strfilename).FirstOrDefault();
 
                 if (am != null)
                     am.Kill();
@@ -99,9 +99,9 @@ namespace WinFormsApp1
             // The browser takes the form's full outer size, which was set just above.
             webView21.Size = new Size(Width, Height);
 
-            // Load runs once per form, so the server name is appended to this field only once, and
+            // Load runs once per form, so the server name is joined to this field only once, and
             // closing reuses the result.
-            strApplicationPath += "DalviTor_2_3_WebApplication.exe";
+            strApplicationPath = Path.Combine(strApplicationPath, "DalviTor_2_3_WebApplication.exe");
 
             ProcessStartInfo startInfo = new ProcessStartInfo
             {
@@ -143,12 +143,10 @@ namespace WinFormsApp1
 
             // Names are compared case-insensitively, and only the first match is killed; if none
             // matches, nothing is killed.
-            Process am = Process.GetProcesses().Where(x => x.ProcessName.ToUpper() == strfilename.ToUpper()).FirstOrDefault();
+            Process am = Process.GetProcessesByName(strfilename).FirstOrDefault();
 
             if (am != null)
                 am.Kill();
-
-            Application.Exit();
         }
     }
 
@@ -201,7 +199,7 @@ namespace WinFormsApp1
             {
                 string strfilename = Path.GetFileNameWithoutExtension(txtEXEPAth.Text);
 
-                Process running = Process.GetProcesses().FirstOrDefault(x => x.ProcessName.ToUpper() == strfilename.ToUpper());
+                Process running = Process.GetProcessesByName(strfilename).FirstOrDefault();
 
                 if (running != null)
                     running.Kill();

@@ -30,7 +30,7 @@ Partial Public Class Report_Builder
 
 #Region "Call Functions"
 
-    Private Sub cmdAlarmReport_Click(sender As Object, e As EventArgs)
+    Private Sub cmdAlarmReport_Click(sender As Object, e As EventArgs) Handles cmdAlarmReport.Click, cmdAuditReport.Click, cmdDataLogReport.Click, cmdBatchReport.Click, cmdShiftReport.Click, cmdMKT.Click, cmdSystemLog.Click
         Try
             'Add all conditions in intrp on the basis of clicks//
             ClearControls(0)
@@ -289,7 +289,7 @@ Partial Public Class Report_Builder
         pnlNoSelection.BringToFront()
         pnlNoSelection.Dock = DockStyle.Fill
     End Sub
-    Private Sub BatchSelection_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub BatchSelection_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Application.Exit()
     End Sub
     Public Sub New()

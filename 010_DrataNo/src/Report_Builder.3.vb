@@ -5,7 +5,7 @@ Imports DalviTor_2_2_Functions
 Partial Public Class Report_Builder
     Inherits System.Windows.Forms.Form
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs)
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Try
             ' Disabled first so this one-off setup runs only once. A second run would add
             ' duplicate panels and a second CloseClick handler.
@@ -105,7 +105,7 @@ Partial Public Class Report_Builder
     ''' Started at the end of setup so focus lands on the From date after the form has finished
     ''' loading.
     ''' </summary>
-    Private Sub tmrFocus_Tick(sender As Object, e As EventArgs)
+    Private Sub tmrFocus_Tick(sender As Object, e As EventArgs) Handles tmrFocus.Tick
         tmrFocus.Enabled = False
 
         ' Applied again here because the setup tick may have ended before its own TopMost step.
@@ -139,7 +139,7 @@ Partial Public Class Report_Builder
         cmbButton.BackColor = Color.FromName(strFontColor(2))
     End Sub
 
-    Private Sub lblFD_Click(sender As Object, e As EventArgs)
+    Private Sub lblFD_Click(sender As Object, e As EventArgs) Handles lblFD.Click
         ' Toggles between the drop-down calendar and the spin buttons.
         If dtpFD.ShowUpDown = False Then
             dtpFD.ShowUpDown = True

@@ -31,7 +31,7 @@ Imports DalviTor_2_2_Custom
 Partial Public Class Report_Builder
     Inherits Form
 
-    Private Sub btnReport_Click(sender As Object, e As EventArgs)
+    Private Sub btnReport_Click(sender As Object, e As EventArgs) Handles btnReport.Click
         WriteErrorLogFileXml("Report Processing", String.Empty, "Clicked On Generate Report", String.Empty, String.Empty, TranslateDateTime(Now), String.Empty)
 
         Try

@@ -201,5 +201,5 @@ Partial Public Class Report_Builder
     Dim dtpDatePicker As DateTimePicker
 
     Dim clsHDA As DalviTor_2_2_Class.clsOPCHDA
-    Dim clsPROFICY_HISTORIAN As DalviTor_2_2_Class.clsPROFICY_HISTORIAN
+    Dim clsPROFICY_HISTORIAN As DalviTor_2_2_Class.clsPROFICY_HISTORIAN_API
 End Class

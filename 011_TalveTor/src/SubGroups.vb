@@ -64,7 +64,7 @@ Public Class SubGroups
         cmbImageClass.SelectedIndex = 0
     End Sub
 
-    Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdAdd_Click(sender As Object, e As EventArgs)
         Call ClearControls(Me)
         cmbGroup.SelectedIndex = 0
         frmtoolBar.strMode = "A"
@@ -81,7 +81,7 @@ Public Class SubGroups
         End If
     End Sub
 
-    Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdSave_Click(sender As Object, e As EventArgs)
         Try
             If cmbGroup.SelectedIndex <= 0 Then
                 MsgBox("PLEASE SELECT GROUP NAME FROM LIST", MsgBoxStyle.Information)
@@ -188,7 +188,7 @@ Public Class SubGroups
         End Try
     End Sub
 
-    Private Sub cmdDelete_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdDelete_Click(sender As Object, e As EventArgs)
         Try
 
             If txtRecordId.Text.Trim = String.Empty Then
@@ -235,7 +235,7 @@ Public Class SubGroups
         End Try
     End Sub
 
-    Private Sub cmdFind_Click(sender As Object, e As EventArgs) Handles Me.Click
+    Private Sub cmdFind_Click(sender As Object, e As EventArgs)
         If MsgBox("ARE YOU SURE YOU WANT TO CHANGE TO FIND RECORDS MODE ", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
@@ -283,7 +283,7 @@ Public Class SubGroups
 
     End Sub
 
-    Private Sub Navigation_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Click
+    Private Sub Navigation_Click(ByVal sender As Object, ByVal e As EventArgs)
 
         Call DisplayOperation(CLng(frmtoolBar.myDataSet.Tables(0).Rows(frmtoolBar.lngRecordIndex)(0)), frmtoolBar.myDataSet, frmtoolBar.lngRecordIndex)
     End Sub

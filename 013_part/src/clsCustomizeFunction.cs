@@ -174,10 +174,10 @@ public class clsCustomizeFunction
     /// The audit routine may take three parameters (the parameter table, the tag name and an
     /// exception slot) or one (the exception slot). Any other count gets all nulls.
     /// </summary>
-    public void CustomizeAudit(DataTable Report_Para_DT, string AuditTagName, out Exception exception)
+    public void CustomizeAudit(DataTable Report_Para_DT, string AuditTagName, ref Exception exception)
     {
 
-        // The out parameter must be assigned before the method returns, and it stays null on every
+        // The exception slot is cleared first, and it stays null on every
         // path shown here.
         exception = null;
         try
@@ -211,9 +211,56 @@ public class clsCustomizeFunction
         }
         catch (Exception ex)
         {
-            // Failures are only logged and are not passed back through the out parameter.
+            // Failures are only logged and are not passed back through the exception parameter.
             Functions.WriteErrorLogFile("Report Processing", "Customize Audit" + Environment.NewLine + ex.Message.ToString(), ref ex, ErrorFileName, string.Empty, "clsCustomizeFunction");            
         }
+    }
+
+    /// <summary>
+    /// E-signature check: the custom routine may take (user-level flag, e-sign-level flag, exception slot) and set
+    /// them; the flags it sets are handed back. A failure is logged and returned in exception.
+    /// </summary>
+    public void EsignValidation(ref bool blnValidUserPlevel, ref bool blnValidUserElevel, ref Exception exception)
+    {
+        exception = null;
+        try
+        {
+            MethodInfo MethodInfoEsign = GetType().GetMethod(strCustomFuncName, BindingFlags.Instance | BindingFlags.NonPublic);
+            if (MethodInfoEsign != null)
+            {
+                object[] parametersEsign = new object[MethodInfoEsign.GetParameters().Length];
+                if (parametersEsign.Length == 3)
+                {
+                    parametersEsign[0] = blnValidUserPlevel;
+                    parametersEsign[1] = blnValidUserElevel;
+                }
+                MethodInfoEsign.Invoke(this, parametersEsign);
+                if (parametersEsign.Length == 3)
+                {
+                    blnValidUserPlevel = Convert.ToBoolean(parametersEsign[0]);
+                    blnValidUserElevel = Convert.ToBoolean(parametersEsign[1]);
+                    exception = parametersEsign[2] as Exception;
+                }
+            }
+        }
+        catch (Exception ex)
+        {
+            exception = ex;
+            Exception exLog = ex;
+            Functions.WriteErrorLogFile("Report Processing", "Esign Validation" + Environment.NewLine + ex.Message.ToString(), ref exLog, ErrorFileName, string.Empty, "clsCustomizeFunction");
+        }
+    }
+
+    /// <summary>
+    /// Audit entry from the desktop programs: runs the "ManageAuditLog" audit routine (as CustomizeAudit) with the
+    /// log text as tag name and "AuditSourceId,UserName" as parameter.
+    /// </summary>
+    public void CreateAuditLog(string LogStr, string AuditSourceId, string UserName)
+    {
+        Exception exception = null;
+        strCustomFuncName = "ManageAuditLog";
+        strCustomFuncParameter = AuditSourceId + "," + UserName;
+        CustomizeAudit(null, LogStr, ref exception);
     }
     #endregion
 }

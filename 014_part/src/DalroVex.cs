@@ -34,7 +34,7 @@ public class DalroVex
         public bool Selected { get; set; }
     }
 
-    public static void GetAuthorizationDetails(out string username, out string password)
+    public static void GetAuthorizationDetails(ref string username, ref string password)
     {
         username = string.Empty;
         password = string.Empty;
@@ -120,7 +120,7 @@ public class DalroVex
         return values;
     }
 
-    public static string GetDateControlValue(List<FormFields> report_Para, string ControlName, out Exception exception)
+    public static string GetDateControlValue(List<FormFields> report_Para, string ControlName, ref Exception exception)
     {
         exception = null;
         Functions Functions = new Functions();
@@ -217,7 +217,7 @@ public class DalroVex
         return TypedList;
     }
 
-    public static string GetEsignSqlconnectionString(out Exception exception)
+    public static string GetEsignSqlconnectionString(ref Exception exception)
     {
         exception = null;
         clsSQLite clsSQLite = new clsSQLite();
@@ -227,7 +227,7 @@ public class DalroVex
         try
         {
             Query = "SELECT * FROM ApplicationSetup";
-            dt = clsSQLite.GetSQLiteDataTable(Query, null, out exception, ClsDeclaration.strDBPath, ClsDeclaration.strConfigDBName, ClsDeclaration.strDBPassword);
+            dt = clsSQLite.GetSQLiteDataTable(Query, null, ref exception, ClsDeclaration.strDBPath, ClsDeclaration.strConfigDBName, ClsDeclaration.strDBPassword);
             if (dt != null && dt.Rows.Count > 0)
             {
                 // This builds the same two forms as GetSqlconnectionString, but always uses the
@@ -247,7 +247,7 @@ public class DalroVex
         return strReturn;
     }
 
-    public static string GetSqlconnectionString(DataTable Source_DT, string strErrorFileName, out Exception exception)
+    public static string GetSqlconnectionString(DataTable Source_DT, string strErrorFileName, ref Exception exception)
     {
         exception = null;
         clsSQLite clsSQLite = new clsSQLite();
@@ -280,11 +280,11 @@ public class DalroVex
                 // suffix stays inside the LIKE literal. For example, suffix "Sales_" with Sales_A
                 // and a newer Sales_B present gives Sales_B.
                 Qsql_Source_Database = "SELECT TOP 1 Name FROM sys.databases WHERE database_id > 4 AND name LIKE '" + Source_DT.Rows[0]["SourceDataBase_Suffix"].ToString().Replace("'", "''") + "%' order by create_date desc";
-                dt = clsSQL.SQL_DataTable(strReturn, Qsql_Source_Database, out exception);
+                dt = clsSQL.SQL_DataTable(strReturn, Qsql_Source_Database, ref exception);
                 // A lookup failure is logged but not returned as an error, because
                 // WriteErrorLogFile reuses the exception variable. The connection then falls back
                 // to the configured database name.
-                if (exception != null) Functions.WriteErrorLogFile("GetSqlconnectionString@GetSQLiteDataTable@Source_Suffix", exception.Message, out exception, strErrorFileName);
+                if (exception != null) Functions.WriteErrorLogFile("GetSqlconnectionString@GetSQLiteDataTable@Source_Suffix", exception.Message, ref exception, strErrorFileName);
                 if (dt != null && dt.Rows.Count > 0) strReturn = strReturn.Replace("Master", (string)dt.Rows[0]["Name"]);
                 else strReturn = strReturn.Replace("Master", (string)Source_DT.Rows[0]["SourceDataBase"]);
             }
@@ -319,7 +319,7 @@ public class DalroVex
         }
     }
 
-    public static List<Select_List> PopulateDomain(string strSelectText, out string Returnmsg)
+    public static List<Select_List> PopulateDomain(string strSelectText, ref string Returnmsg)
     {
         Returnmsg = "";
         List<Select_List> Domain_List = new List<Select_List>();
@@ -385,7 +385,7 @@ public class DalroVex
         return Domain_List;
     }
 
-    public static void ValidLoginCredentials(int DomainSelectedItem, int DomainItemsCount, string strDomainName, string LoginName, string LoginPassword, DataTable Reports_ESignature_Log, DataTable AppSetup_DT, string strValidationType, out int intStep, out Exception exception, out bool ValidtionUser, out bool ValidtionUserGroup, out string strDisplayName)
+    public static void ValidLoginCredentials(int DomainSelectedItem, int DomainItemsCount, string strDomainName, string LoginName, string LoginPassword, DataTable Reports_ESignature_Log, DataTable AppSetup_DT, string strValidationType, ref int intStep, ref Exception exception, ref bool ValidtionUser, ref bool ValidtionUserGroup, ref string strDisplayName)
     {
         exception = null;
         intStep = 0;
@@ -529,7 +529,7 @@ public class DalroVex
         }
     }
 
-    public static void DeleteLogFile(out Exception exception)
+    public static void DeleteLogFile(ref Exception exception)
     {
         exception = null;
         string filepath = string.Empty;
@@ -560,7 +560,7 @@ public class DalroVex
         return r.Replace(input, replacement);
     }
 
-    public static string GetFilePath(string RootPath, DataTable DTEntityData, string FileExtension, out Exception exception)
+    public static string GetFilePath(string RootPath, DataTable DTEntityData, string FileExtension, ref Exception exception)
     {
         exception = null;
         clsSQLite clsSQLite = new clsSQLite();
@@ -612,7 +612,7 @@ public class DalroVex
                             if (DT_Source != null && DT_Source.Rows.Count > 0)
                             {
                                 strQuery = "SELECT Part_of_FolderName FROM Groups WHERE GroupId=@GroupId";
-                                strValue = clsSQLite.ExecuteScalar(strQuery, new SQLiteParameter[] { new SQLiteParameter("@GroupId", Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.hdn_GroupId.ToString())) }, out exception, ClsDeclaration.strDBPath, ClsDeclaration.strConfigDBName);
+                                strValue = clsSQLite.ExecuteScalar(strQuery, new SQLiteParameter[] { new SQLiteParameter("@GroupId", Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.hdn_GroupId.ToString())) }, ref exception, ClsDeclaration.strDBPath, ClsDeclaration.strConfigDBName);
                                 // If the group has Part_of_FolderName "Y", the page name becomes
                                 // the first folder under RootPath.
                                 if (strValue != string.Empty && strValue == "Y") strFilePath = Path.Combine(strFilePath, DalroVex.RemoveIllegalFileNameChars(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.hdnPageName.ToString()).Replace(" ", "_")));
@@ -691,7 +691,7 @@ public class DalroVex
                                         // so a folder or name part is still written.
                                         try
                                         {
-                                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.BatchStartTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.BatchStartTime.ToString(), out exception)));
+                                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.BatchStartTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.BatchStartTime.ToString(), ref exception)));
                                         }
                                         catch { dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(System.DateTime.Now)); }
                                         // Date parts are joined as day, month, year, "_", hour,
@@ -708,7 +708,7 @@ public class DalroVex
                                     {
                                         try
                                         {
-                                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.BatchEndTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.BatchEndTime.ToString(), out exception)));
+                                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.BatchEndTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.BatchEndTime.ToString(), ref exception)));
                                         }
                                         catch { dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(System.DateTime.Now)); }
                                         if (DT_Source.Rows[i]["Part_of_FolderName"].ToString().ToUpper() == "Y") strFilePath = Path.Combine(strFilePath, Functions.MakeString(dtFilterDate.Day.ToString(), 2) + Functions.MakeString(dtFilterDate.Month.ToString(), 2) + Functions.MakeString(dtFilterDate.Year.ToString(), 4) + "_" + Functions.MakeString(dtFilterDate.Hour.ToString(), 2) + Functions.MakeString(dtFilterDate.Minute.ToString(), 2));
@@ -722,7 +722,7 @@ public class DalroVex
                                     {
                                         try
                                         {
-                                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.ShiftStartTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ShiftStartTime.ToString(), out exception)));
+                                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.ShiftStartTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ShiftStartTime.ToString(), ref exception)));
                                         }
                                         catch { dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(System.DateTime.Now)); }
                                         if (DT_Source.Rows[i]["Part_of_FolderName"].ToString().ToUpper() == "Y") strFilePath = Path.Combine(strFilePath, Functions.MakeString(dtFilterDate.Day.ToString(), 2) + Functions.MakeString(dtFilterDate.Month.ToString(), 2) + Functions.MakeString(dtFilterDate.Year.ToString(), 4) + "_" + Functions.MakeString(dtFilterDate.Hour.ToString(), 2) + Functions.MakeString(dtFilterDate.Minute.ToString(), 2));
@@ -736,7 +736,7 @@ public class DalroVex
                                     {
                                         try
                                         {
-                                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.ShiftEndTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ShiftEndTime.ToString(), out exception)));
+                                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.ShiftEndTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ShiftEndTime.ToString(), ref exception)));
                                         }
                                         catch { dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(System.DateTime.Now)); }
                                         if (DT_Source.Rows[i]["Part_of_FolderName"].ToString().ToUpper() == "Y") strFilePath = Path.Combine(strFilePath, Functions.MakeString(dtFilterDate.Day.ToString(), 2) + Functions.MakeString(dtFilterDate.Month.ToString(), 2) + Functions.MakeString(dtFilterDate.Year.ToString(), 4) + "_" + Functions.MakeString(dtFilterDate.Hour.ToString(), 2) + Functions.MakeString(dtFilterDate.Minute.ToString(), 2));
@@ -751,7 +751,7 @@ public class DalroVex
                                         // Unlike the batch and shift branches, this conversion has
                                         // no inner try. A failure here ends the whole method
                                         // through the outer catch with an empty result.
-                                        dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ToDateTime.ToString(), out exception)));
+                                        dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ToDateTime.ToString(), ref exception)));
                                         if (DT_Source.Rows[i]["Part_of_FolderName"].ToString().ToUpper() == "Y") strFilePath = Path.Combine(strFilePath, Functions.MakeString(dtFilterDate.Day.ToString(), 2) + Functions.MakeString(dtFilterDate.Month.ToString(), 2) + Functions.MakeString(dtFilterDate.Year.ToString(), 4) + "_" + Functions.MakeString(dtFilterDate.Hour.ToString(), 2) + Functions.MakeString(dtFilterDate.Minute.ToString(), 2));
                                         if (DT_Source.Rows[i]["Part_of_FileName"].ToString().ToUpper() == "Y")
                                         {
@@ -761,7 +761,7 @@ public class DalroVex
                                     }
                                     else if (DT_Source.Rows[i]["SettingCode"].ToString() == Peltetra_Enum.Report_Parameters.FromDateTime.ToString())
                                     {
-                                        dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.FromDateTime.ToString(), out exception)));
+                                        dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.FromDateTime.ToString(), ref exception)));
                                         if (DT_Source.Rows[i]["Part_of_FolderName"].ToString().ToUpper() == "Y") strFilePath = Path.Combine(strFilePath, Functions.MakeString(dtFilterDate.Day.ToString(), 2) + Functions.MakeString(dtFilterDate.Month.ToString(), 2) + Functions.MakeString(dtFilterDate.Year.ToString(), 4) + "_" + Functions.MakeString(dtFilterDate.Hour.ToString(), 2) + Functions.MakeString(dtFilterDate.Minute.ToString(), 2));
                                         if (DT_Source.Rows[i]["Part_of_FileName"].ToString().ToUpper() == "Y")
                                         {
@@ -873,9 +873,9 @@ public class DalroVex
                         try
                         {
                             // if Batch start time empty then take Shift start time otherwise take from date 
-                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.BatchStartTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.BatchStartTime.ToString(), out exception)));
-                            else if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.ShiftStartTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ShiftStartTime.ToString(), out exception)));
-                            else dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.FromDateTime.ToString(), out exception)));
+                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.BatchStartTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.BatchStartTime.ToString(), ref exception)));
+                            else if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.ShiftStartTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ShiftStartTime.ToString(), ref exception)));
+                            else dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.FromDateTime.ToString(), ref exception)));
                         }
                         catch { dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(System.DateTime.Now)); }
                         strFilePath += "_" + Functions.MakeString(dtFilterDate.Day.ToString(), 2) + Functions.MakeString(dtFilterDate.Month.ToString(), 2) + Functions.MakeString(dtFilterDate.Year.ToString(), 4) + "_" + Functions.MakeString(dtFilterDate.Hour.ToString(), 2) + Functions.MakeString(dtFilterDate.Minute.ToString(), 2);
@@ -883,9 +883,9 @@ public class DalroVex
                         // if Batch end time empty then take Shift end time otheriwse to date time
                         try
                         {
-                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.BatchEndTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.BatchEndTime.ToString(), out exception)));
-                            else if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.ShiftEndTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ShiftEndTime.ToString(), out exception)));
-                            else dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ToDateTime.ToString(), out exception)));
+                            if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.BatchEndTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.BatchEndTime.ToString(), ref exception)));
+                            else if (!string.IsNullOrEmpty(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.ShiftEndTime.ToString()))) dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ShiftEndTime.ToString(), ref exception)));
+                            else dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(DalroVex.GetDateControlValue(report_Para, Peltetra_Enum.Report_Parameters.ToDateTime.ToString(), ref exception)));
                         }
                         catch { dtFilterDate = Convert.ToDateTime(Functions.TranslateDateTime(System.DateTime.Now)); }
                         strFilePath += "_" + Functions.MakeString(dtFilterDate.Day.ToString(), 2) + Functions.MakeString(dtFilterDate.Month.ToString(), 2) + Functions.MakeString(dtFilterDate.Year.ToString(), 4) + "_" + Functions.MakeString(dtFilterDate.Hour.ToString(), 2) + Functions.MakeString(dtFilterDate.Minute.ToString(), 2);
@@ -904,7 +904,7 @@ public class DalroVex
         return strFileNamePath;
     }
 
-    public static string GetPCName(out Exception exception)
+    public static string GetPCName(ref Exception exception)
     {
         string hostName = string.Empty;
         exception = null;
@@ -919,7 +919,7 @@ public class DalroVex
         return hostName;
     }
 
-    public static string GetLocalIPAddress(out Exception exception)
+    public static string GetLocalIPAddress(ref Exception exception)
     {
         string ip = string.Empty;
         exception = null;
@@ -944,7 +944,7 @@ public class DalroVex
         return ip;
     }
 
-    public static void GetLoginDetails(string LoginDetails, out string AppUserName, out string AppUserGroup, out string ESignValidation, out Exception exception)
+    public static void GetLoginDetails(string LoginDetails, ref string AppUserName, ref string AppUserGroup, ref string ESignValidation, ref Exception exception)
     {
         exception = null;
         AppUserName = string.Empty;
@@ -979,7 +979,7 @@ public class DalroVex
         }
     }
 
-    public static void WriteSourceDataToJSONFile(DataTable dtSource, out Exception exception)
+    public static void WriteSourceDataToJSONFile(DataTable dtSource, ref Exception exception)
     {
         exception = null;
         string fileName = string.Empty;

@@ -1,22 +1,18 @@
 using System;
 using System.Drawing;
 
-using DS_Sqlite;
 
 using LiveChartsCore;
 using LiveChartsCore.SkiaSharpView;
-using LiveChartsCore.SkiaSharpView.Defaults;
 using LiveChartsCore.SkiaSharpView.SKCharts;
 using LiveChartsCore.SkiaSharpView.VisualElements;
 
 using Syncfusion.Pdf;
 using Syncfusion.Pdf.Grid;
 using Syncfusion.Pdf.Graphics;
-using Syncfusion.Pdf.Parsing;
 
 using SkiaSharp;
 
-using Peltetra_Custom_Class;
 
 public class Live_Chart
 {

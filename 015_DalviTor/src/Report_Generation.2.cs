@@ -4,10 +4,9 @@ using LiveChartsCore.SkiaSharpView;
 using LiveChartsCore.SkiaSharpView.Painting;
 using LiveChartsCore.SkiaSharpView.SKCharts;
 using LiveChartsCore.SkiaSharpView.VisualElements;
-using Syncfusion.EJ2.Linq;
 using DalviTor;
-using static DS_Layer.Report_Dataset;
 
+namespace DalviTor;
 public partial class Report_Generation
 {
     /// <summary>

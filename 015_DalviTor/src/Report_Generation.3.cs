@@ -4,6 +4,7 @@ using System.Linq;
 using System.Data;
 using System.Data.SQLite;
 
+namespace DalviTor;
 public partial class Report_Generation 
 {
     static Syncfusion_Functions Syncfusion_Functions = new Syncfusion_Functions();
@@ -52,7 +53,7 @@ public partial class Report_Generation
             }
             #region Filter Tags By Tag Parameters from Report_Filter_Params Table
             strColumnNosQry = "SELECT ColumnNo,RowNo,RCCT.TagConfigId,RTC.TableId FROM Reports_Tables_Cells_Controls_Tags RCCT ";
-            if (Reports_Tables_DR["TableType"].ToString() == ((int)Peltetra_Enum.Table_Type.Std_Table).ToString())
+            if (Reports_Tables_DR["TableType"].ToString() == Peltetra_Enum.Table_Type.Std_Table)
                 strColumnNosQry += " Left OUTER JOIN Reports_Tables_Cells_Controls_Tags_Graph RCCTG ON RCCTG.ControlTagId=RCCT.ControlTagId";
             strColumnNosQry += @" INNER JOIN Reports_Tables_Cells_Controls RTCC ON RCCT.ControlId=RTCC.ControlId
                     INNER JOIN Reports_Tables_Cells RTC ON RTC.CellId=RTCC.CellId
@@ -64,7 +65,7 @@ public partial class Report_Generation
 
             // For standard tables, a tag also matches when it is a graph tag of the control, which
             // is why the graph join was added above.
-            if (Reports_Tables_DR["TableType"].ToString() == ((int)Peltetra_Enum.Table_Type.Std_Table).ToString())
+            if (Reports_Tables_DR["TableType"].ToString() == Peltetra_Enum.Table_Type.Std_Table)
                 strColumnNosQry = strColumnNosQry + " And ( RCCT.ControlTagId IN (" + strTagConfigIds + ") Or RCCTG.GraphTagId IN (" + strTagConfigIds + "))";
             else
                 strColumnNosQry = strColumnNosQry + " And ( RCCT.ControlTagId IN (" + strTagConfigIds + "))";

@@ -1,5 +1,4 @@
 #region Namespace
-using DS_Layer;
 using Newtonsoft.Json;
 using Syncfusion.Drawing;
 using Syncfusion.Pdf;
@@ -13,6 +12,7 @@ using Point = Syncfusion.Drawing.PointF;
 using PdfColor = Syncfusion.Pdf.Graphics.PdfColor;
 #endregion
 
+namespace DalviTor;
 public partial class Report_Generation
 {
     #region PDF Setting, Table Layout and Column Headers related Variables

@@ -1,5 +1,3 @@
-using DS_SQL;
-using DS_Sqlite;
 using LiveChartsCore;
 using LiveChartsCore.SkiaSharpView;
 using LiveChartsCore.SkiaSharpView.Painting;
@@ -10,15 +8,11 @@ using System.Collections.Generic;
 using System.Data;
 using Syncfusion.Drawing;
 using System.Linq;
-using Peltetra_Custom_Class;
-using DalroVex;
-using static Peltetra_Custom_Class.clsReport_Definition;
 using Syncfusion.Pdf;
 using Syncfusion.Pdf.Grid;
 using Syncfusion.Pdf.Graphics;
-using Syncfusion.Pdf.Exporting;
-using Syncfusion.Pdf.Tables;
 
+namespace DalviTor;
 public partial class Report_Generation
 {
     #region PDF Report Generation

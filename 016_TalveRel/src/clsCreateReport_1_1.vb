@@ -85,7 +85,7 @@ Partial Public Class clsCreateReport_1_1
     Private clsPROFICY_HISTORIAN As clsPROFICY_HISTORIAN_API
     Private ihuHandel As Integer
     Private lngOPCRows As Long
-    Private ObjCustomClass As Object = New DalviTor_2_2_Custom.clsCustomizeFunction
+    Private ObjCustomClass As Object = New clsCustomizeFunction
     Private drSkipTable As DataRow
     Private drTemp As DataRow
     Private drRows() As DataRow

@@ -76,7 +76,7 @@ Partial Public Class clsCreateXLReport
                     If MyControlDataRow("ControlFormat") > 0 Then
                         ' Rounding then formatting means 3.14159 with ControlFormat 2 shows
                         ' "3.14".
-                        strLabelText = Math.Round(strLabelText, MyControlDataRow("ControlFormat"))
+                        strLabelText = Math.Round(CDbl(strLabelText), MyControlDataRow("ControlFormat"))
                     End If
                     strLabelText = FormatNumber(strLabelText, MyControlDataRow("ControlFormat"))
                 ElseIf IsDate(strLabelText) = True And MyControlDataRow("TagType") = "S" Then
@@ -105,7 +105,7 @@ Partial Public Class clsCreateXLReport
                         Else
                             ' The "<type>_<ControlId>" column is used only for Sum and Tag_Name
                             ' positions. Other positions fall through to the "Value" column.
-                            If TableDataTableRow.Table.Columns.Contains(GetControlType(342) & "_" & MyControlDataRow("ControlId")) AndAlso (MyControlDataRow("ControlDataPosition") = ControlDataPosition.Sum Or MyControlDataRow("ControlDataPosition") = ControlDataPosition.Tag_Name) Then
+                            If TableDataTableRow.Table.Columns.Contains(GetControlType(342) & "_" & MyControlDataRow("ControlId")) AndAlso (MyControlDataRow("ControlDataPosition") = ControlDataPosition.Sum_Value Or MyControlDataRow("ControlDataPosition") = ControlDataPosition.Tag_Name) Then
                                 If Not IsDBNull(TableDataTableRow.Item(GetControlType(342) & "_" & MyControlDataRow("ControlId"))) Then
                                     strLabelText = TableDataTableRow.Item(GetControlType(342) & "_" & MyControlDataRow("ControlId"))
                                 Else
@@ -162,35 +162,35 @@ Partial Public Class clsCreateXLReport
                         ' column or the "Value" column, strColName is empty, the lookup throws and
                         ' the cell shows "Tag Val Error". Min, Max and Average over a column with
                         ' no non-null values also throw, while Sum gives 0.
-                        If MyControlDataRow("ControlDataPosition") = ControlDataPosition.Tag_Val_Min Then
+                        If MyControlDataRow("ControlDataPosition") = ControlDataPosition.Min_Value Then
                             Try
                                 strLabelText = (Aggregate VarDR1 In TableDataTable.AsEnumerable Where VarDR1(strColName) IsNot DBNull.Value Into Min(CDbl(VarDR1(strColName)))).ToString
                             Catch ex As Exception
                                 WriteErrorLogFile("Tag Val Error:-" & intControlType.ToString & " ColName:" & strColName & " ControlId:" & MyControlDataRow("ControlId").ToString & vbCrLf & ex.Message)
                                 strLabelText = "Tag Val Error"
                             End Try
-                        ElseIf MyControlDataRow("ControlDataPosition") = ControlDataPosition.Tag_Val_Max Then
+                        ElseIf MyControlDataRow("ControlDataPosition") = ControlDataPosition.Max_Value Then
                             Try
                                 strLabelText = (Aggregate VarDR1 In TableDataTable.AsEnumerable Where VarDR1(strColName) IsNot DBNull.Value Into Max(CDbl(VarDR1(strColName)))).ToString
                             Catch ex As Exception
                                 WriteErrorLogFile("Tag Val Error:-" & intControlType.ToString & " ColName:" & strColName & " ControlId:" & MyControlDataRow("ControlId").ToString & vbCrLf & ex.Message)
                                 strLabelText = "Tag Val Error"
                             End Try
-                        ElseIf MyControlDataRow("ControlDataPosition") = ControlDataPosition.Tag_Val_Avg Then
+                        ElseIf MyControlDataRow("ControlDataPosition") = ControlDataPosition.Avg_Value Then
                             Try
                                 strLabelText = (Aggregate VarDR1 In TableDataTable.AsEnumerable Where VarDR1(strColName) IsNot DBNull.Value Into Average(CDbl(VarDR1(strColName)))).ToString
                             Catch ex As Exception
                                 WriteErrorLogFile("Tag Val Error:-" & intControlType.ToString & " ColName:" & strColName & " ControlId:" & MyControlDataRow("ControlId").ToString & vbCrLf & ex.Message)
                                 strLabelText = "Tag Val Error"
                             End Try
-                        ElseIf MyControlDataRow("ControlDataPosition") = ControlDataPosition.Tag_Val_Sum Then
+                        ElseIf MyControlDataRow("ControlDataPosition") = ControlDataPosition.Sum_Value Then
                             Try
                                 strLabelText = (Aggregate VarDR1 In TableDataTable.AsEnumerable Where VarDR1(strColName) IsNot DBNull.Value Into Sum(CDbl(VarDR1(strColName)))).ToString
                             Catch ex As Exception
                                 WriteErrorLogFile("Tag Val Error:-" & intControlType.ToString & " ColName:" & strColName & " ControlId:" & MyControlDataRow("ControlId").ToString & vbCrLf & ex.Message)
                                 strLabelText = "Tag Val Error"
                             End Try
-                        ElseIf MyControlDataRow("ControlDataPosition") = ControlDataPosition.Tag_Cnt Then
+                        ElseIf MyControlDataRow("ControlDataPosition") = ControlDataPosition.Count_Value Then
                             Try
                                 ' Every row is visited but only non-null values are counted, so 10
                                 ' rows with 3 nulls give "7".
@@ -207,7 +207,7 @@ Partial Public Class clsCreateXLReport
                         ' and formats above 6 leave the value unformatted.
                         If IsNumeric(strLabelText) = True And MyControlDataRow("TagType") = "N" Then
                             If MyControlDataRow("ControlFormat") > 0 AndAlso MyControlDataRow("ControlFormat") < 4 Then
-                                strLabelText = Math.Round(strLabelText, MyControlDataRow("ControlFormat"))
+                                strLabelText = Math.Round(CDbl(strLabelText), MyControlDataRow("ControlFormat"))
                                 strLabelText = FormatNumber(strLabelText, MyControlDataRow("ControlFormat"))
                             ElseIf MyControlDataRow("ControlFormat") > 3 Then
                                 If MyControlDataRow("ControlFormat") = 4 Then
@@ -254,7 +254,7 @@ Partial Public Class clsCreateXLReport
                         If IsNumeric(strLabelText) = True Then
                             If MyControlDataRow("ControlFormat") <> String.Empty Then
                                 If MyControlDataRow("ControlFormat") > 0 Then
-                                    strLabelText = Math.Round(strLabelText, MyControlDataRow("ControlFormat"))
+                                    strLabelText = Math.Round(CDbl(strLabelText), MyControlDataRow("ControlFormat"))
                                 End If
                                 strLabelText = FormatNumber(strLabelText, MyControlDataRow("ControlFormat"))
                             End If

@@ -254,7 +254,7 @@ Partial Public Class clsCreateXLReport
                                         MyCellDataTable.AcceptChanges()
                                     End If
                                 Else
-                                    If rowInFirstDataRow("ControlType") = Control_Type.Chart Then
+                                    If rowInFirstDataRow("ControlType") = Control_Type.Graph Then
                                         Dim reportFormPasteRows() As DataRow = MyCellDataTable.Select("RowNo=" & i & " AND ColumnNo=" & rowInFirstDataRow("ColumnNo").ToString)
                                         If (reportFormPasteRows IsNot Nothing AndAlso reportFormPasteRows.Length > 0) Then
                                             For Each reportFormPasteRow In reportFormPasteRows
@@ -418,7 +418,7 @@ Partial Public Class clsCreateXLReport
             ' Only chart cells are skipped and counted. For example, RowSpan 3 anchored at row 2
             ' skips chart cells at rows 3 and 4, raising the count to 3, and stops skipping at row
             ' 5.
-            If MyTempRowColDataTable.Rows(0).Item("RowSpanCount") < MyTempRowColDataTable.Rows(0).Item("RowSpan") And MyControlDataRow.Item("ControlType") = Control_Type.Chart Then
+            If MyTempRowColDataTable.Rows(0).Item("RowSpanCount") < MyTempRowColDataTable.Rows(0).Item("RowSpan") And MyControlDataRow.Item("ControlType") = Control_Type.Graph Then
                 ' Increment the RowSpan Count
                 MyRowColSpanDataTable.Rows(MyTempRowColDataTable.Rows(0).Item("Id")).Item("RowSpanCount") = MyTempRowColDataTable.Rows(0).Item("RowSpanCount") + 1
                 MyRowColSpanDataTable.AcceptChanges()
@@ -441,7 +441,7 @@ Partial Public Class clsCreateXLReport
             ' with ColSpan > 0 is checked.
             MyTempRowColDataTable = MyRowColSpanDataTable.Select(strQuery, "ColumnNo Desc").CopyToDataTable
 
-            If MyTempRowColDataTable.Rows(0).Item("ColSpanCount") < MyTempRowColDataTable.Rows(0).Item("ColSpan") And MyControlDataRow.Item("ControlType") = Control_Type.Chart Then
+            If MyTempRowColDataTable.Rows(0).Item("ColSpanCount") < MyTempRowColDataTable.Rows(0).Item("ColSpan") And MyControlDataRow.Item("ControlType") = Control_Type.Graph Then
                 ' Increment the ColSpan Count
                 MyRowColSpanDataTable.Rows(MyTempRowColDataTable.Rows(0).Item("Id")).Item("ColSpanCount") = MyTempRowColDataTable.Rows(0).Item("ColSpanCount") + 1
                 MyRowColSpanDataTable.AcceptChanges()

@@ -159,7 +159,7 @@ Partial Public Class clsCreateXLReport
                         End If
                     ElseIf MyControlDataTable.Rows(intControlsRowLoop)("ControlType") = Control_Type.Horizantal_lines Then
                         Continue For
-                    ElseIf MyControlDataTable.Rows(intControlsRowLoop)("ControlType") = Control_Type.Line_Graph Then
+                    ElseIf MyControlDataTable.Rows(intControlsRowLoop)("ControlType") = Control_Type.Graph Then
 
                         If MyControlTagDataTable.Rows(0)("GraphType") = "L" Then
                             If MyControlDataTable.Rows.Count = 1 Then
@@ -294,7 +294,7 @@ Partial Public Class clsCreateXLReport
                             ' text as is. Other controls combine ControlText with the value. With
                             ' a non-empty version check, "Flow <TagValue> m3" and 12 give "Flow 12
                             ' m3"; otherwise the result is ControlText, a space, then the value.
-                            If MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.Comparison_Header And MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.Formula_Control And MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.Label_Control And Not MyControlTagDataTable.Rows(0)("ControlText").ToString.Contains("@Formula") Then
+                            If MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.Comparison_Header And MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.FormulaField And MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.TextLabel And Not MyControlTagDataTable.Rows(0)("ControlText").ToString.Contains("@Formula") Then
                                 If CheckApplicationVersion("2.1.0.0") <> String.Empty Then
                                     strLabelText = MyControlTagDataTable.Rows(0)("ControlText").ToString.Replace("<TagValue>", strLabelText).Replace("<TAGVALUE>", strLabelText)
                                 Else

@@ -41,7 +41,7 @@ Partial Public Class clsiTextSharpClass
             ' top-to-bottom order in the cell.
             For A = 0 To MyTempDataTable.Rows.Count - 1
                 'Logo Left (220)
-                If MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.Logo Then
+                If MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.LeftLogo Then
                     If imgLogoLeft IsNot Nothing Then
                         If objTable IsNot Nothing Then
                             objTable.AddCell(imgLogoLeft)
@@ -50,20 +50,20 @@ Partial Public Class clsiTextSharpClass
                         End If
                     End If
                     'Logo Right (343)
-                ElseIf MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.Logo_Right Then
+                ElseIf MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.RightLogo Then
                     If imgLogoRight IsNot Nothing Then objPdfCell.AddElement(imgLogoRight)
                 Else
                     'Company (40)
-                    If MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.Company Then
+                    If MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.CompanyName Then
                         objPhrase = New iTextSharp.text.Phrase(ApplicationSetup_DT.Rows(0).Item("CompanyName"), GetPdfFonts(MyTempDataTable.Rows(A).Item("ControlFonts"), MyTempDataTable.Rows(A).Item("ControlColor")))
                         'Application Name (0)
-                    ElseIf MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.App_Name Then
+                    ElseIf MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.ApplicationName Then
                         objPhrase = New iTextSharp.text.Phrase(ApplicationSetup_DT.Rows(0).Item("ApplicationName"), GetPdfFonts(MyTempDataTable.Rows(A).Item("ControlFonts"), MyTempDataTable.Rows(A).Item("ControlColor")))
                         'Text Label (380)
-                    ElseIf MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.Text_Label Then
+                    ElseIf MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.TextLabel Then
                         objPhrase = New iTextSharp.text.Phrase(MyTempDataTable.Rows(A).Item("ControlText"), GetPdfFonts(MyTempDataTable.Rows(A).Item("ControlFonts"), MyTempDataTable.Rows(A).Item("ControlColor")))
                         'Page Number (300)
-                    ElseIf MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.Page_Number Then
+                    ElseIf MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.PageNumber Then
                         PageNumberFonts = GetPdfFonts(MyTempDataTable.Rows(A).Item("ControlFonts"), MyTempDataTable.Rows(A).Item("ControlColor"))
                         ' The total page count is not known yet, so only "Page N of " is
                         ' written as text. The template image in the second column shows

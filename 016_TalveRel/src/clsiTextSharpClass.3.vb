@@ -268,7 +268,7 @@ Partial Public Class clsiTextSharpClass
 
                     ' Keeps the table open while rows are added, as iTextSharp large-table mode
                     ' expects; it is closed again after the last record.
-                    objDataTable.Complete = False
+                    objDataTable.ElementComplete = False
 
                     ' The template is the cells of the highest RowNo, ordered by ColumnNo, so
                     ' template cell N fills from data column N.
@@ -344,7 +344,7 @@ Partial Public Class clsiTextSharpClass
                         Next
                     Next
 
-                    objDataTable.Complete = True
+                    objDataTable.ElementComplete = True
 
                     WriteErrorLogFileXml("Report Processing", String.Empty, "ReportDataTable Printing Completed", String.Empty, String.Empty, TranslateDateTime(Now), String.Empty)
 

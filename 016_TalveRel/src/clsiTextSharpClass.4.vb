@@ -50,7 +50,7 @@ Partial Public Class clsiTextSharpClass
                         MyControlTagDataTable = clsReports_Tables_Cells_Controls_Tags.Select(strQuery).CopyToDataTable
                     End Try
 
-                    If MyControlDataTable.Rows(ControlLoopIndex)("ControlType") = Control_Type.MKT Then
+                    If MyControlDataTable.Rows(ControlLoopIndex)("ControlType") = Control_Type.Summary_MKT Then
                         strLabelText = "MKT Value"
                     Else
                         strColName = GetDataTableColumnName(MyControlTagDataTable.Rows(0), MyMKTDataTable, "S", "")

@@ -125,7 +125,7 @@ Partial Public Class clsiTextSharpClass
                 If CInt(MyControlTagDataTable.Rows(0)("ControlVisibility")) = 1 Then
                     TempPdfCell = New iTextSharp.text.pdf.PdfPCell
                     TempPdfCell.Border = PdfPCell.NO_BORDER
-                    If MyControlDataTable.Rows(ControlLoopIndex)("ControlType") = Control_Type.Logo_Image Or MyControlDataTable.Rows(ControlLoopIndex)("ControlType") = Control_Type.Report_Logo_Image Then
+                    If MyControlDataTable.Rows(ControlLoopIndex)("ControlType") = Control_Type.LeftLogo Or MyControlDataTable.Rows(ControlLoopIndex)("ControlType") = Control_Type.RightLogo Then
                         ' With a single control the logo cell replaces the cell created at the
                         ' start. With several, the image is aligned inside its own inner cell.
                         If MyControlDataTable.Rows.Count = 1 Then
@@ -142,7 +142,7 @@ Partial Public Class clsiTextSharpClass
                             TempPdfCell.AddElement(GetPageNumber(MyControlTagDataTable.Rows(0), MyCellDataRow))
                             TableAlignment(LocalTempTable, MyCellDataRow("CellAlignment"))
                         End If
-                    ElseIf MyControlDataTable.Rows(ControlLoopIndex)("ControlType") = Control_Type.Report_Chart Then
+                    ElseIf MyControlDataTable.Rows(ControlLoopIndex)("ControlType") = Control_Type.Graph Then
                         ' GraphType "L" draws a line chart; every other value draws a bar chart.
                         If MyControlTagDataTable.Rows(0)("GraphType") = "L" Then
                             If MyControlDataTable.Rows.Count = 1 Then
@@ -166,9 +166,9 @@ Partial Public Class clsiTextSharpClass
                                 ' ControlDataPosition picks the source row. BOF_Current and
                                 ' First_Row use the first row, EOF_Current the last, Range the
                                 ' cell's RowNo, and any other position the first row.
-                                If MyControlTagDataTable.Rows(0)("ControlDataPosition") = ControlDataPosition.BOF_Current Or MyControlTagDataTable.Rows(0)("ControlDataPosition") = ControlDataPosition.First_Row Then
+                                If MyControlTagDataTable.Rows(0)("ControlDataPosition") = ControlDataPosition.First_Value Or MyControlTagDataTable.Rows(0)("ControlDataPosition") = ControlDataPosition.First_Row Then
                                     TableDataTableRow = TableDataTable.Rows(0)
-                                ElseIf MyControlTagDataTable.Rows(0)("ControlDataPosition") = ControlDataPosition.EOF_Current Then
+                                ElseIf MyControlTagDataTable.Rows(0)("ControlDataPosition") = ControlDataPosition.Last_Value Then
                                     TableDataTableRow = TableDataTable.Rows(TableDataTable.Rows.Count - 1)
                                 ElseIf MyControlTagDataTable.Rows(0)("ControlDataPosition") = ControlDataPosition.Formula_Row Then
                                     ' Rewrites the whole column in place with ExecuteAtFormula.
@@ -215,7 +215,7 @@ Partial Public Class clsiTextSharpClass
                             Try
                                 strTempString = objEvalProvider.Eval(strTempString)
                                 If IsNumeric(strTempString) Then
-                                    If MyControlTagDataTable.Rows(0)("ControlFormat") > 0 Then strTempString = Math.Round(strTempString, MyControlTagDataTable.Rows(0)("ControlFormat"))
+                                    If MyControlTagDataTable.Rows(0)("ControlFormat") > 0 Then strTempString = Math.Round(CDbl(strTempString), MyControlTagDataTable.Rows(0)("ControlFormat"))
                                     strLabelText = FormatNumber(strTempString, MyControlTagDataTable.Rows(0)("ControlFormat"), TriState.UseDefault, TriState.UseDefault, TriState.False)
                                 End If
                             Catch
@@ -230,7 +230,7 @@ Partial Public Class clsiTextSharpClass
                                 ' but "2.76" with format 5. Any other value goes to FormatNumber
                                 ' as a digit count.
                                 If MyControlTagDataTable.Rows(0)("ControlFormat") > 0 AndAlso MyControlTagDataTable.Rows(0)("ControlFormat") < 4 Then
-                                    strLabelText = Math.Round(strLabelText, MyControlTagDataTable.Rows(0)("ControlFormat"))
+                                    strLabelText = Math.Round(CDbl(strLabelText), MyControlTagDataTable.Rows(0)("ControlFormat"))
                                     strLabelText = FormatNumber(strLabelText, MyControlTagDataTable.Rows(0)("ControlFormat"), TriState.UseDefault, TriState.UseDefault, TriState.False)
                                 ElseIf MyControlTagDataTable.Rows(0)("ControlFormat") > 3 Then
                                     If MyControlTagDataTable.Rows(0)("ControlFormat") = 4 Then

@@ -246,11 +246,11 @@ Partial Public Class clsiTextSharpClass
         ' Nothing is returned for other control types or when the logo is not loaded, so callers
         ' must handle Nothing.
         Dim imgImagePath As iTextSharp.text.Image = Nothing
-        If MyControlDataRow("ControlType") = Control_Type.Logo_Image Then
+        If MyControlDataRow("ControlType") = Control_Type.LeftLogo Then
             If imgLogoLeft IsNot Nothing Then
                 imgImagePath = imgLogoLeft
             End If
-        ElseIf MyControlDataRow("ControlType") = Control_Type.Logo_RightImage Then
+        ElseIf MyControlDataRow("ControlType") = Control_Type.RightLogo Then
             If imgLogoRight IsNot Nothing Then
                 imgImagePath = imgLogoRight
             End If

@@ -167,7 +167,7 @@ Partial Public Class clsiTextSharpClass
                             End If
 
                             ' Tag Total 
-                            If MyControlDataRow.Item("ControlDataPosition") = ControlDataPosition.Min Then
+                            If MyControlDataRow.Item("ControlDataPosition") = ControlDataPosition.Min_Value Then
                                 Try
                                     ' Field(Of Double) needs a Double column, or it throws. If
                                     ' every row is null, Min, Max and Average throw on the empty
@@ -177,28 +177,28 @@ Partial Public Class clsiTextSharpClass
                                     WriteErrorLogFile("Tag Val Error:-" + intControlType.ToString + " ColName:" + strColName + " ControlId:" + MyControlDataRow.Item("ControlId").ToString + vbCrLf + ex.Message)
                                     strLabelText = "Tag Val Error"
                                 End Try
-                            ElseIf MyControlDataRow.Item("ControlDataPosition") = ControlDataPosition.Max Then
+                            ElseIf MyControlDataRow.Item("ControlDataPosition") = ControlDataPosition.Max_Value Then
                                 Try
                                     strLabelText = TableDataTable.AsEnumerable().Where(Function(x) Not x.IsNull(strColName)).Max(Function(y) y.Field(Of Double)(strColName)).ToString()
                                 Catch ex As Exception
                                     WriteErrorLogFile("Tag Val Error:-" + intControlType.ToString + " ColName:" + strColName + " ControlId:" + MyControlDataRow.Item("ControlId").ToString + vbCrLf + ex.Message)
                                     strLabelText = "Tag Val Error"
                                 End Try
-                            ElseIf MyControlDataRow.Item("ControlDataPosition") = ControlDataPosition.Avg Then
+                            ElseIf MyControlDataRow.Item("ControlDataPosition") = ControlDataPosition.Avg_Value Then
                                 Try
                                     strLabelText = TableDataTable.AsEnumerable().Where(Function(x) Not x.IsNull(strColName)).Average(Function(y) y.Field(Of Double)(strColName)).ToString()
                                 Catch ex As Exception
                                     WriteErrorLogFile("Tag Val Error:-" + intControlType.ToString + " ColName:" + strColName + " ControlId:" + MyControlDataRow.Item("ControlId").ToString + vbCrLf + ex.Message)
                                     strLabelText = "Tag Val Error"
                                 End Try
-                            ElseIf MyControlDataRow.Item("ControlDataPosition") = ControlDataPosition.Sum Then
+                            ElseIf MyControlDataRow.Item("ControlDataPosition") = ControlDataPosition.Sum_Value Then
                                 Try
                                     strLabelText = TableDataTable.AsEnumerable().Where(Function(x) Not x.IsNull(strColName)).Sum(Function(y) y.Field(Of Double)(strColName)).ToString()
                                 Catch ex As Exception
                                     WriteErrorLogFile("Tag Val Error:-" + intControlType.ToString + " ColName:" + strColName + " ControlId:" + MyControlDataRow.Item("ControlId").ToString + vbCrLf + ex.Message)
                                     strLabelText = "Tag Val Error"
                                 End Try
-                            ElseIf MyControlDataRow.Item("ControlDataPosition") = ControlDataPosition.Cnt Then
+                            ElseIf MyControlDataRow.Item("ControlDataPosition") = ControlDataPosition.Count_Value Then
                                 Try
                                     ' Count includes only rows where the tag is not null.
                                     strLabelText = TableDataTable.AsEnumerable().Count(Function(x) Not x.IsNull(strColName)).ToString()

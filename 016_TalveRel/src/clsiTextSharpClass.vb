@@ -61,7 +61,7 @@ Partial Public Class clsiTextSharpClass
     Dim intColSpan As Integer
     Dim intLabelFormat As Integer
 
-    Dim ObjCustomClass = New DalviTor_2_2_Custom.clsCustomizeFunction
+    Dim ObjCustomClass = New clsCustomizeFunction
 
     Dim objdocument As iTextSharp.text.Document
     Dim objWriter As iTextSharp.text.pdf.PdfWriter

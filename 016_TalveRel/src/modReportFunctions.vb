@@ -234,7 +234,7 @@ Module modReportFunctions
 
     End Function
 
-    Function GetFonts(ByVal strFontDetails As String, ByVal strFontColor As String) As System.Drawing.Font
+    Function GetFonts(ByVal strFontDetails As String, Optional ByVal strFontColor As String = "") As System.Drawing.Font
 
         Dim objFont As System.Drawing.Font
         Dim objbrush As System.Drawing.Brush
@@ -382,7 +382,7 @@ Module modReportFunctions
             For j As Integer = 0 To MyTempDataTable.Rows.Count - 1
 
 
-                If MyTempDataTable.Rows(j).Item("ControlType") = modStructures.Control_Type.LogoLeft Then
+                If MyTempDataTable.Rows(j).Item("ControlType") = modStructures.Control_Type.LeftLogo Then
 
                     ' If Logo Left 
                     If Not imgLogoLeft Is Nothing Then
@@ -393,7 +393,7 @@ Module modReportFunctions
                         End If
                     End If
 
-                ElseIf MyTempDataTable.Rows(j).Item("ControlType") = modStructures.Control_Type.LogoRight Then
+                ElseIf MyTempDataTable.Rows(j).Item("ControlType") = modStructures.Control_Type.RightLogo Then
 
                     If Not imgLogoRight Is Nothing Then
                         objPdfCell.AddElement(imgLogoRight)
@@ -408,11 +408,11 @@ Module modReportFunctions
                         objPhrase = New Phrase(ApplicationSetup_DT.Rows(0).Item("ApplicationName"), GetPdfFonts(MyTempDataTable.Rows(j).Item("ControlFonts"), MyTempDataTable.Rows(j).Item("ControlColor")))
 
                         ' IF Label
-                    ElseIf MyTempDataTable.Rows(j).Item("ControlType") = modStructures.Control_Type.Label Then
+                    ElseIf MyTempDataTable.Rows(j).Item("ControlType") = modStructures.Control_Type.TextLabel Then
                         objPhrase = New Phrase(MyTempDataTable.Rows(j).Item("ControlText"), GetPdfFonts(MyTempDataTable.Rows(j).Item("ControlFonts"), MyTempDataTable.Rows(j).Item("ControlColor")))
 
                         ' Page Number
-                    ElseIf MyTempDataTable.Rows(j).Item("ControlType") = modStructures.Control_Type.Page_Number Then
+                    ElseIf MyTempDataTable.Rows(j).Item("ControlType") = modStructures.Control_Type.PageNumber Then
                         PageNumberFonts = GetPdfFonts(MyTempDataTable.Rows(j).Item("ControlFonts"), MyTempDataTable.Rows(j).Item("ControlColor"))
                         objPhrase = New Phrase("Page " & objWriter.PageNumber & " of ", GetPdfFonts(MyTempDataTable.Rows(j).Item("ControlFonts"), MyTempDataTable.Rows(j).Item("ControlColor")))
 
@@ -546,22 +546,22 @@ Module modReportFunctions
 
         GetEnumCellBorder = CType(0, modStructures.Cell_Border)
         If CellBorder = 0 Then
-            GetEnumCellBorder = modStructures.Cell_Border.None
+            GetEnumCellBorder = modStructures.Cell_Border.NO_BORDER
         End If
         If CellBorder = 1 Then
-            GetEnumCellBorder = modStructures.Cell_Border.LeftBorder
+            GetEnumCellBorder = modStructures.Cell_Border.LEFT_BORDER
         End If
         If CellBorder = 2 Then
-            GetEnumCellBorder = modStructures.Cell_Border.TopBorder
+            GetEnumCellBorder = modStructures.Cell_Border.TOP_BORDER
         End If
         If CellBorder = 4 Then
-            GetEnumCellBorder = modStructures.Cell_Border.RightBorder
+            GetEnumCellBorder = modStructures.Cell_Border.RIGHT_BORDER
         End If
         If CellBorder = 8 Then
-            GetEnumCellBorder = modStructures.Cell_Border.BottomBorder
+            GetEnumCellBorder = modStructures.Cell_Border.BOTTOM_BORDER
         End If
         If CellBorder = 15 Then
-            GetEnumCellBorder = modStructures.Cell_Border.AllBorder
+            GetEnumCellBorder = modStructures.Cell_Border.BOX
         End If
 
     End Function
@@ -569,13 +569,13 @@ Module modReportFunctions
     ' Function Get Enum Summary Display
     Public Function GetEnumSummaryDisplay(ByVal SummaryDisplay As String) As modStructures.Summary_Display
         If SummaryDisplay = "T" Then
-            Return modStructures.Summary_Display.TopOfBlock
+            Return modStructures.Summary_Display.Top
         ElseIf SummaryDisplay = "B" Then
-            Return modStructures.Summary_Display.BottomOfBlock
+            Return modStructures.Summary_Display.Bottom
         ElseIf SummaryDisplay = "BS" Then
-            Return modStructures.Summary_Display.BottomOfSection
+            Return modStructures.Summary_Display.Bottom_Summary
         Else
-            Return modStructures.Summary_Display.TopOfSection
+            Return modStructures.Summary_Display.Top_Summary
         End If
     End Function
 
@@ -621,19 +621,19 @@ Module modReportFunctions
             GetPaperSize = PageSize.A9
         End If
         If strPaperSize = "ARCH_A" Then
-            GetPaperSize = PageSize.ARCH_A
+            GetPaperSize = PageSize.ArchA
         End If
         If strPaperSize = "ARCH_B" Then
-            GetPaperSize = PageSize.ARCH_B
+            GetPaperSize = PageSize.ArchB
         End If
         If strPaperSize = "ARCH_C" Then
-            GetPaperSize = PageSize.ARCH_C
+            GetPaperSize = PageSize.ArchC
         End If
         If strPaperSize = "ARCH_D" Then
-            GetPaperSize = PageSize.ARCH_D
+            GetPaperSize = PageSize.ArchD
         End If
         If strPaperSize = "ARCH_E" Then
-            GetPaperSize = PageSize.ARCH_E
+            GetPaperSize = PageSize.ArchE
         End If
         If strPaperSize = "B0" Then
             GetPaperSize = PageSize.B0
@@ -669,16 +669,16 @@ Module modReportFunctions
             GetPaperSize = PageSize.B9
         End If
         If strPaperSize = "CROWN_OCTAVO" Then
-            GetPaperSize = PageSize.CROWN_OCTAVO
+            GetPaperSize = PageSize.CrownOctavo
         End If
         If strPaperSize = "CROWN_QUARTO" Then
-            GetPaperSize = PageSize.CROWN_QUARTO
+            GetPaperSize = PageSize.CrownQuarto
         End If
         If strPaperSize = "DEMY_OCTAVO" Then
-            GetPaperSize = PageSize.DEMY_OCTAVO
+            GetPaperSize = PageSize.DemyOctavo
         End If
         If strPaperSize = "DEMY_QUARTO" Then
-            GetPaperSize = PageSize.DEMY_QUARTO
+            GetPaperSize = PageSize.DemyQuarto
         End If
         If strPaperSize = "EXECUTIVE" Then
             GetPaperSize = PageSize.EXECUTIVE
@@ -712,9 +712,9 @@ Module modReportFunctions
     Public Function GetEnumTableWidthType(ByVal TableWidthType As String) As modStructures.Table_Width_Type
 
         If TableWidthType = "D" Then
-            Return modStructures.Table_Width_Type.Dynamic
+            Return modStructures.Table_Width_Type.User_Defined
         Else
-            Return modStructures.Table_Width_Type.Percentage
+            Return modStructures.Table_Width_Type.Auto
         End If
 
     End Function

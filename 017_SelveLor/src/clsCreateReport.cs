@@ -12,11 +12,9 @@ using System.IO.Compression;
 using System.Net;
 
 using static DalroVex;
-using static Peltetra_Enum;
-using Peltetra_Custom_Class;
+using Peltetra_Enum;
 
 using DalviTor;
-using static DalviTor.clsCreateReport;
 
 namespace SelveLor
 {
@@ -143,7 +141,7 @@ namespace SelveLor
                                         exception = ex; return;
                                     }
                                 }
-                                Source_DT = GetSourceDataTable(Convert.ToInt64(MyTempDataTable.Rows[0]["SourceId"]), report_Para, out exception);
+                                Source_DT = GetSourceDataTable(Convert.ToInt64(MyTempDataTable.Rows[0]["SourceId"]), report_Para, ref exception);
                                 if (Source_DT != null)
                                 {
                                     Source_DT.TableName = MyTempDataTable.Rows[0]["SourceId"].ToString();
@@ -537,7 +535,7 @@ namespace SelveLor
                         else if (intMainLoop == (int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls_Tags_Graph) Report_DS.Tables[intMainLoop].TableName = Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls_Tags_Graph.ToString();
                     }
                 }
-                Source_Data_DT = PopulateTagDataTable(ReportId, out exception);
+                Source_Data_DT = PopulateTagDataTable(ReportId, ref exception);
                 if (exception != null) Functions.WriteErrorLogFile("PopulateTagDataTable", exception.Message, ref exception, strErrorFileName, string.Empty, "clsCreateReport");
                 if (Source_Data_DT != null)
                 {
@@ -722,7 +720,7 @@ namespace SelveLor
         /// - ReportId will always pass
         /// - Based On L5Id,L4Id,L3Id,L2Id,L1Id Id will Fetch
         /// </summary>
-        public DataTable PopulateTagDataTable(long? ReportId, out Exception exception)
+        public DataTable PopulateTagDataTable(long? ReportId, ref Exception exception)
         {
             exception = null;
             DataTable MyTemp3DataTable = null;
@@ -798,7 +796,7 @@ namespace SelveLor
         /// 1) SourceId
         /// 2) Report Filter Values - entityData
         /// </summary>
-        public DataTable GetSourceDataTable(long? SourceId, List<FormFields> entityData, out Exception exception)
+        public DataTable GetSourceDataTable(long? SourceId, List<FormFields> entityData, ref Exception exception)
         {
             exception = null;
             DataTable dt = null;

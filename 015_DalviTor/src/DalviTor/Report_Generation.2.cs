@@ -1,8 +1,6 @@
 using System;
 using System.Data;
 using System.Linq;
-using DalroVex;
-using DS_Layer;
 using Syncfusion.Pdf.Grid;
 using Syncfusion.Pdf;
 using Syncfusion.Pdf.Graphics;

@@ -2,31 +2,16 @@ using System.IO.Compression;
 using Syncfusion.Pdf;
 using Syncfusion.Pdf.Grid;
 using Syncfusion.Pdf.Graphics;
-using Syncfusion.Pdf.Tables;
 using Syncfusion.Drawing;
 using System.Data;
 using System;
-using Syncfusion.Pdf.Exporting;
 
-using static DalroVex.DalroVex;
 
-using Syncfusion.XlsIO.Implementation.Chart;
-using Syncfusion.XlsIO.Implementation.Shapes;
 using Syncfusion.XlsIO;
-using DS_Layer;
-using Syncfusion.Compression.Zip;
-using Syncfusion.Compression.Zip.XlsIO;
 using SkiaSharp;
 using LiveChartsCore.Kernel;
-using System.Runtime.InteropServices.JavaScript;
 using System.Runtime.Versioning;
 using LiveChartsCore;
-using Syncfusion.Drawing.BidiConverter;
-using System.Reflection.Emit;
-using System.Transactions;
-using Syncfusion.XlsIO.Implementation.ConditionalFormats.IconSets;
-using Syncfusion.Compression;
-using System.Net.Mail;
 using System.Security.Cryptography;
 using System.Linq;
 
@@ -252,7 +237,7 @@ namespace DalviTor
                     Itext_Aligment_Syncfusion(Convert.ToInt32(Table_Cell_DR["CellAlignment"])),
                      Convert.ToInt32(Table_Cell_DR["CellBorder"]), Table_Cell_DR["CellPadding"].ToString() ?? "", out exception, "Black", 0);
 
-                Syncfusion_Functions.BolderStyle(pdfGrid.Rows[0].Cells[0].Style, 0, borderColor: "Black"); //left
+                Syncfusion_Functions.BolderStyle(pdfGrid.Rows[0].Cells[0].Style, 0, BolderColor: "Black"); //left
             }
             catch (Exception ex)
             {

@@ -1,24 +1,14 @@
 using System;
 using System.Data;
-using System.Drawing;
 using System.Linq;
 using Peltetra_Enum;
-using DalroVex;
 using Syncfusion.Drawing;
 using Syncfusion.Pdf;
 using Syncfusion.Pdf.Grid;
 using Syncfusion.Pdf.Graphics;
-using Syncfusion.EJ2.Charts;
-using Syncfusion.EJ2.Maps;
-using Syncfusion.Pdf.Barcode;
 using System.Net.Mail;
 using Newtonsoft.Json;
-using Syncfusion.XlsIO.Implementation.XmlSerialization;
-using Peltetra_Custom_Class.RM_Card;
-using System.Drawing.Drawing2D;
 using System.ComponentModel.Design;
-using Peltetra_Custom_Class;
-using Syncfusion.Compression.Zip;
 using System.Runtime;
 
 

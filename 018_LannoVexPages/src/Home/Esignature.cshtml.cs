@@ -4,12 +4,9 @@ using Microsoft.AspNetCore.Mvc.RazorPages;
 using System;
 using System.Data;
 using System.Collections.Generic;
-using DalroVex;
-using static DalroVex.Functions;
-using static DalroVex.clsSQLite;
+using static DalroVex;
 using Microsoft.Extensions.Localization;
 using Localisation.Services;
-using DalviTor_2_3_Class.ErrorLog;
 using System.Linq;
 using MelviRel.Controllers;
 
@@ -68,7 +65,7 @@ namespace LannoVex.Pages.Home
 
             try
             {
-                DalroVex.Functions.GetAuthorizationDetails(ref UserName, ref Password);
+                DalroVex.GetAuthorizationDetails(ref UserName, ref Password);
                 _ = httpContextAccessor.HttpContext.Request.QueryString;
                 QueryParams = httpContextAccessor.HttpContext.Request.QueryString.ToString().ToString();
                 if (QueryParams.Contains("?"))
@@ -130,7 +127,7 @@ namespace LannoVex.Pages.Home
                     string login_details = httpContextAccessor.HttpContext.Session.GetString("LoginDetails");
                     if (login_details != null)
                     {
-                        DalroVex.Functions.GetLoginDetails(login_details, ref ApplicationUserName, ref ApplicationUserGroup, ref ESignValidation, ref Err);
+                        DalroVex.GetLoginDetails(login_details, ref ApplicationUserName, ref ApplicationUserGroup, ref ESignValidation, ref Err);
                     }                    
                 }
                 else

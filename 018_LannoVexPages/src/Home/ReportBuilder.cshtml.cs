@@ -6,13 +6,10 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.SQLite;
 using System.Linq;
-using DalroVex;
-using static DalroVex.clsSQLite;
-using static DalroVex.Functions;
+using static DalroVex;
 using Microsoft.Extensions.Localization;
 
 using Localisation.Services;
-using DalviTor_2_3_Class.ErrorLog;
 using MelviRel.Controllers;
 
 
@@ -69,7 +66,7 @@ namespace LannoVex.Pages.Home
 
             try
             {
-                DalroVex.Functions.GetAuthorizationDetails(ref UserName, ref Password);
+                DalroVex.GetAuthorizationDetails(ref UserName, ref Password);
 
                 _ = httpContextAccessor.HttpContext.Request.QueryString;
                 QueryParams = httpContextAccessor.HttpContext.Request.QueryString.ToString().ToString();
@@ -150,7 +147,7 @@ namespace LannoVex.Pages.Home
                     string login_details = httpContextAccessor.HttpContext.Session.GetString("LoginDetails");
                     if (login_details != null)
                     {
-                        DalroVex.Functions.GetLoginDetails(login_details, ref ApplicationUserName, ref ApplicationUserGroup, ref ESignValidation, ref Err);
+                        DalroVex.GetLoginDetails(login_details, ref ApplicationUserName, ref ApplicationUserGroup, ref ESignValidation, ref Err);
                     }
                 }
                 else

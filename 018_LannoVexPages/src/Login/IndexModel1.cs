@@ -1,4 +1,4 @@
-using DalroVex;
+using static DalroVex;
 using Microsoft.AspNetCore.Http;
 using Microsoft.AspNetCore.Mvc;
 using Microsoft.AspNetCore.Mvc.RazorPages;
@@ -53,6 +53,7 @@ namespace LannoVex.Pages.Login
                 if (blnLogin == true)
                 {
                     string encodedstring = Functions.Encode("Username=" + LoginName);
+                    HttpContext.Session.SetString("LoginDetails", "Username=" + LoginName);
                     return Redirect("/Home/Index?" + encodedstring);
                 }
                 else

@@ -2,14 +2,11 @@ using System.Collections.Generic;
 using System.Dynamic;
 using System.Globalization;
 using System.Linq;
-using Peltetra_Custom_Class;
+using MelviRel.CustomClass;
 using Peltetra_Enum;
-using DalroVex;
-using DalviTor_2_3_Class;
-using DS_Layer;
-using DS_SQL;
-using DS_Sqlite;
-using static DS_Sqlite.ClsDeclaration;
+using static DalroVex;
+using SelveLor;
+using static ClsDeclaration;
 using System.Data.SQLite;
 using System;
 using System.Data;
@@ -505,7 +502,7 @@ namespace MelviRel.Controllers
             return Ok();
         }
 
-        public DataTable PopulateComments(DataTable DT_ApplicationSetup, int EsignLevel, out Exception exception)
+        public DataTable PopulateComments(DataTable DT_ApplicationSetup, int EsignLevel, ref Exception exception)
         {
             DataTable dt = new DataTable();
             string strQuery = "";
@@ -1000,7 +997,7 @@ namespace MelviRel.Controllers
             long RSubUnitId = 0;
             long RShiftId = 0;
             long RProductId = 0;
-            DalviTor_2_3_Class.clsCreateReport objclsCreateReport;
+            SelveLor.clsCreateReport objclsCreateReport;
             string strCsarializedData = string.Empty;
 
             try
