@@ -17,7 +17,8 @@ CREATE TABLE IF NOT EXISTS ApplicationSetup (
     FullScreenApperance TEXT, AllowResize TEXT, AuditLog TEXT, PrintLog TEXT, AllowSave TEXT, AllowPrint TEXT, ValidatePrint TEXT,
     SourceAuthentication TEXT, SourceServer TEXT, SourceDataBase TEXT, SourceDataBase_Suffix TEXT, SourceUserName TEXT,
     SourcePassword TEXT, SourcePort TEXT, AuditSourceId INTEGER DEFAULT 0,
-    Display_DateTime TEXT, Display_Draft_Watermark TEXT, WaterMark TEXT, FilePath TEXT, LogIntervalFilter TEXT, SortRecordBy TEXT
+    Display_DateTime TEXT, Display_Draft_Watermark TEXT, WaterMark TEXT, FilePath TEXT, LogIntervalFilter TEXT, SortRecordBy TEXT,
+    DataCaching TEXT
 );
 
 CREATE TABLE IF NOT EXISTS ApplicationSetup_WebLicense (
@@ -85,6 +86,7 @@ CREATE TABLE IF NOT EXISTS Source_Config (
     DateTimeCol TEXT, TagValueCol TEXT, TagIdValueCol TEXT, CustomQuery TEXT, UnitFilterCol TEXT, ProductFilterCol TEXT,
     TimeOffset INTEGER DEFAULT 0, PollSimilarDB INTEGER DEFAULT 0, LogInterval TEXT, SourceFilter TEXT, SqlConfig TEXT,
     BadQuality TEXT, BadQualityText TEXT, BadQualityValue TEXT, SplitDataDelay INTEGER DEFAULT 0, SplitDataLimit INTEGER DEFAULT 0,
+    RawData TEXT,
     CreatedBy TEXT, CreatedDate TEXT DEFAULT (datetime('now','localtime')), ModifedBy TEXT, ModifedDate TEXT DEFAULT (datetime('now','localtime'))
 );
 
@@ -127,14 +129,18 @@ CREATE TABLE IF NOT EXISTS Reports (
 );
 
 CREATE TABLE IF NOT EXISTS Reports_Tables (
-    TableId INTEGER PRIMARY KEY AUTOINCREMENT, ReportId INTEGER, ReportSection INTEGER DEFAULT 0, TableSrNo INTEGER DEFAULT 0,
+    TableId INTEGER PRIMARY KEY AUTOINCREMENT, ReportId INTEGER, ReportSection TEXT, TableSrNo INTEGER DEFAULT 0, TableNo TEXT,
     TableType TEXT, TableRows INTEGER DEFAULT 0, TableCols INTEGER DEFAULT 0, TableTitle TEXT, TableAlias TEXT,
     TableBorder INTEGER DEFAULT 0, TableFlowBreak TEXT, Table_Width_Type TEXT, PageBreakAfter INTEGER DEFAULT 0,
     SpacingBefore REAL DEFAULT 0, SpacingAfter REAL DEFAULT 0, SplitColRowsCount INTEGER DEFAULT 0, PivotDateCols TEXT,
-    SummaryTableRows INTEGER DEFAULT 0, SummarySectionDisplay INTEGER DEFAULT 0, StartSourceId INTEGER DEFAULT 0, ChangeValue_ColumnNo INTEGER DEFAULT 0,
+    SummaryTableRows INTEGER DEFAULT 0, SummarySectionDisplay TEXT, TablePadding REAL DEFAULT 2, TableAlignment INTEGER DEFAULT 1, StartSourceId INTEGER DEFAULT 0, ChangeValue_ColumnNo INTEGER DEFAULT 0,
     CustomFunction TEXT, CustomFunction_Parameter TEXT,
     TitleFonts TEXT, TitleColor TEXT, TitleBgColor TEXT, TitleBorder INTEGER DEFAULT 0, TtitleAlignment INTEGER DEFAULT 0,
     GroupColumn TEXT, GroupAlias TEXT, GroupTitle TEXT, GroupFonts TEXT, GroupColor TEXT, GroupBgColor TEXT, GroupBorder INTEGER DEFAULT 0, GroupAlignment INTEGER DEFAULT 0,
+    WhereFieldType1 TEXT, WhereOpenBracket1 TEXT, WhereField1 TEXT, WhereCondition1 TEXT, WhereFilter1 TEXT, WhereCloseBracket1 TEXT,
+    WhereFieldType2 TEXT, WhereOpenBracket2 TEXT, WhereField2 TEXT, WhereCondition2 TEXT, WhereFilter2 TEXT, WhereCloseBracket2 TEXT,
+    WhereFieldType3 TEXT, WhereOpenBracket3 TEXT, WhereField3 TEXT, WhereCondition3 TEXT, WhereFilter3 TEXT, WhereCloseBracket3 TEXT,
+    WhereFieldType4 TEXT, WhereOpenBracket4 TEXT, WhereField4 TEXT, WhereCondition4 TEXT, WhereFilter4 TEXT, WhereCloseBracket4 TEXT,
     CreatedBy TEXT, CreatedDate TEXT DEFAULT (datetime('now','localtime')), ModifedBy TEXT, ModifedDate TEXT DEFAULT (datetime('now','localtime'))
 );
 
@@ -183,11 +189,12 @@ CREATE TABLE IF NOT EXISTS Reports_Tables_Cells_Controls_Tags_Graph (
 
 -- Report filter screen of DrataNo: which filter controls each report type shows.
 CREATE TABLE IF NOT EXISTS Reports_Screen_Lookup (
-    ReportScreenLockUpId INTEGER PRIMARY KEY AUTOINCREMENT, ControlCode TEXT, ControlType TEXT, ControlLabel TEXT, DropDownValue TEXT, ReportType TEXT
+    ReportScreenLockUpId INTEGER PRIMARY KEY AUTOINCREMENT, ControlCode TEXT, ControlType TEXT, ControlLabel TEXT, DropDownValue TEXT, ReportType TEXT, ControlVisible TEXT
 );
 
 CREATE TABLE IF NOT EXISTS Reports_Screen (
-    ReportScreenId INTEGER PRIMARY KEY AUTOINCREMENT, ReportScreenLockUpId INTEGER, ReportType TEXT, ControlVisible TEXT, ControlVisibleText TEXT
+    ReportScreenId INTEGER PRIMARY KEY AUTOINCREMENT, ReportScreenLockUpId INTEGER, ReportType TEXT, ControlVisible TEXT, ControlVisibleText TEXT,
+    ControlText TEXT, ControlValidation TEXT, ControlTypeText TEXT, ControlDropDwonValue TEXT
 );
 
 CREATE TABLE IF NOT EXISTS Report_Screen (
@@ -222,7 +229,10 @@ VALUES ('COMPANY', 'REPORTS', '2.2.1.0', 0, '', '', '', '',
     'S', '127.0.0.1', '', '', '', '1433', 0,
     'Y', '', '', '', '', 'ASC');
 
-INSERT INTO Users_Group (UserGroupId, GroupName) VALUES (1, 'ADMINISTRATOR');
+INSERT INTO Users_Group (UserGroupId, GroupName) VALUES (1, 'ADMINISTRATOR'), (2, 'USER');
+
+-- Icons the group screens offer (Groups.Fa_IconClass).
+INSERT INTO FontAwsome_LookUp (Fa_IconClass) VALUES ('fa fa-folder'), ('fa fa-industry'), ('fa fa-cogs'), ('fa fa-file-text'), ('fa fa-bar-chart');
 
 -- Administrator: login admin, password admin (stored as clsCryptography.Encrypt("admin"), as LoginForm compares it).
 INSERT INTO Users (UserId, UserName, LoginName, UserPassword, CompanyId, UserGroupId, PasswordFrequency, UserStatus)
@@ -232,11 +242,11 @@ INSERT INTO Reports_Modules (ReportType, ModuleName) VALUES
     ('DL', 'DATA LOG'), ('BH', 'BATCH'), ('SH', 'SHIFT'), ('AL', 'ALARM'), ('AU', 'AUDIT'), ('MKT', 'MKT');
 
 INSERT INTO Project_Menu (MenuGroup, MenuName, MenuCommand, UserGroupIds, FormAccess) VALUES
-    ('MASTERS', 'GROUPS', 'Groups', '1', 'AEDF'),
-    ('MASTERS', 'SUB GROUPS', 'SubGroups', '1', 'AEDF'),
-    ('MASTERS', 'UNITS', 'Units', '1', 'AEDF'),
-    ('MASTERS', 'SUB UNITS', 'Units_Sub', '1', 'AEDF'),
-    ('MASTERS', 'PRODUCTS', 'Products', '1', 'AEDF'),
+    ('MASTERS', 'GROUPS', 'Groups', '1,2', 'AEDF'),
+    ('MASTERS', 'SUB GROUPS', 'SubGroups', '1,2', 'AEDF'),
+    ('MASTERS', 'UNITS', 'Units', '1,2', 'AEDF'),
+    ('MASTERS', 'SUB UNITS', 'Units_Sub', '1,2', 'AEDF'),
+    ('MASTERS', 'PRODUCTS', 'Products', '1,2', 'AEDF'),
     ('MASTERS', 'USERS', 'UserConfig', '1', 'AEDF'),
     ('SOURCES', 'SQL SOURCES', 'SQL_Config', '1', 'AEDF'),
     ('SOURCES', 'SOURCE SERVERS', 'Manual_Source', '1', 'AEDF'),

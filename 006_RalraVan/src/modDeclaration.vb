@@ -71,6 +71,12 @@ Public Module modDeclaration
 
     ' Folder of cached files that DrataNo clears at start.
     Public strCachePath As String = String.Empty
+    ' Key DrataNo hands to the PDF viewer's RegisterLicense at start (none here).
+    Public SyncFusionLicense As String = String.Empty
+    ' DrataNo mode (intApplicationType, from its settings) of the report builder with tag selection.
+    Public Enum ApplicationTypes
+        BuildingDemandSoftware = 11
+    End Enum
     ' Toolbar colour (red, green, blue).
     Public intToolBarR As Integer
     Public intToolBarG As Integer

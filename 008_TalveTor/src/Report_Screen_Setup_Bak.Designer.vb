@@ -23,7 +23,7 @@ Partial Class Report_Screen_Setup_Bak
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Report_Screen_Setup))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Report_Screen_Setup_Bak))
         Me.pnlOPC = New System.Windows.Forms.Panel()
         Me.tblDataLog = New System.Windows.Forms.TableLayoutPanel()
         Me.lbl0 = New System.Windows.Forms.Label()

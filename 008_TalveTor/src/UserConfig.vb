@@ -13,7 +13,6 @@ Public Class UserConfig
     Private Sub UserConfig_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         FormSettings(Me)
-        cmbUserGroupId.SelectedIndex = 1
         frmtoolBar = New ucToolBar
         frmtoolBar.strAccess = strFormAccess
         Me.Controls.Add(frmtoolBar)
@@ -21,6 +20,7 @@ Public Class UserConfig
         frmtoolBar.BringToFront()
         lblFormName.Text = "APPLICATION USER"
         PopulateUserGroup(cmbUserGroupId, strConfigDBName)
+        cmbUserGroupId.SelectedIndex = 1
 
 
         AddHandler frmtoolBar.cmdAdd.Click, AddressOf cmdAdd_Click
@@ -148,9 +148,8 @@ Public Class UserConfig
 
                     If ReplaceStr1(txtUserName.Text.Trim) <> myDisplayDataSet.Tables(0).Rows(0)("UserName") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "User Name", myDisplayDataSet.Tables(0).Rows(0)("UserName") & "", ReplaceStr1(txtUserName.Text.Trim), String.Empty)
                     If ReplaceStr1(txtLoginName.Text.Trim) <> myDisplayDataSet.Tables(0).Rows(0)("LoginName") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Login Name", myDisplayDataSet.Tables(0).Rows(0)("LoginName") & "", ReplaceStr1(txtLoginName.Text.Trim), String.Empty)
-                    If ReplaceStr(txtUserPassword.Text.Trim) <> myDisplayDataSet.Tables(0).Rows(0)("UserPassword") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Password", "", ReplaceStr(txtUserName.Text.Trim) & "   Password Has Been Changed Successfully.", String.Empty)
-                    If cmbUserGroupId.SelectedText <> myDisplayDataSet.Tables(0).Rows(0)("GroupName") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "User Group", myDisplayDataSet.Tables(0).Rows(0)("GroupName") & "", cmbUserGroupId.SelectedText, String.Empty)
-                    If cmbUserGroupId.SelectedText <> myDisplayDataSet.Tables(0).Rows(0)("GroupName") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "User Group", myDisplayDataSet.Tables(0).Rows(0)("GroupName") & "", cmbUserGroupId.SelectedText, String.Empty)
+                    If clsCryptography.Encrypt(ReplaceStr(txtUserPassword.Text.Trim)) <> myDisplayDataSet.Tables(0).Rows(0)("UserPassword") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Password", "", ReplaceStr(txtUserName.Text.Trim) & "   Password Has Been Changed Successfully.", String.Empty)
+                    If cmbUserGroupId.Text <> myDisplayDataSet.Tables(0).Rows(0)("GroupName") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "User Group", myDisplayDataSet.Tables(0).Rows(0)("GroupName") & "", cmbUserGroupId.Text, String.Empty)
                     If myDisplayDataSet.Tables(0).Rows(0)("UserStatus") <> strFlag Then
                         Dim strPreviousVal As String = String.Empty
                         Dim strCurrentVal As String = String.Empty
@@ -223,8 +222,8 @@ Public Class UserConfig
                 txtRecordId.Text = MyDataSet.Tables(0).Rows(0)("UserId")
                 txtUserName.Text = MyDataSet.Tables(0).Rows(0)("UserName")
                 txtLoginName.Text = MyDataSet.Tables(0).Rows(0)("LoginName")
-                txtUserPassword.Text = MyDataSet.Tables(0).Rows(0)("UserPassword")
-                cmbUserGroupId.SelectedIndex = MyDataSet.Tables(0).Rows(0)("UserGroupId")
+                txtUserPassword.Text = clsCryptography.Decrypt(MyDataSet.Tables(0).Rows(0)("UserPassword"))
+                cmbUserGroupId.SelectedValue = MyDataSet.Tables(0).Rows(0)("UserGroupId")
                 If MyDataSet.Tables(0).Rows(0)("UserStatus") = 0 Then
                     optActive.Checked = True
                 ElseIf MyDataSet.Tables(0).Rows(0)("UserStatus") = 1 Then

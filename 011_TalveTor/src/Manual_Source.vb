@@ -96,6 +96,7 @@ Partial Public Class Manual_Source
     Dim strServerName As String
     Dim objOPCUA As clsOPCUA
     Dim objOPCHDA As clsOPCHDA
+    Dim objOPCDA As clsOPCDA
     Dim objPROFICY_HISTORIAN As clsPROFICY_HISTORIAN_API
     ''' <summary>
     ''' This is not WithEvents, so Handles cannot subscribe to events of the HDA server object. It

@@ -31,11 +31,11 @@ Partial Public Class Report_Module_Setup
             ' 9.
             If CInt(ApplicationSetup_DT.Rows(0)("App_DBVersion").ToString.Replace(".", "")) < 2004 Then
                 ' Converts the key to its binary digits, so 37 gives "100101".
-                strModuleString = MakeString(Convert.ToString(strModuleString, 2), 7)
+                strModuleString = MakeString(Convert.ToString(CLng(strModuleString), 2), 7)
             ElseIf CInt(ApplicationSetup_DT.Rows(0)("App_DBVersion").ToString.Replace(".", "")) < 2008 Then
-                strModuleString = MakeString(Convert.ToString(strModuleString, 2), 8)
+                strModuleString = MakeString(Convert.ToString(CLng(strModuleString), 2), 8)
             Else
-                strModuleString = MakeString(Convert.ToString(strModuleString, 2), 9)
+                strModuleString = MakeString(Convert.ToString(CLng(strModuleString), 2), 9)
             End If
             ' Digit positions from the left map in fixed order to the module checkboxes, so this
             ' order must match how the key is built.

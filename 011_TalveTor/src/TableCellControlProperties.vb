@@ -869,13 +869,13 @@ Public Class TableCellControlProperties
         End Sub
 
         ''' <summary>
-        ''' Only "D" maps to DEFAULT. Any other value, including an empty one, gives FULL_PAGE.
+        ''' Only "D" maps to User_Defined. Any other value, including an empty one, gives Auto.
         ''' </summary>
         Public Function GetEnumTableWidthType(ByVal TableWidthType As String) As Table_Width_Type
             If TableWidthType = "D" Then
-                Return Table_Width_Type.DEFAULT
+                Return Table_Width_Type.User_Defined
             Else
-                Return Table_Width_Type.FULL_PAGE
+                Return Table_Width_Type.Auto
             End If
         End Function
 

@@ -245,10 +245,10 @@ Partial Public Class Tag_Import
                             MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1)("ProductName") = dr("ProductName").ToString
                             Try
                                 ' A missing key, or a dictionary that was never created, falls
-                                ' back to Left.
+                                ' back to Current_Value.
                                 strColumnDataPosition = dictionary.Item(dr("ControlDataPosition").ToString)
                             Catch ex As Exception
-                                strColumnDataPosition = ControlDataPosition.Left.ToString
+                                strColumnDataPosition = ControlDataPosition.Current_Value.ToString
                             End Try
                             MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1)("ControlDataPosition") = strColumnDataPosition
 

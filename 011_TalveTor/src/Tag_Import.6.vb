@@ -412,7 +412,7 @@ Partial Public Class Tag_Import
                                             Try
                                                 strTagControlDataPosition = dictionary(dr.Item("ControlDataPosition").ToString)
                                             Catch ex As Exception
-                                                strTagControlDataPosition = ControlDataPosition.Position_1.ToString()
+                                                strTagControlDataPosition = ControlDataPosition.Current_Value.ToString()
                                             End Try
 
                                             MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1).Item("TagText") = ""
@@ -668,7 +668,7 @@ Partial Public Class Tag_Import
                                     Try
                                         strTagControlDataPosition = dictionary(dr.Item("ControlDataPosition").ToString)
                                     Catch ex As Exception
-                                        strTagControlDataPosition = ControlDataPosition.Position_1.ToString()
+                                        strTagControlDataPosition = ControlDataPosition.Current_Value.ToString()
                                     End Try
 
                                     MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1).Item("TagText") = ""

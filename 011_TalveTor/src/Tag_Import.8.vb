@@ -158,7 +158,7 @@ Partial Public Class Tag_Import
 					Else
 						MyTempDataTable = MyReportControlTag.Select("ControlId=" & MyExcelDataTable.Rows(RowIndex)(0).ToString & " AND UnitId=" & MyExcelDataTable.Rows(RowIndex)(2).ToString.Trim).CopyToDataTable
 					End If
-					If MyTempDataTable.Rows(0).Item("ControlType") = Control_Type.Formula_Edit_Box Then
+					If MyTempDataTable.Rows(0).Item("ControlType") = Control_Type.FormulaField Then
 						Try
 							Validate_ControlTagId = MyReportControlTag.Select("ControlId=" & MyExcelDataTable.Rows(RowIndex)(0).ToString & " AND TagPath='" & MyExcelDataTable.Rows(RowIndex)(7).ToString.Trim & "'").FirstOrDefault.Item("ControlTagId")
 						Catch ex As Exception

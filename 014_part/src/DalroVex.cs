@@ -83,9 +83,9 @@ public class DalroVex
         {
             if (JSonData.Count > 0)
             {
-                // The folder is returned only for a non-empty setting, with a trailing backslash
+                // The folder is returned only for a non-empty setting, with a trailing path separator
                 // unless AppendSlash is false. A missing key gives an empty string.
-                if (JSonData.ContainsKey(DataFolderName)) if (!string.IsNullOrEmpty((string)JSonData[DataFolderName])) strPeltetraFolderName = (string)JSonData[DataFolderName] + (AppendSlash ? "\\" : "");
+                if (JSonData.ContainsKey(DataFolderName)) if (!string.IsNullOrEmpty((string)JSonData[DataFolderName])) strPeltetraFolderName = (string)JSonData[DataFolderName] + (AppendSlash ? Path.DirectorySeparatorChar.ToString() : "");
             }
         }
         return strPeltetraFolderName;
@@ -783,8 +783,8 @@ public class DalroVex
                                             // The interval defaults to 60. When the unit is
                                             // "MINS", the value is multiplied by 60, so 5 with
                                             // MINS gives 300.
-                                            if (dr1 != null) Interval_in_Second = dr1["value"] != string.Empty ? Convert.ToInt64(dr1["value"]) : 60;
-                                            if (dr["value"] != string.Empty)
+                                            if (dr1 != null) Interval_in_Second = dr1["value"].ToString() != string.Empty ? Convert.ToInt64(dr1["value"]) : 60;
+                                            if (dr["value"].ToString() != string.Empty)
                                             {
                                                 if (dr["value"].ToString().ToUpper() == "MINS")
                                                 {
@@ -822,8 +822,8 @@ public class DalroVex
                             strInterval_Unit = "S";
                             Interval_in_Second = 60;
                             dr1 = DTEntityData.Select("name='" + Peltetra_Enum.Report_Parameters.LogInterval_S.ToString() + "'").FirstOrDefault();
-                            if (dr1 != null) Interval_in_Second = dr1["value"] != string.Empty ? Convert.ToInt64(dr1["value"]) : 60;
-                            if (dr["value"] != string.Empty)
+                            if (dr1 != null) Interval_in_Second = dr1["value"].ToString() != string.Empty ? Convert.ToInt64(dr1["value"]) : 60;
+                            if (dr["value"].ToString() != string.Empty)
                             {
                                 if (dr["value"].ToString().ToUpper() == "MINS")
                                 {
@@ -858,13 +858,13 @@ public class DalroVex
                         }
 
                         // The batch becomes the first part of the file name, not a folder, because
-                        // no directory is created for it. Without a batch, the "\\" starts a file
+                        // no directory is created for it. Without a batch, the separator starts a file
                         // name that begins with "_" or the lot.
                         if (!string.IsNullOrEmpty(DalroVex.RemoveIllegalFileNameChars(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.hdn_BatchId.ToString()).Replace(" ", "_"))))
                         {
                             strFilePath = Path.Combine(strFilePath, DalroVex.RemoveIllegalFileNameChars(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.hdn_BatchId.ToString()).Replace(" ", "_")));
                         }
-                        else strFilePath += "\\";
+                        else strFilePath += Path.DirectorySeparatorChar;
                         if (!string.IsNullOrEmpty(DalroVex.RemoveIllegalFileNameChars(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.hdn_LotId.ToString()).Replace(" ", "_")))) strFilePath += "_" + DalroVex.RemoveIllegalFileNameChars(Report_Filter_Params_Value(DTEntityData, Peltetra_Enum.Report_Parameters.hdn_LotId.ToString()).Replace(" ", "_"));
 
                         // The start date is taken from batch start, then shift start, then

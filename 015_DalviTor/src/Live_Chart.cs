@@ -1,5 +1,5 @@
 using System;
-using System.Drawing;
+using Syncfusion.Drawing;
 
 
 using LiveChartsCore;

@@ -350,12 +350,13 @@ public partial class Report_Generation
                             }
 
                             Serries_Color = Functions.GetColorByCode(DR["Series_Color"].ToString() ?? "");
-                            // Plain "P" or "S" maps to axis 0. A numbered value maps to that
-                            // number minus 1, so "P2" gives 1 and "S1" gives 0.
+                            // Plain "P" maps to axis 0 and "P2" to 1; "S" and "S1" map to the first
+                            // secondary axis, which follows the primary ones.
                             if ((DR["Series_Axsis"]?.ToString() ?? "") == "P" || (DR["Series_Axsis"]?.ToString() ?? "") == "S")
                                 iYAxis_Index = 0;
                             else
                                 iYAxis_Index = Convert.ToInt16(DR["Series_Axsis"].ToString().Replace("P", string.Empty).Replace("S", string.Empty)) - 1;
+                            if ((DR["Series_Axsis"]?.ToString() ?? "").Contains("S")) iYAxis_Index += iY1axis_Count;
 
                             // Any value containing "P" goes on the left, and all others on the
                             // right.

@@ -127,7 +127,7 @@ public class Syncfusion_Functions
         page.Graphics.Restore(state);
     }
     /// <summary>
-    /// Expects [family, size, optional style]. Any non-empty third entry gives Bold. Returns null,
+    /// Expects [family, size, optional style]. A third entry naming Bold gives Bold. Returns null,
     /// with the exception set, if the font cannot be built.
     /// </summary>
     public PdfTrueTypeFont GetFont(string[] ContentFonts, out Exception exception)
@@ -140,7 +140,7 @@ public class Syncfusion_Functions
         {
 
 
-            if (ContentFonts.Length > 2 && (ContentFonts[2] ?? string.Empty) != string.Empty)
+            if (ContentFonts.Length > 2 && (ContentFonts[2] ?? string.Empty).Contains("Bold", StringComparison.OrdinalIgnoreCase))
                 pdfFontStyle = PdfFontStyle.Bold;
             // A size that is not numeric is reduced to its first run of digits, for example
             // "9.75pt" becomes "9.75". This writes back into the caller's array.
@@ -271,13 +271,13 @@ public class Syncfusion_Functions
     }
 
     /// <summary>
-    /// Sizes are in points. Unknown names and "Letter" both get 595 by 842.
+    /// Sizes are in points. Unknown names get 595 by 842 (A4).
     /// </summary>
     public SizeF GetPaperSize(string PaperSize)
     {
         SizeF sizeF = new SizeF(595, 842);
         if (PaperSize == "Letter")
-            sizeF = new SizeF(595, 842);
+            sizeF = PdfPageSize.Letter;
         else if (PaperSize == "Note")
             sizeF = new SizeF(540, 720);
         else if (PaperSize == "A4")

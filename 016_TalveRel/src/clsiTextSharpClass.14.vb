@@ -22,7 +22,7 @@ Partial Public Class clsiTextSharpClass
     ''' before the chart renders. Axis_Y_Label_Format 1-4 and 5-8 both pick 0-3 decimals; 5-8 also
     ''' shorten large values with k or M suffixes.
     ''' </summary>
-    Private Sub objChart_FormatNumber(sender As Object, e As System.Windows.Forms.DataVisualization.Charting.FormatNumberEventArgs)
+    Friend Sub objChart_FormatNumber(sender As Object, e As System.Windows.Forms.DataVisualization.Charting.FormatNumberEventArgs)
         If e.ElementType = System.Windows.Forms.DataVisualization.Charting.ChartElementType.AxisLabels Then
             Select Case e.Format
                 Case "MyAxisXCustomFormat"
@@ -220,7 +220,7 @@ Partial Public Class clsiTextSharpClass
     ''' The annotations are added to the class-level objChart, so objChartArea must belong to that
     ''' chart.
     ''' </summary>
-    Private Sub GenerateSafetyLine(ByVal objChartObject As ChartArea, strSafety_Limit_Title As String, strSafety_Limit As String)
+    Friend Sub GenerateSafetyLine(ByVal objChartObject As ChartArea, strSafety_Limit_Title As String, strSafety_Limit As String)
         Dim MyLine As New HorizontalLineAnnotation
         MyLine.AxisX = objChartObject.AxisX
         MyLine.AxisY = objChartObject.AxisY
@@ -260,7 +260,7 @@ Partial Public Class clsiTextSharpClass
     ''' Besides returning the label format, this sets GraphIntervalType, GraphChartValueType and
     ''' GraphInterval for the caller. The largest non-zero date part decides the result.
     ''' </summary>
-    Private Function GetGraphXAxsisDateFromat(dtFromDateTime As Date, dtToDateTime As Date) As String
+    Friend Function GetGraphXAxsisDateFromat(dtFromDateTime As Date, dtToDateTime As Date) As String
         'Changing DateTime FromDate, ToDate to DateDiff struc
         modReportFunctions.TimeSpanToDateParts(dtFromDateTime, dtToDateTime, intYears, intMonths, intDays, intHours, intMins)
 
@@ -327,7 +327,7 @@ Partial Public Class clsiTextSharpClass
     ''' <summary>
     ''' TagConfigId is not used. Outside preview mode this always returns Nothing.
     ''' </summary>
-    Private Function GraphDataTable(TagConfigId As Int64) As DataTable
+    Friend Function GraphDataTable(TagConfigId As Int64) As DataTable
 
         GraphDataTable = Nothing
         If ReportDisplayFormat = "P" Then 'If Table Preview

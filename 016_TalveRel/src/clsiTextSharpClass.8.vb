@@ -50,7 +50,7 @@ Partial Public Class clsiTextSharpClass
     ''' <summary>
     ''' Description : This function used to execute the function and resolve the after execute function result
     ''' </summary>
-    Private Function ExecuteFormula(ReplaceCondition As String, strValue As String, strFontColorValue As String, Optional RowIndex As Integer = 0) As String
+    Friend Function ExecuteFormula(ReplaceCondition As String, strValue As String, strFontColorValue As String, Optional RowIndex As Integer = 0) As String
         ' The default result is the font colour when one is given, else the value.
         Dim returnValue As String = IIf(strFontColorValue = String.Empty, strValue, strFontColorValue)
         Try

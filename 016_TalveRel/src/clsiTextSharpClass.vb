@@ -44,7 +44,7 @@ Partial Public Class clsiTextSharpClass
     Dim MyControlTagDataTable As DataTable
     Dim MyESignatureDataTable As DataTable
     Dim MyCellControlDataRow As DataRow
-    Dim MyFormulaDataTable As DataTable
+    Friend MyFormulaDataTable As DataTable
     Dim MyRowColSpanDataTable As DataTable
     Dim MyTempRowColDataTable As DataTable
     Public MySourceDataSet As DataSet
@@ -53,7 +53,7 @@ Partial Public Class clsiTextSharpClass
     Dim AlarmEventCellDataTable As DataTable
 
     Dim MyColName As DataRow
-    Dim dr As DataRow
+    Friend dr As DataRow
     Dim MyControlTagDataRow() As DataRow
 
     Dim strMergeTableIds() As String
@@ -159,7 +159,7 @@ Partial Public Class clsiTextSharpClass
     Dim dtLastDateTime As DateTime
     Dim strDateTimeFormat As String
     Dim xDataDate() As DateTime
-    Dim objChart As Chart
+    Friend objChart As Chart
     Dim objChartArea As ChartArea
 
     Dim intYears As Integer
@@ -167,9 +167,9 @@ Partial Public Class clsiTextSharpClass
     Dim intDays As Integer
     Dim intHours As Integer
     Dim intMins As Integer
-    Dim GraphIntervalType As Integer
-    Dim GraphChartValueType As Integer
-    Dim GraphInterval As Integer
+    Friend GraphIntervalType As Integer
+    Friend GraphChartValueType As Integer
+    Friend GraphInterval As Integer
 
     Dim strValue As String
     Dim LogdateTimeColRows

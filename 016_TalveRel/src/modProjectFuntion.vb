@@ -44,4 +44,45 @@ Public Class modProjectFuntion
         FillCheckList(objList, "SELECT ProductId, ProductName FROM Products WHERE " & String.Join(" OR ", lstWhere) & " ORDER BY ProductName", "ProductId", "ProductName")
     End Sub
 
+    ''' <summary>Paper orientation of a report: value P or L, as the report engine reads it.</summary>
+    Public Shared Sub PopulatePaperOrientation(ByVal objCombo As ComboBox)
+        Dim dt As New DataTable
+        dt.Columns.Add("Value") : dt.Columns.Add("Name")
+        dt.Rows.Add("P", "PORTRAIT") : dt.Rows.Add("L", "LANDSCAPE")
+        objCombo.DataSource = dt
+        objCombo.DisplayMember = "Name"
+        objCombo.ValueMember = "Value"
+    End Sub
+
+    ''' <summary>The paper sizes the report engine knows (GetPaperSize).</summary>
+    Public Shared Sub PopulatePaperSize(ByVal objCombo As ComboBox)
+        objCombo.Items.Clear()
+        objCombo.Items.AddRange({"A4", "A3", "A5", "LETTER", "LEGAL", "LEDGER", "EXECUTIVE", "HALFLETTER", "NOTE", "_11X17", "A0", "A1", "A2", "A6", "A7", "A8", "A9", "A10",
+            "B0", "B1", "B2", "B3", "B4", "B5", "B6", "B7", "B8", "B9", "B10", "ARCH_A", "ARCH_B", "ARCH_C", "ARCH_D", "ARCH_E",
+            "CROWN_OCTAVO", "CROWN_QUARTO", "DEMY_OCTAVO", "DEMY_QUARTO", "FLSA", "FLSE"})
+    End Sub
+
+    ''' <summary>Query of the units (first column UnitId).</summary>
+    Public Shared Function PopulateUnitQuery() As String
+        Return "SELECT UnitId, UnitName, UnitCode, GroupLevel, UnitGroupId FROM Units ORDER BY GroupLevel, UnitSrno"
+    End Function
+
+    ''' <summary>Tags of the configured sources (all sources when lngSourceId is 0).</summary>
+    Public Shared Sub PopulateTags(ByVal objCombo As ComboBox, ByVal lngSourceId As Long, ByVal strReportType As String)
+        PopulateDropDown("SELECT TagConfigID, TagName FROM Tag_Configuration" & IIf(lngSourceId > 0, " WHERE SourceID=" & lngSourceId, "") & " ORDER BY TagName", objCombo, strConfigDBName, "Tag")
+    End Sub
+
+    ''' <summary>"Y" when the report type's screen shows the control with this code (Reports_Screen_Lookup), else "N".</summary>
+    Public Shared Function ControlDisply_ReportScreen(ByVal strReportType As String, ByVal strControlCode As String) As String
+        Dim dt As DataTable = GetSQLiteDataTable("SELECT RSL.ControlVisible FROM Reports_Screen_Lookup RSL WHERE RSL.ControlCode='" & ReplaceStr1(strControlCode) &
+            "' AND ((',' || RSL.ReportType || ',') LIKE '%," & ReplaceStr1(strReportType) & ",%' OR RSL.ReportType='')", strConfigDBName, True, Nothing)
+        If IsNothing(dt) OrElse dt.Rows.Count = 0 Then Return "N"
+        Return IIf(dt.Rows(0)("ControlVisible").ToString = "N", "N", "Y")
+    End Function
+
+    ''' <summary>Fills the combo with the units and sub-units after a "Select" row named by strName.</summary>
+    Public Shared Sub PopulateUnitSubUnitCombo(ByVal objCombo As ComboBox, ByVal strName As String, ByVal lngReportId As Long, ByVal strFilter As String)
+        PopulateDropDown("SELECT UnitId, UnitName FROM Units" & IIf(strFilter <> String.Empty, " WHERE " & strFilter, "") & " ORDER BY GroupLevel, UnitSrno", objCombo, strConfigDBName, strName)
+    End Sub
+
 End Class

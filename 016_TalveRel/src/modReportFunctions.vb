@@ -16,7 +16,7 @@ Imports System.Data
 Imports System.Data.DataTableExtensions
 Imports DalviTor_2_2_Functions
 
-Module modReportFunctions
+Public Module modReportFunctions
 
     Private dblTableWidth() As Single
     Private strQuery As String

@@ -13,7 +13,8 @@ if (!OperatingSystem.IsWindows())
 
 var builder = WebApplication.CreateBuilder(args);
 builder.Services.AddRazorPages();
-builder.Services.AddControllers().AddNewtonsoftJson();
+// The pages' scripts read the API's CSData with its own property names (Message, Data, ...).
+builder.Services.AddControllers().AddNewtonsoftJson(options => options.SerializerSettings.ContractResolver = new Newtonsoft.Json.Serialization.DefaultContractResolver());
 builder.Services.AddLocalization(options => options.ResourcesPath = "Resources");
 builder.Services.AddSingleton<CommonLocalizationService>();
 builder.Services.AddSession();
@@ -27,15 +28,15 @@ ClsDeclaration.strDBPath = Path.GetFullPath(settings["ConfigDBFolder"] ?? "", ro
 ClsDeclaration.strConfigDBName = settings["ConfigDBName"];
 ClsDeclaration.strDBPassword = settings["ConfigDBPassword"];
 ClsDeclaration.strCachePath = Path.GetFullPath(settings["CacheFolder"] ?? "Cache", root) + Path.DirectorySeparatorChar;
-ClsDeclaration.DisplayDateTime = settings["DisplayDateTime"] ?? "N";
 Directory.CreateDirectory(ClsDeclaration.strCachePath);
 
-// The ApplicationSetup row: save, e-signature and audit settings. The licence flag stays "NL": nothing here proves a licence.
+// The ApplicationSetup row: clock, save, e-signature and audit settings. The licence flag stays "NL": nothing here proves a licence.
 Exception setupError = null;
 DataTable setup = new clsSQLite().GetSQLiteDataTable("SELECT * FROM ApplicationSetup", null, ref setupError, ClsDeclaration.strDBPath, ClsDeclaration.strConfigDBName, ClsDeclaration.strDBPassword);
 if (setup != null && setup.Rows.Count > 0)
 {
     DataRow row = setup.Rows[0];
+    ClsDeclaration.DisplayDateTime = row["Display_DateTime"].ToString();
     ClsDeclaration.AllowSave = row["AllowSave"].ToString();
     ClsDeclaration.EsignLevel = int.TryParse(row["ESignatureLevel"].ToString(), out int level) ? level : 0;
     ClsDeclaration.AuditSourceId = long.TryParse(row["AuditSourceId"].ToString(), out long audit) ? audit : 0;

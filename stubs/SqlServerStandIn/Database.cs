@@ -103,7 +103,7 @@ public class Database : IDisposable
         if (tr.UsesSysDatabases) FillSysDatabases();
 
         var db = Conn.Handle;
-        string rest = tr.Sql;
+        string rest = SqlTranslator.Pivot(tr.Sql, ColumnsOf);
         while (!string.IsNullOrWhiteSpace(rest))
         {
             if (raw.sqlite3_prepare_v2(db, rest, out sqlite3_stmt stmt, out string tail) != raw.SQLITE_OK) throw Error(raw.sqlite3_errmsg(db).utf8_to_string());
@@ -153,6 +153,14 @@ public class Database : IDisposable
                 }
             }
         }
+    }
+
+    /// <summary>The column names a query gives, read from its prepared statement without running it.</summary>
+    string[] ColumnsOf(string sql)
+    {
+        if (raw.sqlite3_prepare_v2(Conn.Handle, "SELECT * FROM (" + sql + ")", out sqlite3_stmt stmt, out string _) != raw.SQLITE_OK)
+            throw Error(raw.sqlite3_errmsg(Conn.Handle).utf8_to_string());
+        using (stmt) return Enumerable.Range(0, raw.sqlite3_column_count(stmt)).Select(i => raw.sqlite3_column_name(stmt, i).utf8_to_string()).ToArray();
     }
 
     static void Done(TokenWriter w, bool inProc, int curCmd, long rows, bool count)

@@ -2,7 +2,7 @@
 // sends is covered: [bracketed] names (SQLite reads them as they are), dbo. and three-part names, TOP n,
 // N'..' literals, + joining strings, ISNULL, LEN, (NOLOCK), sys.databases / sys.tables, the date-part
 // argument of DATEADD/DATEDIFF, CONVERT's type argument, CAST(.. AS datetime), and SQL Server's
-// CREATE TABLE (IDENTITY, CLUSTERED, ON [PRIMARY], (MAX)). String literals are never touched.
+// CREATE TABLE (IDENTITY, CLUSTERED, ON [PRIMARY], (MAX)), and PIVOT. String literals are never touched.
 using System.Text;
 using System.Text.RegularExpressions;
 
@@ -109,6 +109,32 @@ public static class SqlTranslator
             var inner = Regex.Match(s[open..end], @"^(.*)\bAS\s+\[?(?:datetime2?|smalldatetime|date)\]?(?:\s*\(\s*\d+\s*\))?\s*$", I | RegexOptions.Singleline);
             if (inner.Success) s = s[..start] + "CONVERT('datetime', " + inner.Groups[1].Value + ")" + s[(end + 1)..];
             from = start + 4;
+        }
+        return s;
+    }
+
+    /// <summary>(subquery) alias PIVOT (AGG(value) FOR column IN ([a],[b])) AS name becomes a GROUP BY over the
+    /// subquery's other columns, with one AGG(CASE ..) column per listed value.</summary>
+    public static string Pivot(string s, Func<string, string[]> columnsOf)
+    {
+        Match m;
+        while ((m = Regex.Match(s, @"\)\s*(\w+)\s+PIVOT\s*\(\s*(\w+)\s*\(\s*(\[[^\]]+\]|\w+)\s*\)\s*FOR\s+(\[[^\]]+\]|\w+)\s+IN\s*\(([^)]*)\)\s*\)\s*(?:AS\s+)?(\w+)", I)).Success)
+        {
+            int open = m.Index - 1, depth = 0;
+            for (; open >= 0; open--)
+            {
+                if (s[open] == ')') depth++;
+                else if (s[open] == '(' && depth-- == 0) break;
+            }
+            if (open < 0) break;
+            string sub = s[(open + 1)..m.Index], agg = m.Groups[2].Value;
+            string value = m.Groups[3].Value.Trim('[', ']'), column = m.Groups[4].Value.Trim('[', ']');
+            var keys = columnsOf(sub).Where(c => !c.Equals(value, StringComparison.OrdinalIgnoreCase) && !c.Equals(column, StringComparison.OrdinalIgnoreCase))
+                .Select(c => "[" + c + "]").ToList();
+            var pivoted = m.Groups[5].Value.Split(',').Select(v => v.Trim().Trim('[', ']')).Select(v =>
+                $"{agg}(CASE WHEN [{column}] = {(double.TryParse(v, out _) ? v : "'" + v.Replace("'", "''") + "'")} THEN [{value}] END) AS [{v}]");
+            s = s[..open] + $"(SELECT {string.Join(", ", keys.Concat(pivoted))} FROM ({sub}) {m.Groups[1].Value}" +
+                (keys.Count > 0 ? " GROUP BY " + string.Join(", ", keys) : "") + ") " + m.Groups[6].Value + s[(m.Index + m.Length)..];
         }
         return s;
     }

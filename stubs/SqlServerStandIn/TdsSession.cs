@@ -264,9 +264,9 @@ public class TdsSession
                 w.Info(5701, $"Changed database context to '{newDb}'.");
             }
         }
-        catch (SqlError ex)
+        catch (Exception ex)
         {
-            w.Error(ex.Number, ex.Message, 16);
+            w.Error(ex is SqlError e ? e.Number : 50000, ex.Message, 16);
             w.Failed = true;
         }
         if (!inProc) w.Done(w.Failed ? 2 : 0, 0, 0);

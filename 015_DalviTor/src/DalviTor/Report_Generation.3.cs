@@ -593,7 +593,7 @@ namespace DalviTor
                             else if (Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlDataPosition"]) == (int)Peltetra_Enum.Data_Position.Count)
                             {
                                 strTagValue = Source_DS.Tables[SourceIndex].AsEnumerable().Where(row => row != null && Functions.Is_Numeric(row[Report_Tag_ColName]))
-                                                        .Sum(x => Convert.ToDouble(x[Report_Tag_ColName]));
+                                                        .Count();
 
                             }
                             else if (Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlDataPosition"]) == (int)Peltetra_Enum.Data_Position.StartValue)

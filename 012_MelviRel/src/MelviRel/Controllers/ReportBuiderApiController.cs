@@ -641,7 +641,7 @@ namespace MelviRel.Controllers
                                                     }
                                                     else if (dataRow[i]["SettingCode"].ToString() == Report_Parameters.ProductName.ToString())
                                                     {
-                                                        HeeaderColumns.Field = "ProductName";
+                                                        HeeaderColumns.field = "ProductName";
                                                         HeeaderColumns.visible = true;
                                                         HeeaderColumns.headerText = dataRow[i]["ControlText"].ToString();
                                                         StudentInfo.Add(HeeaderColumns);
@@ -653,21 +653,21 @@ namespace MelviRel.Controllers
                                                         HeeaderColumns.headerText = dataRow[i]["ControlText"].ToString();
                                                         StudentInfo.Add(HeeaderColumns);
                                                     }
-                                                    else if (dataRow[i]["Addon1"].ToString() == Report_Parameters.AddonText1.ToString())
+                                                    else if (dataRow[i]["SettingCode"].ToString() == Report_Parameters.AddonText1.ToString())
                                                     {
                                                         HeeaderColumns.field = "Addon1";
                                                         HeeaderColumns.visible = true;
                                                         HeeaderColumns.headerText = dataRow[i]["ControlText"].ToString();
                                                         StudentInfo.Add(HeeaderColumns);
                                                     }
-                                                    else if (dataRow[i]["Addon2"].ToString() == Report_Parameters.AddonText2.ToString())
+                                                    else if (dataRow[i]["SettingCode"].ToString() == Report_Parameters.AddonText2.ToString())
                                                     {
                                                         HeeaderColumns.field = "Addon2";
                                                         HeeaderColumns.visible = true;
                                                         HeeaderColumns.headerText = dataRow[i]["ControlText"].ToString();
                                                         StudentInfo.Add(HeeaderColumns);
                                                     }
-                                                    else if (dataRow[i]["Addon3"].ToString() == Report_Parameters.AddonText3.ToString())
+                                                    else if (dataRow[i]["SettingCode"].ToString() == Report_Parameters.AddonText3.ToString())
                                                     {
                                                         HeeaderColumns.field = "Addon3";
                                                         HeeaderColumns.visible = true;
@@ -705,6 +705,7 @@ namespace MelviRel.Controllers
                     strCsarializedData = JsonConvert.SerializeObject(dt, Formatting.Indented);
                 }
             }
+            else if (exception != null) strResult = exception.Message.Replace("\\", "");
             CSData.Message = strResult;
             CSData.Data = strCsarializedData;
             return Ok(JsonConvert.SerializeObject(CSData));

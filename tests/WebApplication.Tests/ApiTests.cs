@@ -1,0 +1,99 @@
+using System.Net;
+using System.Net.Http.Headers;
+using Newtonsoft.Json;
+using Newtonsoft.Json.Linq;
+
+namespace WebApplication.Tests;
+
+/// <summary>ReportBuiderApiController routes, called as the pages' scripts call them.</summary>
+[Collection("web")]
+public class ApiTests
+{
+    private readonly WebAppFixture app;
+    public ApiTests(WebAppFixture fixture) { app = fixture; }
+
+    private static List<Dictionary<string, object>> Rows(JObject result) =>
+        JsonConvert.DeserializeObject<List<Dictionary<string, object>>>((string)result["Data"]);
+
+    private static object Control(string sqlQuery) => new { name = "ControlData", value = JsonConvert.SerializeObject(new { SqlQuery = sqlQuery, SourceId = "", ControlDropdownValue = "" }) };
+
+    [Fact]
+    public void CallsWithoutTheApiCredentials_AreRefused()
+    {
+        using var anonymous = new HttpClient { BaseAddress = new Uri(app.BaseUrl) };
+        Assert.Equal(HttpStatusCode.Unauthorized, anonymous.GetAsync("/ReportBuiderApi/PopulateGroup").Result.StatusCode);
+        using var wrong = app.NewApiClient(WebAppFixture.ApiUser, "wrong");
+        Assert.Equal(HttpStatusCode.Unauthorized, wrong.GetAsync("/ReportBuiderApi/PopulateGroup").Result.StatusCode);
+        anonymous.DefaultRequestHeaders.Authorization = new AuthenticationHeaderValue("Basic", "not base64!");
+        Assert.Equal(HttpStatusCode.Unauthorized, anonymous.GetAsync("/ReportBuiderApi/UserActivity").Result.StatusCode);
+    }
+
+    [Fact]
+    public void SqlRoutes_FillPlaceholdersFromTheForm_AndReportQueryErrors()
+    {
+        using var api = app.NewApiClient();
+        var form = new[] { Control("SELECT UnitCode, UnitName FROM Units WHERE UnitGroupId={unitid} ORDER BY UnitId"), new { name = "UnitId", value = "2" } };
+
+        var table = WebAppFixture.Api(api, "GetDataTable", form);
+        Assert.Equal("", (string)table["Message"]);
+        Assert.Equal("D1", Rows(table).Single()["UnitCode"]);
+
+        // GetTextData renames the columns Col0..n.
+        var text = WebAppFixture.Api(api, "GetTextData", form);
+        Assert.Equal(new[] { "Col0", "Col1" }, Rows(text).Single().Keys);
+        Assert.Equal("Dryer D1", Rows(text).Single()["Col1"]);
+
+        var error = WebAppFixture.Api(api, "PopulateDropdown", new[] { Control("SELECT Nothing FROM NoSuchTable") });
+        Assert.Contains("no such table: NoSuchTable", (string)error["Message"]);
+        Assert.Equal("", (string)error["Data"]);
+    }
+
+    [Fact]
+    public void PopulateGroup_GivesTheMenuGroupsOfTheConfigDatabase()
+    {
+        using var api = app.NewApiClient();
+        var rows = Rows(WebAppFixture.Api(api, "PopulateGroup"));
+        Assert.Equal(new[] { "Production", "Utilities", "Batch Reports" }, rows.Select(r => r["GroupName"].ToString()));
+        Assert.All(rows, r => Assert.Equal("/Home/ReportBuilder", r["PageUrl"]));
+        Assert.Equal(1L, rows[2]["ParentGroupId"]);
+    }
+
+    [Fact]
+    public void PopulateShiftTime_EndsANightShiftOnTheNextDay_AndRefusesAMissingShift()
+    {
+        using var api = app.NewApiClient();
+        var result = WebAppFixture.Api(api, "PopulateShiftTime?ShiftTime=22:00%5E06:30&ShifDate=31-12-2026&DTFormat=dd-MM-yyyy&ShiftFormat=yyyy-MM-dd%20HH:mm");
+        var data = JsonConvert.DeserializeObject<Dictionary<string, string>>((string)result["Data"]);
+        Assert.Equal("2026-12-31 22:00", data["ShiftStartDate"]);
+        Assert.Equal("2027-01-01 06:30", data["ShiftEndDate"]);
+
+        result = WebAppFixture.Api(api, "PopulateShiftTime?ShiftTime=&ShifDate=31-12-2026&DTFormat=dd-MM-yyyy&ShiftFormat=HH:mm");
+        Assert.Equal("Shif time Is Null", (string)result["Message"]);
+    }
+
+    [Fact]
+    public void PopulateEsignDomain_ListsDirectoryDomainTrustsAndThisHostLast()
+    {
+        using var api = app.NewApiClient();
+        var rows = Rows(WebAppFixture.Api(api, "PopulateEsignDomain"));
+        Assert.Equal(new[] { "Select Domain", "PLANT", "LAB", Dns.GetHostName() }, rows.Select(r => r["NAME"].ToString()));
+        Assert.Equal("", rows[0]["VALUEID"]);
+    }
+
+    [Fact]
+    public void AuditRoutes_RunTheCustomHooksAndAnswerEmpty()
+    {
+        using var api = app.NewApiClient();
+        var result = WebAppFixture.Api(api, "ManageAuditTrail", new[] { new { name = "hdnPageName", value = "Batch Reports" } });
+        Assert.Equal("", (string)result["Message"]);
+        Assert.Equal(HttpStatusCode.OK, api.GetAsync("/ReportBuiderApi/UserActivity").Result.StatusCode);
+    }
+
+    [Fact]
+    public void PopulateTagsEvents_ForAReportWithoutTags_SaysTheyAreNotConfigured()
+    {
+        using var api = app.NewApiClient();
+        var result = WebAppFixture.Api(api, "PopulateTagsEvents", new[] { new { name = "ReportName", value = "1" }, new { name = "UnitId", value = "1" } });
+        Assert.StartsWith("TAG's HAS BEEN NOT CONFIGURED YET!", (string)result["Message"]);
+    }
+}
