@@ -90,13 +90,12 @@ CREATE TABLE IF NOT EXISTS Source_Config (
     CreatedBy TEXT, CreatedDate TEXT DEFAULT (datetime('now','localtime')), ModifedBy TEXT, ModifedDate TEXT DEFAULT (datetime('now','localtime'))
 );
 
-CREATE TABLE IF NOT EXISTS SQL_Master (
-    SQLID INTEGER PRIMARY KEY AUTOINCREMENT, SQLAlias TEXT, SourceId INTEGER
-);
+-- SQL_Monitoring's source lists: the SQL and OPC sources of Source_Config under the names it reads.
+CREATE VIEW IF NOT EXISTS SQL_Master AS
+    SELECT SourceId AS SQLID, SourceAlias AS SQLAlias, SourceId FROM Source_Config WHERE SourceType = 'SQL';
 
-CREATE TABLE IF NOT EXISTS OPC_Master (
-    OPCId INTEGER PRIMARY KEY AUTOINCREMENT, OPCAlias TEXT, SourceId INTEGER
-);
+CREATE VIEW IF NOT EXISTS OPC_Master AS
+    SELECT SourceId AS OPCId, SourceAlias AS OPCAlias, SourceId FROM Source_Config WHERE SourceType IN ('OPC DA', 'OPC HDA');
 
 CREATE TABLE IF NOT EXISTS Tag_Configuration (
     TagConfigId INTEGER PRIMARY KEY AUTOINCREMENT, SourceId INTEGER, SourceType TEXT, TagGroup TEXT, TagName TEXT,
@@ -256,4 +255,5 @@ INSERT INTO Project_Menu (MenuGroup, MenuName, MenuCommand, UserGroupIds, FormAc
     ('REPORTS', 'REPORT DESIGN', 'Report_Config', '1', 'AEDF'),
     ('REPORTS', 'CONFIGURATION SETTINGS', 'ConfigurationSettings', '1', 'AEDF'),
     ('REPORTS', 'CONFIGURE', 'Configure', '1', 'AEDF'),
+    ('REPORTS', 'REPORT SCREEN SETUP', 'Report_Screen_Setup_Bak', '1', 'AEDF'),
     ('SETUP', 'REPORT MODULE SETUP', 'Report_Module_Setup', '1', 'AEDF');

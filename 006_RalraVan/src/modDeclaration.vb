@@ -83,15 +83,17 @@ Public Module modDeclaration
     Public intToolBarB As Integer
 
     ''' <summary>
-    ''' Returns the running program's version when it is at least strVersion (for example
-    ''' "2.1.0.0"), otherwise an empty string. Callers switch to the newer behaviour on a
-    ''' non-empty result.
+    ''' Returns the application's version, ApplicationSetup.App_DBVersion (for example "2.2.1.0"),
+    ''' when it is at least strVersion (for example "2.1.0.0"), otherwise an empty string. Callers
+    ''' switch to the newer behaviour on a non-empty result; ApplicationSetup_DT must be loaded.
     ''' </summary>
     Public Function CheckApplicationVersion(ByVal strVersion As String) As String
         Dim objAppVersion As Version = Nothing
         Dim objVersion As Version = Nothing
-        If Version.TryParse(Application.ProductVersion.Split("+"c, "-"c)(0), objAppVersion) AndAlso Version.TryParse(strVersion, objVersion) AndAlso objAppVersion >= objVersion Then
-            Return objAppVersion.ToString
+        If ApplicationSetup_DT IsNot Nothing AndAlso ApplicationSetup_DT.Rows.Count > 0 AndAlso ApplicationSetup_DT.Columns.Contains("App_DBVersion") Then
+            If Version.TryParse(ApplicationSetup_DT.Rows(0)("App_DBVersion").ToString, objAppVersion) AndAlso Version.TryParse(strVersion, objVersion) AndAlso objAppVersion >= objVersion Then
+                Return objAppVersion.ToString
+            End If
         End If
         Return String.Empty
     End Function

@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Activation serials. FromBase36 reads a base-36 number. SerialFromKey would give the activation
 ''' key of a module key and machine number; the maker's algorithm is not part of this code, so it
-''' gives no key and every activation key entered is refused (the programs stay unlicensed).
+''' gives a new random value on every call, which no entered or stored key can equal: every
+''' activation key is refused and the programs stay unlicensed.
 ''' </summary>
 Public Module modSerial
 
@@ -17,7 +18,7 @@ Public Module modSerial
     End Function
 
     Public Function SerialFromKey(ByVal lngKey As Long) As String
-        Return String.Empty
+        Return Guid.NewGuid.ToString("N").ToUpper
     End Function
 
 End Module

@@ -124,7 +124,6 @@ Public Class ConfigurationSettings
             columB.DataPropertyName = "GroupId"
             columB.Name = "GroupId"
             ' The id columns stay hidden but carry the keys read on double-click and delete.
-            columB.Width = 0
             columB.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             columB.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             columB.Visible = False
@@ -136,7 +135,6 @@ Public Class ConfigurationSettings
             columB.HeaderText = "SubGroupId"
             columB.DataPropertyName = "SubGroupId"
             columB.Name = "SubGroupId"
-            columB.Width = 0
             columB.Visible = False
             columB.ReadOnly = True
             columB.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -148,7 +146,6 @@ Public Class ConfigurationSettings
             columB.HeaderText = "ControlId"
             columB.DataPropertyName = "ControlId"
             columB.Name = "ControlId"
-            columB.Width = 0
             columB.Visible = False
             columB.ReadOnly = True
             columB.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter

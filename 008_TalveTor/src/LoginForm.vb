@@ -116,7 +116,8 @@ Public Class LoginForm
     End Sub
 
     Private Sub LoginForm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        Application.Exit()
+        ' Application.Exit closes every form, this one too: calling it again from there never ends under Mono.
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick

@@ -21,7 +21,7 @@ Partial Public Class Manual_Source
 
 #Region "SQL"
 
-    Private Sub cmdSQLServer_Click(sender As Object, e As EventArgs)
+    Private Sub cmdSQLServer_Click(sender As Object, e As EventArgs) Handles cmdSQLServer.Click
         Try
 
             ' Cleared before the search, so a failed search leaves the list empty while any typed
@@ -33,7 +33,7 @@ Partial Public Class Manual_Source
             Dim serverTable As DataTable
             ' GetDataSources broadcasts on the network and blocks this thread until replies are
             ' collected. That is why the wait control is shown first and hidden on both paths.
-            serverTable = System.Data.Sql.SqlDataSourceEnumerator.Instance.GetDataSources()
+            serverTable = GetSQLDataSources()
 
             For Each row As DataRow In serverTable.Rows
                 ' When InstanceName equals ServerName, the name alone is listed. Otherwise it is
@@ -52,7 +52,7 @@ Partial Public Class Manual_Source
         End Try
     End Sub
 
-    Private Sub cmdConnectivitySQL_Click(sender As Object, e As EventArgs)
+    Private Sub cmdConnectivitySQL_Click(sender As Object, e As EventArgs) Handles cmdConnectivitySQL.Click
         If cmbSQLServer.Text.Trim = String.Empty Then
             MsgBox("PLEASE ENTER SQL SERVER NAME", MsgBoxStyle.Information)
             cmbSQLServer.Focus()
@@ -171,7 +171,7 @@ Partial Public Class Manual_Source
     'ROUTINE TO UPDATE DATA SOURCE CONFIGURATION
     '****************************************************************************************************************************************
 
-    Private Sub cmdUpdate_Click(sender As Object, e As EventArgs) Handles cmdPFHUpdate.Click, cmdMSAccessUpdate.Click, cmdSQLCSVUpdate.Click
+    Private Sub cmdUpdate_Click(sender As Object, e As EventArgs) Handles cmdPFHUpdate.Click, cmdMSAccessUpdate.Click, cmdSQLCSVUpdate.Click, cmdSQLUpdate.Click, cmdOPCDAUpdate.Click, cmdOPCHDAUpdate.Click
         Dim strQuery As String = String.Empty
         Dim intSelectedIndex As Integer
 
@@ -266,9 +266,9 @@ Partial Public Class Manual_Source
             PopulateConfigType(cmbProficyHistorian, strType)
             cmbProficyHistorian.SelectedIndex = intSelectedIndex
         ElseIf strType.ToString.ToUpper = "OPC DA" Then
-            PopulateConfigType(cmbOPCDAServer, strType)
+            PopulateConfigType(cmbOPCDAHistorian, strType)
         ElseIf strType.ToString.ToUpper = "OPC HDA" Then
-            PopulateConfigType(cmbOPCHDAServer, strType)
+            PopulateConfigType(cmbOPCHDAHistorian, strType)
         ElseIf cmbSourceType.Text.ToString = "SQL_CSV" Then
             PopulateConfigType(cmbSQLCSVSourceConfig, strType)
         End If
@@ -295,7 +295,7 @@ Partial Public Class Manual_Source
     '*************************************************************************************************************************************
 
 
-    Private Sub cmbOPCDAServer_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbOPCDAServer_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbOPCDAServer.SelectedIndexChanged
         If cmbOPCDAServer.SelectedIndex >= 0 Then
             If cmbSourceType.Text = "OPC HDA" Then
                 txtOPCDAServer.Text = "opchda://localhost/" & cmbOPCDAServer.Text
@@ -305,7 +305,7 @@ Partial Public Class Manual_Source
         End If
     End Sub
 
-    Private Sub cmbOPCHDAServer_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbOPCHDAServer_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbOPCHDAServer.SelectedIndexChanged
         If cmbOPCHDAServer.SelectedIndex >= 0 Then
             If cmbSourceType.Text = "OPC HDA" Then
                 txtOPCHDAServer.Text = "opchda://localhost/" & cmbOPCHDAServer.Text
@@ -320,7 +320,7 @@ Partial Public Class Manual_Source
 
 #Region "CHECKING OS AUTHENTICATION"
 
-    Private Sub cmbAuthentication_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbAuthentication_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbAuthentication.SelectedIndexChanged
 
         ' Windows authentication clears and locks the user name and password, so a save in this
         ' mode stores empty credentials.
@@ -340,7 +340,7 @@ Partial Public Class Manual_Source
 
 #Region "CHECKING Manual_Source - SELECTION"
 
-    Private Sub tbMain_Selecting(sender As Object, e As TabControlCancelEventArgs)
+    Private Sub tbMain_Selecting(sender As Object, e As TabControlCancelEventArgs) Handles tbMain.Selecting
         ' The first tab change uses the starting value False and is allowed. Every later change is
         ' cancelled unless checkCancel is set back to False before it.
         e.Cancel = checkCancel
@@ -366,7 +366,7 @@ Partial Public Class Manual_Source
 
     End Sub
 
-    Private Sub cmbProficyHistorian_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbProficyHistorian_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbProficyHistorian.SelectedIndexChanged, cmbOPCDAHistorian.SelectedIndexChanged, cmbOPCHDAHistorian.SelectedIndexChanged
         DisplayProficyHisDetails(strType)
     End Sub
 
@@ -429,7 +429,7 @@ Partial Public Class Manual_Source
             Delay(1)
 
             Dim serverTable As DataTable
-            serverTable = System.Data.Sql.SqlDataSourceEnumerator.Instance.GetDataSources()
+            serverTable = GetSQLDataSources()
 
             For Each row As DataRow In serverTable.Rows
                 ' Same naming rule as the SQL server search. The name is listed alone when it

@@ -20,11 +20,11 @@ Partial Public Class Manual_Source
             cmbSQLCSVDatabase.Items.Clear()
             ' 1433 IS THE SQL SERVER DEFAULT PORT, SO ONLY THE NAME IS USED. ANY OTHER PORT IS
             ' ADDED AFTER A COMMA, E.G. HOST\INST WITH PORT 1500 GIVES HOST\INST,1500. DOUBLED
-            ' BACKSLASHES ARE FOLDED TO ONE FIRST. THE PORT BOX IS SHARED WITH THE SQL TAB.
-            If txtPort.Text = "1433" Then
+            ' BACKSLASHES ARE FOLDED TO ONE FIRST.
+            If txtSQLCSVPort.Text = "1433" Then
                 strServerName = cmbSQLCSVServer.Text.Replace("\\", "\").ToString()
             Else
-                strServerName = cmbSQLCSVServer.Text.Replace("\\", "\").ToString() + "," + txtPort.Text
+                strServerName = cmbSQLCSVServer.Text.Replace("\\", "\").ToString() + "," + txtSQLCSVPort.Text
             End If
             Dim Connect As String
             ' INDEX 0 MEANS WINDOWS AUTHENTICATION, MATCHING THE "W" CODE THAT IS MAPPED TO INDEX
@@ -78,11 +78,10 @@ Partial Public Class Manual_Source
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
-        ' THIS ENDS THE WHOLE APPLICATION, NOT ONLY THIS FORM.
-        Application.Exit()
+        Me.Close()
     End Sub
 
-    Private Sub cmbSQLDatabase_Click(sender As Object, e As EventArgs)
+    Private Sub cmbSQLDatabase_Click(sender As Object, e As EventArgs) Handles cmbSQLDatabase.Click
         If cmbSQLServer.Text = String.Empty Then
             MsgBox("PLEASE SELECT SQL SERVER NAME", vbInformation)
             cmbSQLDatabase.Focus()
@@ -95,7 +94,7 @@ Partial Public Class Manual_Source
             DisplayPleaseWaitControl(frmWait, True)
             Delay(1)
             cmbDatabase.Items.Clear()
-            ' SAME SERVER,PORT RULE AS THE SQL-TO-CSV TAB, USING THE SAME PORT BOX.
+            ' SAME SERVER,PORT RULE AS THE SQL-TO-CSV TAB.
             If txtPort.Text = "1433" Then
                 strServerName = cmbSQLServer.Text.Replace("\\", "\").ToString()
             Else
@@ -131,7 +130,7 @@ Partial Public Class Manual_Source
         End Try
     End Sub
 
-    Private Sub cmdHDAServer_Click(sender As Object, e As EventArgs)
+    Private Sub cmdHDAServer_Click(sender As Object, e As EventArgs) Handles cmdDAServer.Click, cmdHDAServer.Click
         Me.Cursor = Cursors.WaitCursor
         ' MATCHES ON THE COMBO'S DISPLAY TEXT, SO THE ITEM TEXT MUST BE EXACTLY "OPC DA" OR "OPC
         ' HDA". ANY OTHER SOURCE TYPE DOES NOTHING.
@@ -143,7 +142,7 @@ Partial Public Class Manual_Source
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub cmbSourceConfig_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbSourceConfig_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbSQLSourceConfig.SelectedIndexChanged
         DisplaySourceDetails()
     End Sub
 

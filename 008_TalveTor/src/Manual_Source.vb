@@ -8,7 +8,7 @@ Partial Public Class Manual_Source
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub Manual_Source_Load(sender As Object, e As EventArgs)
+    Private Sub Manual_Source_Load(sender As Object, e As EventArgs) Handles Me.Load
         frmWait = AddPleaseWaitControl(Me)
         PopulateSourceType()
         objOPCUA = New clsOPCUA
@@ -47,7 +47,7 @@ Partial Public Class Manual_Source
         End If
     End Sub
 
-    Private Sub cmbSourceType_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbSourceType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbSourceType.SelectedIndexChanged
         Try
 
             checkCancel = False

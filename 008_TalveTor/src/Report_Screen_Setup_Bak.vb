@@ -70,9 +70,9 @@ Public Class Report_Screen_Setup_Bak
                 If strQuery <> "" Then strQuery &= ";"
                 strQuery &= "UPDATE Report_Screen SET SectionText ='" & Replace(strSectionText, "'", "''") & "'"
                 If strSectionType <> "" Then strQuery &= ",SectionType='" & strSectionType & "'"
-                ' The Boolean is concatenated as text, so SectionDisplay is stored as "True" or
+                ' The Boolean is concatenated as quoted text, so SectionDisplay is stored as "True" or
                 ' "False".
-                strQuery &= ",SectionDisplay=" & objCheckBox.Checked & " WHERE ReportType='" & Replace(cmbReportType.SelectedValue.ToString, "'", "''") & "' AND RowNo=" & dtSectionDetail.Rows(intCounter).Item("RowNo") & ""
+                strQuery &= ",SectionDisplay='" & objCheckBox.Checked & "' WHERE ReportType='" & Replace(cmbReportType.SelectedValue.ToString, "'", "''") & "' AND RowNo=" & dtSectionDetail.Rows(intCounter).Item("RowNo") & ""
 
             Next
 

@@ -179,7 +179,7 @@ Partial Public Class SQL_Config
     ''' Index 0 means Windows authentication. The credentials are wiped and locked, and switching
     ''' back to SQL authentication leaves them empty.
     ''' </summary>
-    Private Sub cmbAuthentication_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbAuthentication_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbAuthentication.SelectedIndexChanged
         If cmbAuthentication.SelectedIndex = 0 Then
             txtSQLUserName.Text = String.Empty
             txtSQLPassword.Text = String.Empty
@@ -195,7 +195,7 @@ Partial Public Class SQL_Config
     ''' The timer is switched off first so this runs once. Only the first row of Source_Config is
     ''' used, in table order, and the port is not included in the string built here.
     ''' </summary>
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs)
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Timer1.Enabled = False
         Dim myDataSet As DataSet
         Try
@@ -288,7 +288,7 @@ Partial Public Class SQL_Config
         Return blnFields
 
     End Function
-    Private Sub cmdConnectivitySQL_Click(sender As Object, e As EventArgs)
+    Private Sub cmdConnectivitySQL_Click(sender As Object, e As EventArgs) Handles cmdConnectivitySQL.Click
 
         '' Check all Fieldis Not Empty
         If cmbSQLServer.Text.Trim = String.Empty Then
@@ -334,13 +334,13 @@ Partial Public Class SQL_Config
         End Try
     End Sub
 
-    Private Sub cmdUpdate_Click(sender As Object, e As EventArgs)
+    Private Sub cmdUpdate_Click(sender As Object, e As EventArgs) Handles cmdUpdate.Click
         Dim strQuery As String
         ' Index 0 is stored as "W" and anything else as "S". Single quotes are doubled so the text
         ' stays inside the SQLite string literals.
         strQuery = "Update Source_Config Set SourceAuthentication='" & IIf(cmbAuthentication.SelectedIndex = 0, "W", "S") & _
                                "'," & " SourceServer='" & cmbSQLServer.Text.Trim.Replace("'", "''") & "',SourceDataBase='" & cmbDatabase.Text.Replace("'", "''") & "',SourceUserName='" & txtSQLUserName.Text.Replace("'", "''") _
-                               & "',SourcePassword ='" & txtSQLPassword.Text.Replace("'", "''") & "'," & " SourceAlias= '" & txtSQLAlias.Text.Trim.Replace("'", "''") & "', SourcePort = '" & txtPort.Text.Trim.Replace("'", "''") & "'"
+                               & "',SourcePassword ='" & txtSQLPassword.Text.Replace("'", "''") & "'," & " SourceAlias= '" & txtSQLAlias.Text.Trim.Replace("'", "''") & "', SourcePort = '" & txtPort.Text.Trim.Replace("'", "''") & "' Where SourceId = " & Val(txtRecordId.Text)
         ' The success message appears only when the call returns exactly 1.
         If UpdateSQLLiteTabelQuery(strQuery, strConfigDBName, True) = 1 Then
             MsgBox("RECORD UPDATED SUCESSFULLY", vbInformation)

@@ -39,6 +39,7 @@ Public Class SQL_Monitoring
         txtError.Visible = False
         DisplayPleaseWaitControl(frmWait, True)
         Delay(1)
+        RockWell_DataDisplay()
         DisplayPleaseWaitControl(frmWait, False)
     End Sub
     Private Sub RockWell_DataDisplay()

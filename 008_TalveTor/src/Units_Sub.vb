@@ -229,7 +229,7 @@ Public Class Units_Sub
                 txtSrNo.Text = myDataTable.Rows(0)!UnitSrno & String.Empty
                 txtName.Text = myDataTable.Rows(0)!UnitName & String.Empty
                 txtCode.Text = myDataTable.Rows(0)!UnitCode & String.Empty
-                cmbUnitGroup.SelectedValue = myDataTable.Rows(0)!UnitGroupId & String.Empty
+                cmbUnitGroup.SelectedValue = myDataTable.Rows(0)!UnitGroupId
                 txtUnitDesc.Text = myDataTable.Rows(0)!UnitDesc & ""
                 lblSubUnitId.Text = "Sub Unit Id : " & myDataTable.Rows(0)!SubUnitId & ""
             End If

@@ -215,7 +215,6 @@ Partial Class uc_Reports
         Me.tpUnit.AutoScroll = True
         Me.tpUnit.BackColor = System.Drawing.Color.Transparent
         Me.tpUnit.Controls.Add(Me.chkUnit)
-        Me.tpUnit.ImageKey = "Headder-24.png"
         Me.tpUnit.Location = New System.Drawing.Point(4, 29)
         Me.tpUnit.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.tpUnit.Name = "tpUnit"

@@ -429,7 +429,7 @@ Public Class uc_Reports
                 txtReportId.Text = InsertSQLLiteRecordQuery(strQuery, strConfigDBName, True)
                 If txtReportId.Text <> "0" Then
                     UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Reports", "", ReplaceStr1(txtReportName.Text.Trim()) & " New Record Saved Sucessfully", String.Empty)
-                    Report_Config.cmbReportType_SelectedIndexChanged(Nothing, Nothing)
+                    If TypeOf ParentForm Is Report_Config Then CType(ParentForm, Report_Config).cmbReportType_SelectedIndexChanged(Nothing, Nothing)
                     DisplayPleaseWaitControl(frmWait, False)
                     MsgBox("RECORDS SAVED SUCESSFULLY", vbInformation)
                 End If

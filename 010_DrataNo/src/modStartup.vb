@@ -21,7 +21,7 @@ Public Module modStartup
     ''' <summary>A folder setting, relative to the program's folder unless rooted, ending with a separator.</summary>
     Private Function SettingFolder(ByVal strKey As String) As String
         Dim strFolder As String = ConfigurationManager.AppSettings(strKey) & ""
-        If Not Path.IsPathRooted(strFolder) Then strFolder = Path.Combine(Application.StartupPath, strFolder)
+        If Not Path.IsPathRooted(strFolder) Then strFolder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, strFolder)
         If Not strFolder.EndsWith(Path.DirectorySeparatorChar) Then strFolder &= Path.DirectorySeparatorChar
         Return strFolder
     End Function

@@ -14,6 +14,8 @@ Partial Public Class Configure
             If ValidateOnSave() Then Exit Sub
 
             myDatatable = modSQLite.GetSQLiteDataTable("select c.*,SourceAlias from Configuration_Setting c left join Source_Config s on s.SourceId=c.SourceId where ConfigSettingId=" & (Val(lblControlId.Text).ToString), strConfigDBName, True, Nothing)
+            ' A new control (ControlId 0) has no stored record yet: only an update compares with it.
+            If myDatatable.Rows.Count > 0 Then
             If (myDatatable.Rows(0).Item("JSEvent") & "").ToString.Contains(";") Then
                 strSplitOptions = myDatatable.Rows(0).Item("JSEvent").ToString.Split(";")
                 For i As Integer = 0 To strSplitOptions.Length - 1
@@ -38,6 +40,7 @@ Partial Public Class Configure
             If myDatatable.Rows(0).Item("DisplayControl") & "" = "Y" Then strDisplayControl = "Yes" Else If myDatatable.Rows(0).Item("DisplayControl") & "" = "N" Then strDisplayControl = "No" Else strDisplayControl = "Default"
 
             If myDatatable.Rows(0).Item("ControlType") & "" = "TT" Then strControlType = "TextBox" Else If myDatatable.Rows(0).Item("ControlType") & "" = "TD" Then strControlType = "DropDown" Else If myDatatable.Rows(0).Item("ControlType") & "" = "DT" Then strControlType = "Date" Else If myDatatable.Rows(0).Item("ControlType") & "" = "DTT" Then strControlType = "Date Time" Else If myDatatable.Rows(0).Item("ControlType") & "" = "DTTB" Then strControlType = "Batch Date Time" Else If myDatatable.Rows(0).Item("ControlType") & "" = "TN" Then strControlType = "Numeric" Else If myDatatable.Rows(0).Item("ControlType") & "" = "TDM" Then strControlType = "ListBox" Else If myDatatable.Rows(0).Item("ControlType") & "" = "BTN" Then strControlType = "Button" Else If myDatatable.Rows(0).Item("ControlType") & "" = "LINTS" Then strControlType = "LogInterval" Else If myDatatable.Rows(0).Item("ControlType") & "" = "LINTM" Then strControlType = "LogIntervalMultipe" Else strControlType = ""
+            End If
 
             For Each dgvRow As DataGridViewRow In grdJSEvents.Rows
                 ' Obtain a reference to the Cell of interest.
@@ -67,7 +70,7 @@ Partial Public Class Configure
                 values(" & IIf(Val(lblSubGroupId.Text) <> 0, Val(lblSubGroupId.Text), Val(lblGroupId.Text)) & ",'" & txtSettingGroupCode.Text.Replace("'", "''") & "','" & lblSettingCode.Text & "','" & txtSrNo.Text.Replace("'", "''") & "','" & cmbControlType.SelectedValue & "','" & txtSuffix.Text.Replace("'", "''") & "'
                 ,'" & txtControlText.Text.Replace("'", "''") & "','" & IIf(chkControlValidate.Checked, "Required", "") & "'," & IIf(Val(txtMinValue.Text) = 0, "Null", Val(txtMinValue.Text)) & "," & IIf(Val(txtMaxValue.Text) = 0, "Null", Val(txtMaxValue.Text)) & "," & IIf(Val(txtTextLength.Text) = 0, "Null", Val(txtTextLength.Text)) & "
                 ,'" & txtDropdownValue.Text.Replace("'", "''") & "','" & txtDefaultValue.Text.Replace("'", "''") & "','" & txtNote.Text.Replace("'", "''") & "','" & cmbPopulateOnLoad.SelectedValue & "','" & IIf(cmbDisplayControl.SelectedValue = "0", "Null", cmbDisplayControl.SelectedValue) & "'
-                ,'" & txtSqlQuery.Text.Replace("'", "''") & "',Null," & IIf(Val(cmbSourceId.SelectedValue) = 0, "Null", Val(cmbSourceId.SelectedValue)) & ",'" & strOptions & "','" & IIf(cmbImageClass.SelectedIndex = 0, "", cmbImageClass.SelectedValue) & "','" & cmbDisplayHeader.SelectedValue.ToString & "','" & IIf(chkPartOfFileName.Checked, "Y", "N") & "' ,'" & IIf(chkPartOfFolderName.Checked, "Y", "N") & "')"
+                ,'" & txtSqlQuery.Text.Replace("'", "''") & "','" & txtWebMethod.Text.Replace("'", "''") & "'," & IIf(Val(cmbSourceId.SelectedValue) = 0, "Null", Val(cmbSourceId.SelectedValue)) & ",'" & strOptions & "','" & IIf(cmbImageClass.SelectedIndex = 0, "", cmbImageClass.SelectedValue) & "','" & cmbDisplayHeader.SelectedValue.ToString & "','" & IIf(chkPartOfFileName.Checked, "Y", "N") & "' ,'" & IIf(chkPartOfFolderName.Checked, "Y", "N") & "')"
 
                 If modSQLite.InsertSQLLiteRecordQuery(strQuery, strConfigDBName, True) <> 0 Then
                     UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Configuration Settings", "", strControlText, "Record Inserted")

@@ -329,4 +329,14 @@ Partial Public Class Configure
             grdJSEvents.Rows(e.RowIndex).Cells(3).Value = ""
         End If
     End Sub
+    Private Sub TooltipPartofFileName_Click(sender As Object, e As EventArgs) Handles TooltipPartofFileName.Click
+        TooltipCommonMethods()
+        txtTooltip.Text = "It should be part of FileName while saving report"
+    End Sub
+
+    Private Sub TooltipPartofFolderName_Click(sender As Object, e As EventArgs) Handles TooltipPartofFolderName.Click
+        TooltipCommonMethods()
+        txtTooltip.Text = "It should be part of directory name while saving report"
+    End Sub
+
 End Class

@@ -21,12 +21,12 @@ Public Class MDIParent1
         Me.Controls.Add(mnuMain)
         Me.MainMenuStrip = mnuMain
         Me.Name = "MDIParent1"
-        Me.WindowState = FormWindowState.Maximized
         Me.Size = New Size(1024, 700)
     End Sub
 
     Private Sub MDIParent1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = strApplicationName
+        Me.WindowState = FormWindowState.Maximized
         lblUser.Text = "USER: " & strUserName & " (" & strLoginName & ")"
         BuildMenu()
     End Sub
@@ -95,7 +95,7 @@ Public Class MDIParent1
     End Function
 
     Private Sub MDIParent1_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
-        Application.Exit()
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
     End Sub
 
 End Class

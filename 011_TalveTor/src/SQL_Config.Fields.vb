@@ -55,12 +55,4 @@ Partial Public Class SQL_Config
         InitializeComponent()
     End Sub
 
-    ' Filled minimally so TalveTor builds; the data-source issue writes them.
-    Private Function ValidateSQL() As Boolean
-        Throw New NotImplementedException("ValidateSQL")
-    End Function
-    Private Sub SavePCSSourceProjectId()
-        Throw New NotImplementedException("SavePCSSourceProjectId")
-    End Sub
-
 End Class

@@ -269,7 +269,7 @@ Public Class SubGroups
                 txtSrNo.Text = myDataTable.Rows(0).Item("GroupSrno") & String.Empty
                 txtName.Text = myDataTable.Rows(0).Item("GroupName") & String.Empty
                 txtCode.Text = myDataTable.Rows(0).Item("GroupCode") & String.Empty
-                cmbGroup.SelectedValue = myDataTable.Rows(0).Item("ParentGroupId") & String.Empty
+                cmbGroup.SelectedValue = myDataTable.Rows(0).Item("ParentGroupId")
                 txtUnitDesc.Text = myDataTable.Rows(0).Item("GroupDesc") & ""
                 cmbImageClass.SelectedIndex = cmbImageClass.FindString(myDataTable.Rows(0).Item("Fa_IconClass").ToString())
                 chkPartOfFolderName.Checked = IIf((myDataTable.Rows(0).Item("GRP_Part_of_FolderName") & "") = "Y", True, False)

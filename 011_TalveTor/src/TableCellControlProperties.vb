@@ -425,7 +425,7 @@ Public Class TableCellControlProperties
                         ' The section panel is named "flp" plus the section name. If it is not
                         ' found, the (0) index throws, and the empty Catch lets the saved table
                         ' stand without a flow break.
-                        flpSectionFlowPanel = CType(Report_Config.Controls.Find(FlowSectionPanel, True)(0), FlowLayoutPanel)
+                        flpSectionFlowPanel = CType(frmCurrent.Controls.Find(FlowSectionPanel, True)(0), FlowLayoutPanel)
                         ' Add a flow break to the FlowLayoutPanel
                         flpSectionFlowPanel.SetFlowBreak(objTable, True)
 
@@ -452,7 +452,7 @@ Public Class TableCellControlProperties
         Dim intColumnWidth As Integer = 0
         Dim flpTableFlowPanel As FlowLayoutPanel
         Dim FlowSectionPanel As String = "flp" & ReportSection
-        flpTableFlowPanel = CType(Report_Config.Controls.Find(FlowSectionPanel, True)(0), FlowLayoutPanel)
+        flpTableFlowPanel = CType(frmCurrent.Controls.Find(FlowSectionPanel, True)(0), FlowLayoutPanel)
         ' Padding is stored as "Left,Top,Right,Bottom". For example, Padding(2, 0, 2, 0) is stored
         ' as "2,0,2,0", and the constructor of CellControlProperties splits it back in the same
         ' order.
@@ -500,7 +500,7 @@ Public Class TableCellControlProperties
             objTable.RowStyles(RowNo).SizeType = SizeType.Absolute
             objTable.RowStyles(RowNo).Height = 75
             objTable.ColumnStyles(ColumnNo).Width = objCellControlProperties.CellWidth
-            AddHandler flpFlowLayoutPanel.MouseDown, AddressOf Report_Config.ControlMouseDown
+            AddHandler flpFlowLayoutPanel.MouseDown, AddressOf CType(frmCurrent, Report_Config).ControlMouseDown
             objTable.Controls.Add(flpFlowLayoutPanel, ColumnNo, RowNo)
             flpFlowLayoutPanel.Height = objTable.Height - 10
 
@@ -562,7 +562,7 @@ Public Class TableCellControlProperties
         Dim intColumnWidth As Integer = 0
         Dim flpTableFlowPanel As FlowLayoutPanel
         Dim FlowSectionPanel As String = "flp" & ReportSection
-        flpTableFlowPanel = CType(Report_Config.Controls.Find(FlowSectionPanel, True)(0), FlowLayoutPanel)
+        flpTableFlowPanel = CType(frmCurrent.Controls.Find(FlowSectionPanel, True)(0), FlowLayoutPanel)
         strCellPadding = objCellControlProperties.CellPadding.Left
         strCellPadding = strCellPadding & "," & objCellControlProperties.CellPadding.Top
         strCellPadding = strCellPadding & "," & objCellControlProperties.CellPadding.Right
@@ -641,7 +641,7 @@ Public Class TableCellControlProperties
                     ' shows something in the designer.
                     lblLabel.Text = GetControlType(objCellControlProperties.ControlType)
                 End If
-                AddHandler lblLabel.MouseDown, AddressOf Report_Config.ControlMouseDown
+                AddHandler lblLabel.MouseDown, AddressOf CType(frmCurrent, Report_Config).ControlMouseDown
 
                 'Add Controls to Table
                 objPanel.Controls.Add(lblLabel)
@@ -673,7 +673,7 @@ Public Class TableCellControlProperties
 
                     ' The UnitId IS NULL filter limits this update to the tags row that has no
                     ' unit assigned. Rows tied to a unit are left as they are.
-                    strQuery = strQuery & " WHERE ControlTagId=" & ControlId & " AND UnitId IS NULL"
+                    strQuery = strQuery & " WHERE ControlId=" & ControlId & " AND UnitId IS NULL"
                     UpdateSQLLiteTabelQuery(strQuery, strConfigDBName, True)
                 End If
 

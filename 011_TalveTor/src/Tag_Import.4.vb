@@ -153,9 +153,6 @@ Partial Public Class Tag_Import
             strAction = cmbAction.SelectedIndex.ToString
             strExcelFilePath = txtExcelFilePath.Text
             BackgroundWorker1.RunWorkerAsync()
-
-            ' This is recorded as soon as the worker is started, not when it finishes.
-            UpdateUserAuditTrail(intUserId, strLoginName, strUserName, cmbAction.Text, "", ReplaceStr1(cmbSource.Text.Trim) & " Import Data Successfully", String.Empty)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information)
             cmdProcessFile.Enabled = True

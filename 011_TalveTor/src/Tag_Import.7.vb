@@ -133,7 +133,7 @@ Partial Public Class Tag_Import
                         End If
                     Else
                         strQuery = "Select TagConfigID From Tag_Configuration Where TagConfigID = " & MyExcelDataTable.Rows(r).Item(0)
-                        MyTempDataTable = GetSQLDataTable(strQuery, strConfigDBName, False, Nothing)
+                        MyTempDataTable = GetSQLiteDataTable(strQuery, strConfigDBName, False, Nothing)
                         If MyTempDataTable IsNot Nothing AndAlso MyTempDataTable.Rows.Count = 0 Then
                             MyExcelDataTable.Rows(r)("ImportError") = "Invalid Tag Config Id"
                             MyErrorDataTable.ImportRow(MyExcelDataTable.Rows(r))

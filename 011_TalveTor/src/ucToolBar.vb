@@ -47,6 +47,7 @@ Public Class ucToolBar
             Me.Controls.Add(objButton)
         Next
         Me.Name = "ucToolBar"
+        Me.Anchor = AnchorStyles.Top Or AnchorStyles.Right
         Me.Size = New Size(intLeft, 30)
         Me.BackColor = Color.FromArgb(intToolBarR, intToolBarG, intToolBarB)
         SaveValidate()

@@ -19,7 +19,6 @@ Partial Public Class uc_Graph
             ' not generated.
             objCol.DataPropertyName = "GraphTagId"
             objCol.Name = "GraphTagId"
-            objCol.Width = 0
             objCol.Visible = False
             grdGraphReportsTags.Columns.Add(objCol)
 
@@ -27,7 +26,6 @@ Partial Public Class uc_Graph
             objCol.HeaderText = "TagConfigId"
             objCol.DataPropertyName = "TagConfigId"
             objCol.Name = "TagConfigId"
-            objCol.Width = 0
             objCol.Visible = False
             grdGraphReportsTags.Columns.Add(objCol)
 

@@ -250,8 +250,7 @@ public partial class Report_Generation
         bool blnReplaceFormula = false;
         string strTableId = "Table Id: -" + Table_DR["TableId"].ToString() + ", SrNo: -" + Table_DR["TableSrNo"].ToString() + ", RowNo: -" + RowIndex.ToString() + ", ColNo: -" + ColIndex.ToString() + ", RecordNo: -" + RecordIndex.ToString();
 
-        // These arrays are sized from the control count of the previous call, since the count is
-        // refreshed only further down.
+        // These arrays are sized again below, once this cell's control count is known.
         string[] ReplaceFontConditionFormula = new string[PDF_Cell_CellControlsCount];
         string[] ReplaceColorConditionFormula = new string[PDF_Cell_CellControlsCount];
         string[] ReplaceTextConditionFormula = new string[PDF_Cell_CellControlsCount];
@@ -278,6 +277,7 @@ public partial class Report_Generation
                 PDF_Cell_Tags_DRS = ((DataTable)Table_Settings_Control_Tag_DRS[ColIndex]).Select();
                 // The control count is set here per column. The loop below depends on it.
                 PDF_Cell_CellControlsCount = PDF_Cell_Tags_DRS.Length;
+                ReplaceFontConditionFormula = new string[PDF_Cell_CellControlsCount]; ReplaceColorConditionFormula = new string[PDF_Cell_CellControlsCount]; ReplaceTextConditionFormula = new string[PDF_Cell_CellControlsCount];
             }
             if (Table_Settings_ControlType != null)
                 PDF_Cell_ControlType = (int[])Table_Settings_ControlType[ColIndex];

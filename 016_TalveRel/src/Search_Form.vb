@@ -142,6 +142,10 @@ Public Class Search_Form
         If UpdateSQLLiteTabelQuery(strDeleteQuery & lngId, strConfigDBName, True) = 1 Then SearchRecords()
     End Sub
 
+    Private Sub Search_Form_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        Timer1.Enabled = False
+    End Sub
+
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Me.Close()
     End Sub

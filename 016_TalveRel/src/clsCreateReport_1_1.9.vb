@@ -44,6 +44,7 @@ Partial Public Class clsCreateReport_1_1
                 UpdateProgressBar(-1, 100, objBackGroundWorker)
                 Dim MySourceTable As DataTable = GetSourceRawDataTable(MyTempDataTable.Rows(0)("SourceType").ToString, strFromDateTime, strToDateTime, strSourceError)
                 If Not MySourceTable Is Nothing Then
+                    If Not MySourceTable.DataSet Is Nothing Then MySourceTable = MySourceTable.Copy
                     MySourceTable.TableName = strSourceId
                     MySourceDataSet.Tables.Add(MySourceTable)
                 End If

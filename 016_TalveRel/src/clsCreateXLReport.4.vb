@@ -76,7 +76,7 @@ Partial Public Class clsCreateXLReport
                     If MyControlDataRow("ControlFormat") > 0 Then
                         ' Rounding then formatting means 3.14159 with ControlFormat 2 shows
                         ' "3.14".
-                        strLabelText = Math.Round(CDbl(strLabelText), MyControlDataRow("ControlFormat"))
+                        strLabelText = Math.Round(CDbl(strLabelText), CInt(MyControlDataRow("ControlFormat")))
                     End If
                     strLabelText = FormatNumber(strLabelText, MyControlDataRow("ControlFormat"))
                 ElseIf IsDate(strLabelText) = True And MyControlDataRow("TagType") = "S" Then
@@ -207,7 +207,7 @@ Partial Public Class clsCreateXLReport
                         ' and formats above 6 leave the value unformatted.
                         If IsNumeric(strLabelText) = True And MyControlDataRow("TagType") = "N" Then
                             If MyControlDataRow("ControlFormat") > 0 AndAlso MyControlDataRow("ControlFormat") < 4 Then
-                                strLabelText = Math.Round(CDbl(strLabelText), MyControlDataRow("ControlFormat"))
+                                strLabelText = Math.Round(CDbl(strLabelText), CInt(MyControlDataRow("ControlFormat")))
                                 strLabelText = FormatNumber(strLabelText, MyControlDataRow("ControlFormat"))
                             ElseIf MyControlDataRow("ControlFormat") > 3 Then
                                 If MyControlDataRow("ControlFormat") = 4 Then
@@ -254,7 +254,7 @@ Partial Public Class clsCreateXLReport
                         If IsNumeric(strLabelText) = True Then
                             If MyControlDataRow("ControlFormat") <> String.Empty Then
                                 If MyControlDataRow("ControlFormat") > 0 Then
-                                    strLabelText = Math.Round(CDbl(strLabelText), MyControlDataRow("ControlFormat"))
+                                    strLabelText = Math.Round(CDbl(strLabelText), CInt(MyControlDataRow("ControlFormat")))
                                 End If
                                 strLabelText = FormatNumber(strLabelText, MyControlDataRow("ControlFormat"))
                             End If

@@ -47,6 +47,23 @@ Public Class clsOPCDA
         End Try
     End Sub
 
+    ''' <summary>The item ids of the server's leaves (TalveTor's tag screen picks tags from them).</summary>
+    Public Function BrowseTags(ByVal strServerName As String, ByVal strNode As String) As List(Of String)
+        Dim lstTags As New List(Of String)
+        Dim objServer As GBDAAutomation.OPCServer = ConnectOPCServer(strServerName, strNode, True)
+        If objServer Is Nothing Then Return lstTags
+        Try
+            Dim objBrowser As GBDAAutomation.OPCBrowser = objServer.CreateBrowser()
+            objBrowser.ShowLeafs(True)
+            For Each strLeaf As String In objBrowser
+                lstTags.Add(objBrowser.GetItemID(strLeaf))
+            Next
+        Finally
+            DisconnectOPCServer(objServer)
+        End Try
+        Return lstTags
+    End Function
+
     Public Sub PopulateOPCServer(ByVal cmbServer As ComboBox, ByVal strNode As String)
         cmbServer.Items.Clear()
         For Each strServer As String In New GBDAAutomation.OPCServer().GetOPCServers(strNode)

@@ -74,6 +74,24 @@ Public Class clsOPCHDA
         End Try
     End Sub
 
+    ''' <summary>The item names the server offers at its browse root (TalveTor's tag screen picks tags from them).</summary>
+    Public Function BrowseTags(ByVal strServerName As String) As List(Of String)
+        Dim lstTags As New List(Of String)
+        Dim objServer As Opc.Hda.Server = ConnectOPCServer(strServerName, True)
+        If objServer Is Nothing Then Return lstTags
+        Try
+            Dim objResults() As Opc.ResultID = Nothing
+            Using objBrowser As Opc.Hda.IBrowser = objServer.CreateBrowser(Nothing, objResults)
+                For Each objElement As Opc.Hda.BrowseElement In objBrowser.Browse(Nothing)
+                    If objElement.IsItem Then lstTags.Add(objElement.ItemName)
+                Next
+            End Using
+        Finally
+            DisconnectOPCServer(objServer)
+        End Try
+        Return lstTags
+    End Function
+
     Public Sub PopulateOPCServer(ByVal cmbServer As ComboBox, Optional ByVal strNode As String = "")
         cmbServer.Items.Clear()
         For Each strServer In Opc.Hda.Server.GetAvailableServers()

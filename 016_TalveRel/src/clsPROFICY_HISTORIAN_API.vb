@@ -54,6 +54,17 @@ Public Class clsPROFICY_HISTORIAN_API
         Return MyDataTable
     End Function
 
+    ''' <summary>The names of the server's tags matching strMask (* = any text), for TalveTor's tag screen.</summary>
+    Public Function BrowseTags(ByVal strServer As String, ByVal strUserName As String, ByVal strPassword As String, ByVal strMask As String) As List(Of String)
+        Dim intHandle As Integer = ConnectPROFICY_HISTORIANServer(strServer, strUserName, strPassword, True)
+        If intHandle <= 0 Then Return New List(Of String)
+        Try
+            Return HistorianConnection.BrowseTags(intHandle, strMask)
+        Finally
+            DisConnectPROFICY_HISTORIANServer(strServer, True)
+        End Try
+    End Function
+
     Public Sub DisConnectPROFICY_HISTORIANServer(ByVal strServer As String, ByVal blnShowMessage As Boolean, Optional ByRef OutEx As Exception = Nothing)
         Try
             HistorianConnection.Disconnect(strServer)

@@ -215,7 +215,7 @@ Partial Public Class clsiTextSharpClass
                             Try
                                 strTempString = objEvalProvider.Eval(strTempString)
                                 If IsNumeric(strTempString) Then
-                                    If MyControlTagDataTable.Rows(0)("ControlFormat") > 0 Then strTempString = Math.Round(CDbl(strTempString), MyControlTagDataTable.Rows(0)("ControlFormat"))
+                                    If MyControlTagDataTable.Rows(0)("ControlFormat") > 0 Then strTempString = Math.Round(CDbl(strTempString), CInt(MyControlTagDataTable.Rows(0)("ControlFormat")))
                                     strLabelText = FormatNumber(strTempString, MyControlTagDataTable.Rows(0)("ControlFormat"), TriState.UseDefault, TriState.UseDefault, TriState.False)
                                 End If
                             Catch
@@ -230,7 +230,7 @@ Partial Public Class clsiTextSharpClass
                                 ' but "2.76" with format 5. Any other value goes to FormatNumber
                                 ' as a digit count.
                                 If MyControlTagDataTable.Rows(0)("ControlFormat") > 0 AndAlso MyControlTagDataTable.Rows(0)("ControlFormat") < 4 Then
-                                    strLabelText = Math.Round(CDbl(strLabelText), MyControlTagDataTable.Rows(0)("ControlFormat"))
+                                    strLabelText = Math.Round(CDbl(strLabelText), CInt(MyControlTagDataTable.Rows(0)("ControlFormat")))
                                     strLabelText = FormatNumber(strLabelText, MyControlTagDataTable.Rows(0)("ControlFormat"), TriState.UseDefault, TriState.UseDefault, TriState.False)
                                 ElseIf MyControlTagDataTable.Rows(0)("ControlFormat") > 3 Then
                                     If MyControlTagDataTable.Rows(0)("ControlFormat") = 4 Then

@@ -23,6 +23,12 @@ namespace GBDAAutomation
 
         public object GetOPCServers(object node = null) => HistorianStore.Servers().ToArray();
 
+        public OPCBrowser CreateBrowser()
+        {
+            if (!IsConnected) throw new InvalidOperationException("Server is not connected.");
+            return new OPCBrowser(HistorianStore.Tags(ServerName));
+        }
+
         // Returns False when the item is unknown.
         public bool ReadItem(string itemId, out object value, out string quality, out DateTime timestamp)
         {
@@ -31,5 +37,16 @@ namespace GBDAAutomation
             value = s?.Value; quality = s?.Quality ?? "Bad"; timestamp = s?.Timestamp ?? DateTime.Now;
             return s != null;
         }
+    }
+
+    // The leaves of the server's (flat) address space; the item id of a leaf is its name.
+    public class OPCBrowser : System.Collections.IEnumerable
+    {
+        readonly System.Collections.Generic.List<string> leaves;
+        internal OPCBrowser(System.Collections.Generic.List<string> leaves) { this.leaves = leaves; }
+        public int Count => leaves.Count;
+        public void ShowLeafs(bool flat = false) { }
+        public string GetItemID(string leaf) => leaf;
+        public System.Collections.IEnumerator GetEnumerator() => leaves.GetEnumerator();
     }
 }

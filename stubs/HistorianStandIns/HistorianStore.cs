@@ -59,6 +59,10 @@ namespace HistorianStandIn
         public static HistorianSample Last(string server, string tag)
             => All(server).Where(s => string.Equals(s.Tag, tag, StringComparison.OrdinalIgnoreCase)).OrderBy(s => s.Timestamp).LastOrDefault();
 
+        // The distinct tag names the server holds, in name order (what a browse of the server lists).
+        public static List<string> Tags(string server)
+            => All(server).Select(s => s.Tag).Distinct(StringComparer.OrdinalIgnoreCase).OrderBy(t => t, StringComparer.OrdinalIgnoreCase).ToList();
+
         public static bool HasTag(string server, string tag)
             => All(server).Any(s => string.Equals(s.Tag, tag, StringComparison.OrdinalIgnoreCase));
 

@@ -85,6 +85,32 @@ namespace Opc.Hda
 
     public class ServerStatus { }
 
+    public class BrowseFilter { }
+
+    public class BrowseElement
+    {
+        public string Name { get; set; }
+        public string ItemName { get; set; }
+        public bool IsItem { get; set; }
+        public bool HasChildren { get; set; }
+    }
+
+    public interface IBrowser : IDisposable
+    {
+        BrowseElement[] Browse(ItemIdentifier itemID);
+    }
+
+    // The server's address space is flat: browsing its root lists every item.
+    class Browser : IBrowser
+    {
+        readonly string server;
+        public Browser(string server) { this.server = server; }
+        public BrowseElement[] Browse(ItemIdentifier itemID)
+            => itemID != null && !string.IsNullOrEmpty(itemID.ItemName) ? new BrowseElement[0]
+               : HistorianStore.Tags(server).Select(t => new BrowseElement { Name = t, ItemName = t, IsItem = true }).ToArray();
+        public void Dispose() { }
+    }
+
     public class Server : IDisposable
     {
         readonly List<ItemIdentifier> items = new List<ItemIdentifier>();
@@ -105,6 +131,13 @@ namespace Opc.Hda
         public void Dispose() => Disconnect();
 
         public ItemIdentifier[] Items => items.ToArray();
+
+        public IBrowser CreateBrowser(BrowseFilter[] filters, out ResultID[] results)
+        {
+            if (!IsConnected) throw new InvalidOperationException("Server is not connected.");
+            results = (filters ?? new BrowseFilter[0]).Select(f => ResultID.S_OK).ToArray();
+            return new Browser(Name);
+        }
 
         public IdentifiedResult[] CreateItems(ItemIdentifier[] ids)
         {

@@ -30,6 +30,15 @@ namespace Proficy.Historian.ClientAccess.API
             lock (open) { foreach (var k in new List<int>(open.Keys)) if (string.Equals(open[k], server, StringComparison.OrdinalIgnoreCase)) open.Remove(k); }
         }
 
+        // Names of the tags of the connected server that match the mask (* = any text).
+        public static List<string> BrowseTags(int handle, string mask)
+        {
+            string server;
+            lock (open) { if (!open.TryGetValue(handle, out server)) throw new InvalidOperationException("Not connected."); }
+            var pattern = "^" + System.Text.RegularExpressions.Regex.Escape(string.IsNullOrEmpty(mask) ? "*" : mask).Replace("\\*", ".*") + "$";
+            return HistorianStore.Tags(server).FindAll(t => System.Text.RegularExpressions.Regex.IsMatch(t, pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase));
+        }
+
         public static List<HistorianSampleRow> ReadRaw(int handle, string tag, DateTime from, DateTime to)
         {
             string server;

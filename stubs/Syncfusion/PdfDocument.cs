@@ -85,7 +85,7 @@ namespace Syncfusion.Pdf
     {
         private readonly PdfSection section;
         internal PdfSectionPageCollection(PdfSection section) { this.section = section; }
-        public new PdfPage Add() { var p = new PdfPage(section); base.Add(p); return p; }
+        public PdfPage Add() { var p = new PdfPage(section); base.Add(p); return p; }
     }
     public class PdfSection
     {
@@ -98,7 +98,7 @@ namespace Syncfusion.Pdf
     {
         private readonly PdfDocument document;
         internal PdfSectionCollection(PdfDocument document) { this.document = document; }
-        public new PdfSection Add() { var s = new PdfSection(document); base.Add(s); return s; }
+        public PdfSection Add() { var s = new PdfSection(document); base.Add(s); return s; }
     }
     public class PdfDocumentPageCollection
     {

@@ -50,7 +50,7 @@ namespace Syncfusion.Pdf.Grid
     }
     public class PdfGridColumnCollection : List<PdfGridColumn>
     {
-        public new PdfGridColumn Add() { var c = new PdfGridColumn(); base.Add(c); return c; }
+        public PdfGridColumn Add() { var c = new PdfGridColumn(); base.Add(c); return c; }
         public void Add(int count) { for (int i = 0; i < count; i++) Add(); }
     }
     public class PdfGridCell
@@ -99,7 +99,7 @@ namespace Syncfusion.Pdf.Grid
     {
         private readonly PdfGrid grid;
         internal PdfGridRowCollection(PdfGrid grid) { this.grid = grid; }
-        public new PdfGridRow Add() { var r = new PdfGridRow(grid); base.Add(r); return r; }
+        public PdfGridRow Add() { var r = new PdfGridRow(grid); base.Add(r); return r; }
     }
     public class PdfGridHeaderCollection : List<PdfGridRow>
     {
@@ -151,8 +151,10 @@ namespace Syncfusion.Pdf.Grid
             internal PdfGrid Grid; internal PdfGridCell Cell; internal int RowIndex;
             public void CellLayout(iTextPdf.PdfPCell cell, iText.Rectangle position, iTextPdf.PdfContentByte[] canvases)
             {
-                var ctx = RenderContext.Current;
-                if (ctx == null) return;
+                var page = RenderContext.Current;
+                if (page == null) return;
+                // what the handlers draw goes on the table's text layer, above the cell backgrounds
+                var ctx = new RenderContext { Canvas = canvases[iTextPdf.PdfPTable.TEXTCANVAS], PageHeight = page.PageHeight, PageNumber = page.PageNumber, PageCount = page.PageCount };
                 var bounds = new RectangleF(position.Left, ctx.PageHeight - position.Top, position.Width, position.Height);
                 var img = Cell.Style.BackgroundImage;
                 if (img != null)
@@ -238,6 +240,7 @@ namespace Syncfusion.Pdf.Grid
             pc.Rowspan = rowspan;
             pc.PaddingLeft = pad.Left; pc.PaddingRight = pad.Right; pc.PaddingTop = pad.Top; pc.PaddingBottom = pad.Bottom;
             pc.UseAscender = true;
+            pc.UseDescender = true;
             var bg = st.BackgroundBrush ?? row.Style?.BackgroundBrush ?? Style?.BackgroundBrush;
             if (bg != null && !bg.BrushColor.IsTransparent) pc.BackgroundColor = bg.BrushColor.ToBase();
             var b = st.Borders ?? new PdfBorders();

@@ -1,10 +1,6 @@
 Imports System.Configuration
 Imports System.Data.SQLite
 
-' Mono's configuration system is not safe to load from parallel test collections (the settings then read as
-' Nothing), so the tests of this assembly run one after another.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Makes the config database once for the tests, the way the programs start: folder, file name and
 ''' password come from the settings (App.config), and the file is made from Database/ConfigDB.sql.
@@ -12,10 +8,13 @@ Imports System.Data.SQLite
 Public Class ConfigDatabase
 
     Public Sub New()
-        Dim strFolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ConfigurationManager.AppSettings("ConfigDBPath"))
+        ' The settings file is opened by name: under Mono the test host's own configuration does not
+        ' always hold this assembly's appSettings.
+        Dim objSettings As KeyValueConfigurationCollection = ConfigurationManager.OpenExeConfiguration(GetType(ConfigDatabase).Assembly.Location).AppSettings.Settings
+        Dim strFolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, objSettings("ConfigDBPath").Value)
         strDBPath = strFolder & Path.DirectorySeparatorChar
-        strConfigDBName = ConfigurationManager.AppSettings("ConfigDBName")
-        strDBPassword = ConfigurationManager.AppSettings("ConfigDBPassword")
+        strConfigDBName = objSettings("ConfigDBName").Value
+        strDBPassword = objSettings("ConfigDBPassword").Value
         If File.Exists(strDBPath & strConfigDBName) Then File.Delete(strDBPath & strConfigDBName)
         Directory.CreateDirectory(strFolder)
         Using objConn As New SQLiteConnection("data source =" & strDBPath & strConfigDBName & ";Password =" & strDBPassword)

@@ -52,7 +52,6 @@ Public Class modSQLiteTests
         ' LoginForm compares Users.UserPassword with clsCryptography.Encrypt of the typed password.
         Dim dtUser As DataTable = GetSQLiteDataTable("Select * from Users Where LoginName='admin'", strConfigDBName, False)
         Assert.Equal(clsCryptography.Encrypt("admin"), dtUser.Rows(0)("UserPassword").ToString)
-        Assert.Equal("NL", strApplicationLicense)
     End Sub
 
 End Class

@@ -46,4 +46,78 @@ Public Class ReportEngineTests
         Assert.Contains("1.75", strText)
     End Sub
 
+    <Fact>
+    Public Sub XlsReportHoldsTheSameValues()
+        Dim lngReportId = DesignLogReport("Reactor Log XLS", "XLS")
+        Dim strFile = objFixture.RunReport(lngReportId, ReportFixture.LogDay.AddHours(10), ReportFixture.LogDay.AddHours(10).AddMinutes(2))
+
+        Assert.EndsWith(".xlsx", strFile)
+        Dim lstValues As New List(Of String)
+        Using wb As New ClosedXML.Excel.XLWorkbook(strFile)
+            For Each objCell In wb.Worksheet("Sheet1").CellsUsed()
+                lstValues.Add(objCell.GetFormattedString())
+            Next
+        End Using
+        Dim strCells = String.Join("|", lstValues)
+        Assert.Contains("Reactor R-101", strCells)
+        Assert.Contains("Temperature", strCells)
+        ' The workbook keeps the values as numbers: 21.50 reads back as 21.5.
+        Assert.Contains("|21.5|1.25|", strCells)
+        Assert.Contains("|22.75|1.5|", strCells)
+        Assert.Contains("|24.25|1.75", strCells)
+    End Sub
+
+    <Fact>
+    Public Sub LineChartOfTwoTagsIsDrawnIntoThePdf()
+        Dim lngReportId = objFixture.AddReport("Reactor Trend", "PDF")
+        Dim lngTable = objFixture.AddTable(lngReportId, "DS", 1, "STD", 1, 1)
+        objFixture.AddGraphCell(lngReportId, lngTable, "L", objFixture.lngTagTT101, objFixture.lngTagPT201)
+        Dim strPdf = objFixture.RunReport(lngReportId, ReportFixture.LogDay.AddHours(10), ReportFixture.LogDay.AddHours(10).AddMinutes(2))
+
+        Dim lstImages = ReportFixture.PdfImages(strPdf)
+        Assert.Single(lstImages)
+        Dim intSize = lstImages(0).Split(" "c).Select(Function(v) CInt(v)).ToArray()
+        Assert.True(intSize(0) > 300 AndAlso intSize(1) > 150, lstImages(0))
+    End Sub
+
+    <Fact>
+    Public Sub UnlicensedPdfCarriesTheDemoWatermark()
+        Assert.Equal("NL", strApplicationLicense)
+        Dim lngReportId = DesignLogReport("Reactor Log Demo", "PDF")
+        Dim strPdf = objFixture.RunReport(lngReportId, ReportFixture.LogDay.AddHours(10), ReportFixture.LogDay.AddHours(10).AddMinutes(2))
+
+        Assert.Contains("DEMOAPPPLICATION", ReportFixture.PdfText(strPdf, True))
+    End Sub
+
+    <Fact>
+    Public Sub PeriodWithoutRowsGivesTheEmptyTableNotACrash()
+        Dim lngReportId = DesignLogReport("Reactor Log Empty", "PDF")
+        Dim strPdf = objFixture.RunReport(lngReportId, ReportFixture.LogDay.AddHours(20), ReportFixture.LogDay.AddHours(21))
+
+        Dim strText = ReportFixture.PdfText(strPdf)
+        Assert.Contains("Temperature", strText)
+        Assert.DoesNotContain("21.50", strText)
+    End Sub
+
+    <Fact>
+    Public Sub OpcHdaSourceGivesValuesAtTheLogInterval()
+        ' An OPC HDA source (stubs/HistorianStandIns): samples at 10:00 and 10:02, read at the one-minute log interval.
+        Dim strServer = "opchda://localhost/Plant" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        HistorianStandIn.HistorianStore.Write(strServer, "Line1.Flow", ReportFixture.LogDay.AddHours(10), 20.0)
+        HistorianStandIn.HistorianStore.Write(strServer, "Line1.Flow", ReportFixture.LogDay.AddHours(10).AddMinutes(2), 24.0)
+        Dim lngSourceId = InsertSQLLiteRecordQuery("INSERT INTO Source_Config (SourceType,SourceAlias,SourceServer,TableType,CustomQuery) VALUES ('OPC HDA','Plant HDA','" & strServer & "','','')", strConfigDBName, False)
+        Dim lngTag = InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId,SourceType,TagName,TagPath,TagId) VALUES (" & lngSourceId & ",'OPC HDA','Line 1 flow','Line1.Flow','')", strConfigDBName, False)
+        Dim lngReportId = objFixture.AddReport("Line Flow", "PDF")
+        Dim lngTable = objFixture.AddTable(lngReportId, "DS", 1, "DAT", 2, 2)
+        objFixture.AddCell(lngReportId, lngTable, 0, 0, 50, Control_Type.TextLabel, "Time")
+        objFixture.AddCell(lngReportId, lngTable, 0, 1, 50, Control_Type.TextLabel, "Flow")
+        objFixture.AddCell(lngReportId, lngTable, 1, 0, 50, Control_Type.LogDateTime, "", 0, "HH:mm")
+        objFixture.AddCell(lngReportId, lngTable, 1, 1, 50, Control_Type.ReportTag, "", lngTag, "1")
+
+        Dim strText = ReportFixture.PdfText(objFixture.RunReport(lngReportId, ReportFixture.LogDay.AddHours(10), ReportFixture.LogDay.AddHours(10).AddMinutes(2)))
+        Assert.Matches("10:00\s+20\.0", strText)
+        Assert.Matches("10:01\s+22\.0", strText)
+        Assert.Matches("10:02\s+24\.0", strText)
+    End Sub
+
 End Class

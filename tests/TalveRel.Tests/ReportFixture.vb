@@ -83,6 +83,21 @@ Public Class ReportFixture
                                         lngControlId & "," & lngReportId & "," & lngTagConfigId & ",'" & IIf(lngTagConfigId > 0, "N", "S") & "'," & intRow & "," & intCol & ",'" & strText & "','#000000','Arial, 9pt','" & strFormat & "','1'," & CInt(intDataPosition) & ",'','','','')", strConfigDBName, False)
     End Function
 
+    ''' <summary>A chart control (GraphType "L" line, "B" bar) with one series per tag, as uc_Graph saves it.</summary>
+    Public Sub AddGraphCell(ByVal lngReportId As Long, ByVal lngTableId As Long, ByVal strGraphType As String, ByVal ParamArray lngTagConfigIds() As Long)
+        Dim lngControlTagId = AddCell(lngReportId, lngTableId, 0, 0, 100, Control_Type.Graph, "", 0, "HH:mm")
+        UpdateSQLLiteTabelQuery("UPDATE Reports_Tables_Cells SET CellHeight=220 WHERE CellId=(SELECT CellId FROM Reports_Tables_Cells_Controls RTCC INNER JOIN Reports_Tables_Cells_Controls_Tags RTCCT ON RTCCT.ControlId=RTCC.ControlId WHERE ControlTagId=" & lngControlTagId & ")", strConfigDBName, False)
+        UpdateSQLLiteTabelQuery("UPDATE Reports_Tables_Cells_Controls_Tags SET GraphType='" & strGraphType & "', GraphTitle='Reactor trend', Display_Legends='1', LegendFont='Arial, 8pt', LegendTextColor='#000000', Legend_Alignment='0', Legend_Border_Width=1, Ledgend_Border_Color='#000000', Legend_Display_Position='0'," &
+                                "Axis_X_Title='Time', Axis_X_Title_Font='Arial, 8pt', Axis_X_Label_Font='Arial, 7pt', Axis_X_Label_Angle=0, Axis_X_MajorGrid_Interval=0, Axis_X_MinorGrid_Interval=0, Axis_Y_Label_Format='0'," &
+                                "Axis_Y_P_Title='Value', Axis_Y_P_Title_Font='Arial, 8pt', Axis_Y_P_Label_Font='Arial, 7pt', Axis_Y_P_Limit_Display='0', Axis_Y_S_Title='', Axis_Y_S_Title_Font='Arial, 8pt', Axis_Y_S_Label_Font='Arial, 7pt', Axis_Y_S_Limit_Display='0'," &
+                                "Upper_Safety_Limit_Title='', Lower_Safety_Limit_Title='' WHERE ControlTagId=" & lngControlTagId, strConfigDBName, False)
+        Dim strColors() = {"#C00000", "#0070C0"}
+        For intSeries = 0 To lngTagConfigIds.Length - 1
+            InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (ControlTagId,ReportId,TagConfigId,Series_Title,Series_Axsis,Series_Color) VALUES (" &
+                                     lngControlTagId & "," & lngReportId & "," & lngTagConfigIds(intSeries) & ",'Series " & intSeries + 1 & "','P','" & strColors(intSeries Mod 2) & "')", strConfigDBName, False)
+        Next
+    End Sub
+
 #End Region
 
     ''' <summary>
@@ -101,8 +116,9 @@ Public Class ReportFixture
           Tag_Configuration TC on TC.TagConfigId=RTCCT.TagConfigId Left Outer Join Reports_Tables_Cells_Controls RTCC ON RTCC.ControlId=RTCCT.ControlId
           where RTCCT.ReportId=" & lngReportId, strConfigDBName, False)
         Reports_Tables_Cells_Controls_Graph_DT = GetSQLiteDataTable("SELECT * FROM Reports_Tables_Cells_Controls_Tags_Graph where ReportId=" & lngReportId, strConfigDBName, False)
+        ' Report_Schedule's tag query; RowNo/ColumnNo carry an alias so that SQLite's compound ORDER BY finds them.
         Reports_Tag_DataTable = GetSQLiteDataTable("SELECT RTCCT.ControlTagId,RTCCT.TagConfigId,RTCCT.UnitId,ControlType,TagPath,TagId,TagGroup,RTCCT.ControlText,
-            SC.*,RT.*,RTC.RowNo,RTC.ColumnNo,RT.ReportSection,RT.SummaryTableRows,SummarySectionDisplay,RTCCT.ControlFormat,RTCCT.ControlDataPosition,RTCCT.DataPosition_Condition,RTCCT.TagType,RTCCT.ControlId
+            SC.*,RT.*,RTC.RowNo AS RowNo,RTC.ColumnNo AS ColumnNo,RT.ReportSection,RT.SummaryTableRows,SummarySectionDisplay,RTCCT.ControlFormat,RTCCT.ControlDataPosition,RTCCT.DataPosition_Condition,RTCCT.TagType,RTCCT.ControlId
             FROM Reports_Tables_Cells_Controls_Tags RTCCT 
             INNER JOIN Reports_Tables_Cells_Controls RTCC ON  RTCCT.ControlId=RTCC.ControlId
             INNER JOIN Reports_Tables_Cells RTC ON RTCC.CellId = RTC.CellId
@@ -111,7 +127,7 @@ Public Class ReportFixture
             INNER JOIN Source_Config SC ON SC.SourceId=TC.SourceId
             WHERE RTCC.ReportId=" & lngReportId & " AND (RTCCT.TagConfigId NOT NULL OR RTCCT.TagConfigId <> 0) And (RTCCT.UnitId Is NULL Or RTCCT.UnitId ='0' or RTCCT.UnitId='')
             UNION ALL SELECT RTCCG.GraphTagId,RTCCG.TagConfigId,RTCCT.UnitId,ControlType,TagPath,TagId,TagGroup,RTCCG.Series_Title,
-            SC.*,RT.*,RTC.RowNo,RTC.ColumnNo,RT.ReportSection,RT.SummaryTableRows,SummarySectionDisplay,RTCCT.ControlFormat,RTCCT.ControlDataPosition,RTCCT.DataPosition_Condition,RTCCT.TagType,RTCCT.ControlId
+            SC.*,RT.*,RTC.RowNo AS RowNo,RTC.ColumnNo AS ColumnNo,RT.ReportSection,RT.SummaryTableRows,SummarySectionDisplay,RTCCT.ControlFormat,RTCCT.ControlDataPosition,RTCCT.DataPosition_Condition,RTCCT.TagType,RTCCT.ControlId
             FROM Reports_Tables_Cells_Controls_Tags_Graph RTCCG 
             INNER JOIN Reports_Tables_Cells_Controls_Tags RTCCT ON RTCCT.ControlTagId=RTCCG.ControlTagId
             INNER JOIN Reports_Tables_Cells_Controls RTCC ON RTCC.ControlId=RTCCT.ControlId
@@ -141,13 +157,23 @@ Public Class ReportFixture
         Return pdfPath.Replace("\", "/")
     End Function
 
+    ''' <summary>The images of a PDF (pdfimages -list, poppler-utils): one "width height" entry per image.</summary>
+    Public Shared Function PdfImages(ByVal strPdf As String) As List(Of String)
+        Dim objInfo As New ProcessStartInfo("pdfimages", "-list """ & strPdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using objProcess = Process.Start(objInfo)
+            Dim strLines = objProcess.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            objProcess.WaitForExit()
+            Return strLines.Skip(2).Select(Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).Where(Function(p) p.Length > 4 AndAlso p(2) = "image").Select(Function(p) p(3) & " " & p(4)).ToList()
+        End Using
+    End Function
+
     ''' <summary>The text of a PDF, as pdftotext (poppler-utils) extracts it.</summary>
-    Public Shared Function PdfText(ByVal strPdf As String) As String
-        Dim objInfo As New ProcessStartInfo("pdftotext", "-layout """ & strPdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+    Public Shared Function PdfText(ByVal strPdf As String, Optional ByVal blnRawNoSpaces As Boolean = False) As String
+        Dim objInfo As New ProcessStartInfo("pdftotext", IIf(blnRawNoSpaces, "-raw", "-layout") & " """ & strPdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using objProcess = Process.Start(objInfo)
             Dim strText = objProcess.StandardOutput.ReadToEnd()
             objProcess.WaitForExit()
-            Return strText
+            Return IIf(blnRawNoSpaces, String.Concat(strText.Where(Function(c) Not Char.IsWhiteSpace(c))), strText)
         End Using
     End Function
 

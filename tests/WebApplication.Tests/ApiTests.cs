@@ -52,7 +52,7 @@ public class ApiTests
     public void PopulateGroup_GivesTheMenuGroupsOfTheConfigDatabase()
     {
         using var api = app.NewApiClient();
-        var rows = Rows(WebAppFixture.Api(api, "PopulateGroup"));
+        var rows = Rows(WebAppFixture.Api(api, "PopulateGroup")).Where(r => (long)r["GroupId"] <= 3).ToList(); // other tests add groups
         Assert.Equal(new[] { "Production", "Utilities", "Batch Reports" }, rows.Select(r => r["GroupName"].ToString()));
         Assert.All(rows, r => Assert.Equal("/Home/ReportBuilder", r["PageUrl"]));
         Assert.Equal(1L, rows[2]["ParentGroupId"]);

@@ -18,7 +18,6 @@ namespace DalviTor
         private DataSet Report_DS;
         private DataSet Source_DS;
         private string Error_File_Name = string.Empty;
-        private string Performance_File_Name = string.Empty;
         private Functions Functions = new Functions();
         private long ReportId, L1Id, L2Id, L3Id, L4Id, L5Id, ProductId;
 
@@ -63,7 +62,6 @@ namespace DalviTor
             this.Report_DS = Report_DS;
             this.Source_DS = SourceDS;
             this.Error_File_Name = Error_File_Name;
-            this.Performance_File_Name = Performance_File_Name;
             try
             {
                 ReportId = Convert.ToInt64(Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports].Rows[0]["ReportId"]);

@@ -169,8 +169,24 @@ namespace LannoVex.Pages.Home
             }
         }
 
-        public void OnPostSaveData()
+        /// <summary>
+        /// The form's fields go to the report engine (017 clsCreateReport); the report comes back as a PDF. A report that
+        /// fails shows the page again with the engine's message.
+        /// </summary>
+        public Microsoft.AspNetCore.Mvc.IActionResult OnPostSaveData()
         {
+            Exception Err = null;
+            List<FormFields> entityData = Request.Form.Where(x => x.Key != "__RequestVerificationToken").Select(x => new FormFields { name = x.Key, value = x.Value.ToString() }).ToList();
+            new SelveLor.clsCreateReport(entityData).CreateReport(out Syncfusion.Pdf.PdfDocument pdfDocument, out Syncfusion.XlsIO.IWorkbook workbook, out Err, out string ErrorFileName, out string ESignApplicable, out DataTable Reports_ESignature_Log);
+            if (Err == null && pdfDocument != null)
+            {
+                MemoryStream stream = new MemoryStream();
+                pdfDocument.Save(stream);
+                return File(stream.ToArray(), "application/pdf");
+            }
+            TempData["ErrorMsg"] = Err != null ? Err.Message : localizer.Get("Record_Not_Found");
+            PageLoad();
+            return Page();
         }
 
         public long Count { get; set; }

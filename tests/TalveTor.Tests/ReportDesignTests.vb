@@ -1,0 +1,255 @@
+Imports System.Reflection
+
+' Report design (issue 6): Report_Config with uc_Reports, TableCellControlProperties, uc_Graph,
+' CopySection and the preview; ConfigurationSettings with Configure; Report_Screen_Setup_Bak.
+' Each screen is opened from the main window's menu and driven through its own controls.
+Public Class ReportDesignTests
+
+    ''' <summary>Lets the screens' timers and workers run until the condition holds (or 20 s pass).</summary>
+    Private Shared Sub WaitFor(ByVal blnCondition As Func(Of Boolean))
+        Dim dtEnd As Date = Now.AddSeconds(20)
+        While Not blnCondition() AndAlso Now < dtEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.True(blnCondition())
+    End Sub
+
+    ''' <summary>Exactly one row matches; else the failure shows the messages the screens gave.</summary>
+    Private Shared Sub AssertOne(ByVal d As Dialogs, ByVal strQuery As String)
+        Assert.True(Rows(strQuery).Rows.Count = 1, strQuery & " || " & String.Join(" | ", d.Messages))
+    End Sub
+
+    ''' <summary>Properties dialog (TableCellControlProperties) handler: sets the grid object's properties, presses OK.</summary>
+    Private Shared Function SetProperties(ByVal objValues As Dictionary(Of String, Object)) As Func(Of Form, Boolean)
+        Return Function(frm As Form)
+                   Dim grdProps As PropertyGrid = frm.Controls.OfType(Of PropertyGrid).FirstOrDefault
+                   If grdProps Is Nothing Then Return False
+                   For Each objValue In objValues
+                       grdProps.SelectedObject.GetType.GetProperty(objValue.Key).SetValue(grdProps.SelectedObject, objValue.Value)
+                   Next
+                   frm.Controls.OfType(Of Button).First.PerformClick()
+                   If frm.Visible Then frm.Close()
+                   Return True
+               End Function
+    End Function
+
+    Private Shared Function OpenDesigner(ByVal mdi As MDIParent1) As Report_Config
+        Dim frm As Report_Config = OpenFromMenu(Of Report_Config)(mdi, "Report_Config")
+        WaitFor(Function() Not frm.Timer1.Enabled)
+        frm.cmbReportType.SelectedValue = "DL"
+        Return frm
+    End Function
+
+    Private Shared Function ReportId(ByVal strName As String) As Long
+        Return CLng(Rows("SELECT ReportId FROM Reports WHERE ReportName='" & strName & "'").Rows(0)(0))
+    End Function
+
+    Private Shared Function Table(ByVal flpSection As FlowLayoutPanel, ByVal strType As String) As TableLayoutPanel
+        Return flpSection.Controls.OfType(Of TableLayoutPanel).Last(Function(t) t.Tag.ToString = strType)
+    End Function
+
+    ''' <summary>A new report through uc_Reports (cmdReports), saved with btnSave.</summary>
+    Private Shared Sub CreateReport(ByVal frm As Report_Config, ByVal strName As String)
+        frm.cmdReports.PerformClick()
+        Dim ucReport As uc_Reports = frm.Controls.OfType(Of uc_Reports).Single
+        WaitFor(Function() Not ucReport.Timer1.Enabled)
+        ucReport.txtReportName.Text = strName
+        ucReport.txtReportSrNo.Text = "1"
+        ucReport.txtReportAlias.Text = strName
+        ucReport.txtReportCode.Text = strName
+        ucReport.cmbPaperOrientation.SelectedIndex = 0
+        ucReport.cmbPaperSize.Text = "A4"
+        ucReport.txtPageMarginLeft.Text = "20" : ucReport.txtPageMarginRight.Text = "20"
+        ucReport.txtPageMarginTop.Text = "20" : ucReport.txtPageMarginBottom.Text = "20"
+        ucReport.optUnitNo.Checked = True
+        ucReport.btnSave.PerformClick()
+        Assert.False(ucReport.Visible)
+    End Sub
+
+    ''' <summary>Adds a control of the type with the text into the cell under the point of the table.</summary>
+    Private Shared Sub AddControl(ByVal d As Dialogs, ByVal frm As Report_Config, ByVal objSender As Control, ByVal intType As Control_Type, ByVal strText As String)
+        frm.ControlMouseDown(objSender, New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0))
+        d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"ControlType", intType}, {"Text", strText}, {"CellWidth", 50.0}})
+        frm.mnuAddControl.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ReportConfig_DesignReopenGraphPreviewCopyDelete()
+        Using d As New Dialogs
+            Dim mdi As MDIParent1 = LogIn("admin", "admin")
+            Dim frm As Report_Config = OpenDesigner(mdi)
+            CreateReport(frm, "RD_MAIN")
+            Assert.Contains("RECORDS SAVED SUCESSFULLY", d.Messages)
+            Dim lngReportId As Long = ReportId("RD_MAIN")
+            frm.lstReports.SelectedValue = lngReportId
+
+            ' A standard table in the report header, one label with text in its first cell.
+            frm.tbReport.SelectedTab = frm.tpRH
+            d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 1}, {"ColumnCount", 2}, {"Text", "HEADER TABLE"}})
+            frm.cmdTable.PerformClick()
+            AssertOne(d, "SELECT * FROM Reports_Tables WHERE ReportId=" & lngReportId & " AND ReportSection='RH' AND TableType='STD' AND TableCols=2 AND TableTitle='HEADER TABLE'")
+            AddControl(d, frm, Table(frm.flpRH, "STD"), Control_Type.TextLabel, "HELLO REPORT")
+            AssertOne(d, "SELECT * FROM Reports_Tables_Cells_Controls C JOIN Reports_Tables_Cells_Controls_Tags T ON T.ControlId=C.ControlId WHERE C.ReportId=" & lngReportId &
+                         " AND C.ControlType=" & CInt(Control_Type.TextLabel) & " AND T.ControlText='HELLO REPORT'")
+
+            ' Reopened, the designer rebuilds the layout from the database.
+            frm.Close()
+            Application.DoEvents()
+            frm = OpenDesigner(mdi)
+            frm.lstReports.SelectedValue = lngReportId
+            Dim tblHeader As TableLayoutPanel = Table(frm.flpRH, "STD")
+            Assert.Equal(2, tblHeader.ColumnCount)
+            Assert.Equal("HELLO REPORT", tblHeader.GetControlFromPosition(0, 0).Controls(0).Text)
+
+            ' A data table (cells for every row and column) with a tag control, and a chart with two series.
+            Dim lngTag1 As Long = InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId, TagName, TagPath) VALUES (0, 'RD_TAG1', 'P1')", strConfigDBName, False)
+            Dim lngTag2 As Long = InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId, TagName, TagPath) VALUES (0, 'RD_TAG2', 'P2')", strConfigDBName, False)
+            frm.tbReport.SelectedTab = frm.tpDS
+            d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 2}, {"ColumnCount", 2}})
+            frm.cmdDataTable.PerformClick()
+            Assert.Equal(4, Rows("SELECT C.* FROM Reports_Tables_Cells C JOIN Reports_Tables T ON T.TableId=C.TableId WHERE T.ReportId=" & lngReportId & " AND T.TableType='DAT'").Rows.Count)
+            AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(0, 1), Control_Type.ReportTag, "")
+            AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(1, 1), Control_Type.Graph, "")
+            AssertOne(d, "SELECT * FROM Reports_Tables_Cells_Controls WHERE ReportId=" & lngReportId & " AND ControlType=" & CInt(Control_Type.ReportTag))
+
+            Dim lblGraph As Control = Table(frm.flpDS, "DAT").GetControlFromPosition(1, 1).Controls(0)
+            frm.ControlMouseDown(lblGraph, New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))
+            frm.mnuAddControl.PerformClick()
+            Dim ucGraph As uc_Graph = frm.Controls.OfType(Of uc_Graph).Single
+            WaitFor(Function() Not ucGraph.Timer1.Enabled)
+            ucGraph.cmbGraphType.SelectedIndex = 0
+            ucGraph.txtGraphTitle.Text = "RD CHART"
+            ucGraph.txtAxis_X_Title.Text = "TIME"
+            ucGraph.txtAxis_Y_P_Title.Text = "VALUE"
+            ucGraph.tbGraph.SelectedTab = ucGraph.tpGraphTags
+            For Each lngTag As Long In {lngTag1, lngTag2}
+                ucGraph.cmbTag.SelectedValue = lngTag
+                ucGraph.txtSeries_Title.Text = "SERIES " & lngTag
+                ucGraph.cmbSeries_Color.SelectedIndex = 1
+                ucGraph.cmbSeries_Axsis.SelectedIndex = 0
+                ucGraph.cmdAddTags.PerformClick()
+            Next
+            ucGraph.btnSave.PerformClick()
+            Dim dtChart As DataTable = Rows("SELECT T.ControlTagId FROM Reports_Tables_Cells_Controls_Tags T WHERE T.ControlId=" & lblGraph.Name.Replace("lbl_", "") & " AND T.GraphTitle='RD CHART' AND T.Axis_X_Title='TIME'")
+            Assert.True(dtChart.Rows.Count = 1, String.Join(" | ", d.Messages))
+            Assert.Equal(2, Rows("SELECT * FROM Reports_Tables_Cells_Controls_Tags_Graph WHERE ReportId=" & lngReportId & " AND ControlTagId=" & dtChart.Rows(0)(0).ToString & " AND TagConfigId IN (" & lngTag1 & "," & lngTag2 & ")").Rows.Count)
+            ucGraph.cmdClose.PerformClick()
+
+            ' Preview: the report engine makes the PDF and the preview tab shows it.
+            frm.tbReport.SelectedTab = frm.tpPreview
+            WaitFor(Function() Not frm.bgPreviewReport.IsBusy AndAlso Not frm.pnlWait.Visible)
+            Dim strPreview As String = CStr(GetType(Report_Config).GetField("strPreviewFile", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm))
+            Assert.True(File.Exists(strPreview), String.Join(" | ", d.Messages))
+            Assert.Equal("%PDF", File.ReadAllText(strPreview).Substring(0, 4))
+
+            ' Copy the report header section to a second report, then delete the first with all its rows.
+            frm.tbReport.SelectedTab = frm.tpRH
+            CreateReport(frm, "RD_COPY")
+            Dim lngCopyId As Long = ReportId("RD_COPY")
+            frm.lstReports.SelectedValue = lngReportId
+            frm.ContextDuplicate.Show(frm.flpRH, Drawing.Point.Empty)
+            frm.mnuCopyDataLogReport.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) CLng(i.Tag) = lngCopyId).PerformClick()
+            frm.ContextDuplicate.Close()
+            Assert.Contains("SECTION COPIED SUCCESSFULLY", d.Messages)
+            AssertOne(d, "SELECT * FROM Reports_Tables_Cells_Controls_Tags WHERE ReportId=" & lngCopyId & " AND ControlText='HELLO REPORT'")
+
+            frm.cmdDelete.PerformClick()
+            For Each strTable As String In {"Reports", "Reports_Tables", "Reports_Tables_Cells", "Reports_Tables_Cells_Controls", "Reports_Tables_Cells_Controls_Tags", "Reports_Tables_Cells_Controls_Tags_Graph"}
+                Assert.Equal(0, Rows("SELECT * FROM " & strTable & " WHERE ReportId=" & lngReportId).Rows.Count)
+            Next
+            AssertOne(d, "SELECT * FROM Reports_Tables WHERE ReportId=" & lngCopyId)
+            frm.Close()
+        End Using
+    End Sub
+
+    ''' <summary>Raises a protected event method of a control (a key press, a grid double-click).</summary>
+    Private Shared Sub Raise(ByVal objControl As Control, ByVal strMethod As String, ByVal objArgs As EventArgs)
+        objControl.GetType.GetMethod(strMethod, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(objControl, {objArgs})
+    End Sub
+
+    ''' <summary>Configure dialog handler: fills the fields, saves, closes.</summary>
+    Private Shared Function SaveConfigure(ByVal strRowNo As String, ByVal strText As String) As Func(Of Form, Boolean)
+        Return Function(frm As Form)
+                   Dim frmConfigure As Configure = TryCast(frm, Configure)
+                   If frmConfigure Is Nothing Then Return False
+                   frmConfigure.txtSettingGroupCode.Text = strRowNo
+                   frmConfigure.txtSrNo.Text = "2"
+                   frmConfigure.txtControlText.Text = strText
+                   frmConfigure.cmbControlType.SelectedValue = "TT"
+                   frmConfigure.cmdSave.PerformClick()
+                   frmConfigure.Close()
+                   Return True
+               End Function
+    End Function
+
+    <Fact>
+    Public Sub ConfigurationSettings_AddControlWithTypeThenChangeSettingGroup()
+        Using d As New Dialogs
+            Dim lngGroupId As Long = InsertSQLLiteRecordQuery("INSERT INTO Groups (GroupName, GroupCode, GroupLevel, ParentGroupId) VALUES ('RD_WEBFORM', 'RDW', 0, 0)", strConfigDBName, False)
+            Dim frm As ConfigurationSettings = OpenFromMenu(Of ConfigurationSettings)(LogIn("admin", "admin"), "ConfigurationSettings")
+            frm.cmbGroup.SelectedValue = lngGroupId
+            frm.cmbControl.SelectedIndex = frm.cmbControl.FindStringExact("BatchId")
+            frm.cmdAdd.PerformClick()
+            Dim strSetting As String = "SELECT * FROM Configuration_Setting WHERE GroupId=" & lngGroupId & " AND SettingCode='BatchId'"
+            Assert.True(Rows(strSetting).Rows.Count = 1, String.Join(" | ", d.Messages))
+
+            d.Handler = SaveConfigure("1", "BATCH NO")
+            Raise(frm.grdControls, "OnCellDoubleClick", New DataGridViewCellEventArgs(3, 0))
+            AssertOne(d, strSetting & " AND ControlType='TT' AND ControlText='BATCH NO' AND SettingGroupCode='1'")
+
+            d.Handler = SaveConfigure("3", "BATCH NUMBER")
+            Raise(frm.grdControls, "OnCellDoubleClick", New DataGridViewCellEventArgs(3, 0))
+            Assert.Contains("Record updated successfully", d.Messages)
+            AssertOne(d, strSetting & " AND ControlText='BATCH NUMBER' AND SettingGroupCode='3'")
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Configure_DigitsOnlyAndTooltipHelp()
+        Using d As New Dialogs
+            Dim frm As Configure = OpenFromMenu(Of Configure)(LogIn("admin", "admin"), "Configure")
+            For Each txtNumber As TextBox In {frm.txtSrNo, frm.txtSettingGroupCode, frm.txtMinValue, frm.txtMaxValue, frm.txtTextLength}
+                Dim objLetter As New KeyPressEventArgs("a"c), objDigit As New KeyPressEventArgs("7"c), objBack As New KeyPressEventArgs(ChrW(8))
+                Raise(txtNumber, "OnKeyPress", objLetter)
+                Raise(txtNumber, "OnKeyPress", objDigit)
+                Raise(txtNumber, "OnKeyPress", objBack)
+                Assert.True(objLetter.Handled, txtNumber.Name)
+                Assert.False(objDigit.Handled, txtNumber.Name)
+                Assert.False(objBack.Handled, txtNumber.Name)
+            Next
+
+            For Each objHelp In {Tuple.Create(frm.TooltipPartofFileName, "It should be part of FileName while saving report"),
+                                 Tuple.Create(frm.TooltipPartofFolderName, "It should be part of directory name while saving report"),
+                                 Tuple.Create(frm.TooltipRowNo, "Row No. of control")}
+                objHelp.Item1.PerformClick()
+                Assert.True(frm.pnlTooltips.Visible)
+                Assert.Equal(objHelp.Item2, frm.txtTooltip.Text)
+                frm.cmdTooltipClose.PerformClick()
+                Assert.False(frm.pnlTooltips.Visible)
+            Next
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportScreenSetup_SetShownPanelsAndSave()
+        Using d As New Dialogs
+            Assert.Equal(1, UpdateSQLLiteTabelQuery("INSERT INTO Report_Screen (ReportType, SrNo, RowNo, Section, SectionText, SectionLabel, SectionDisplay, SectionReserved) VALUES " &
+                          "('DL', 1, 0, 'FDTD', 'From|To', 'DATE', 'True', 'Y'), ('DL', 2, 1, 'UN', 'Unit', 'UNIT', 'False', 'N')", strConfigDBName, False))
+            Dim frm As Report_Screen_Setup_Bak = OpenFromMenu(Of Report_Screen_Setup_Bak)(LogIn("admin", "admin"), "Report_Screen_Setup_Bak")
+            frm.cmbReportType.SelectedValue = "DL"
+            Assert.False(frm.chk1.Checked)
+            Assert.False(frm.chk0.Enabled)
+            frm.chk1.Checked = True
+            frm.txt1.Text = "Plant Unit"
+            frm.cmdUpdate.PerformClick()
+            Assert.Contains("RECORDS UPDATED SUCCESSFULLY", d.Messages)
+            AssertOne(d, "SELECT * FROM Report_Screen WHERE ReportType='DL' AND RowNo=1 AND SectionDisplay='True' AND SectionText='Plant Unit'")
+            AssertOne(d, "SELECT * FROM Report_Screen WHERE ReportType='DL' AND RowNo=0 AND SectionText='From|To'")
+            frm.Close()
+        End Using
+    End Sub
+
+End Class
