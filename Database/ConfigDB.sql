@@ -84,7 +84,7 @@ CREATE TABLE IF NOT EXISTS Source_Config (
     SourceUserName TEXT, SourcePassword TEXT,
     TagTable TEXT, TableType TEXT, TagIdCol TEXT, TagPathCol TEXT, DataTable TEXT, StringDataTable TEXT, DigitalDataTable TEXT,
     DateTimeCol TEXT, TagValueCol TEXT, TagIdValueCol TEXT, CustomQuery TEXT, UnitFilterCol TEXT, ProductFilterCol TEXT,
-    TimeOffset INTEGER DEFAULT 0, PollSimilarDB INTEGER DEFAULT 0, LogInterval TEXT, SourceFilter TEXT, SqlConfig TEXT,
+    TimeOffset INTEGER DEFAULT 0, PollSimilarDB INTEGER DEFAULT 0, LogInterval TEXT, SourceFilter TEXT,
     BadQuality TEXT, BadQualityText TEXT, BadQualityValue TEXT, SplitDataDelay INTEGER DEFAULT 0, SplitDataLimit INTEGER DEFAULT 0,
     RawData TEXT,
     CreatedBy TEXT, CreatedDate TEXT DEFAULT (datetime('now','localtime')), ModifedBy TEXT, ModifedDate TEXT DEFAULT (datetime('now','localtime'))
@@ -121,7 +121,7 @@ CREATE TABLE IF NOT EXISTS Reports (
     ReportId INTEGER PRIMARY KEY AUTOINCREMENT, ReportName TEXT, ReportAlias TEXT, ReportStatus INTEGER DEFAULT 0, ReportCode TEXT,
     ReportType TEXT, UnitId TEXT, ProductId TEXT, GroupIds TEXT, ReportSrNo INTEGER DEFAULT 0, SourceId INTEGER,
     ReportOutPut TEXT DEFAULT 'PDF', PaperOrientation TEXT, PageMarigns TEXT, PageSize TEXT, GraphFilterOption TEXT,
-    RHControlFlow TEXT, DSControlFlow TEXT, RFControlFlow TEXT,
+    RHControlFlow TEXT DEFAULT 'V', DSControlFlow TEXT DEFAULT 'V', RFControlFlow TEXT DEFAULT 'V',
     ESignatureLevel INTEGER DEFAULT 0, EsignatureGroup1 TEXT, EsignatureGroup2 TEXT, EsignatureGroup3 TEXT,
     EsignatureGroupLabel1 TEXT, EsignatureGroupLabel2 TEXT, EsignatureGroupLabel3 TEXT, ValidateESignature TEXT,
     CreatedBy TEXT, CreatedDate TEXT DEFAULT (datetime('now','localtime')), ModifedBy TEXT, ModifedDate TEXT DEFAULT (datetime('now','localtime'))
@@ -159,7 +159,7 @@ CREATE TABLE IF NOT EXISTS Reports_Tables_Cells_Controls (
 CREATE TABLE IF NOT EXISTS Reports_Tables_Cells_Controls_Tags (
     ControlTagId INTEGER PRIMARY KEY AUTOINCREMENT, ControlId INTEGER, ReportId INTEGER, UnitId INTEGER, ProductId INTEGER,
     TagConfigId INTEGER DEFAULT 0, TagType TEXT, TagCount INTEGER DEFAULT 0, RowNo INTEGER DEFAULT 0, ColumnNo INTEGER DEFAULT 0,
-    ControlText TEXT, ControlColor TEXT, ControlFonts TEXT, ControlFormat TEXT, ControlVisibility TEXT,
+    ControlText TEXT, ControlColor TEXT, ControlFonts TEXT, ControlFormat TEXT, ControlVisibility INTEGER DEFAULT 1,
     ControlDataPosition INTEGER DEFAULT 0, DataPosition_Condition TEXT,
     ReplaceTextCondition TEXT, ReplaceFontCondition TEXT, ReplaceColorCondition TEXT,
     GraphType TEXT, GraphTitle TEXT, Display_Legends TEXT, LegendFont TEXT, LegendTextColor TEXT, Legend_Alignment TEXT,

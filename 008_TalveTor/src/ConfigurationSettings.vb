@@ -439,9 +439,9 @@ Public Class ConfigurationSettings
             dictControlTypes.Add("LINTS", "LogInterval")
             dictControlTypes.Add("LINTM", "LogIntervalMultipe")
 
-            ConfigureScreen.cmbControlType.DataSource = New BindingSource(dictControlTypes, Nothing)
             ConfigureScreen.cmbControlType.DisplayMember = "Value"
             ConfigureScreen.cmbControlType.ValueMember = "Key"
+            ConfigureScreen.cmbControlType.DataSource = New BindingSource(dictControlTypes, Nothing)
 
             ConfigureScreen.cmbControlType.SelectedIndex = 0
 

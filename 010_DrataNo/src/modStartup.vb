@@ -27,14 +27,14 @@ Public Module modStartup
     End Function
 
     ''' <summary>
-    ''' The startup form with the settings applied. SplashScreen_Load empties strDBPassword (the
-    ''' config database it was written for had none); the shared config database has one, so the
-    ''' password setting is applied again once that Load handler has run, before the connection tick.
+    ''' The startup form. SplashScreen_Load empties strDBPassword (the config database it was
+    ''' written for had none); the shared config database has one, so the password the settings
+    ''' gave is put back once that Load handler has run, before the connection tick.
     ''' </summary>
     Public Function CreateStartupForm() As SplashScreen
-        LoadSettings()
+        Dim strPassword As String = strDBPassword
         Dim frmSplash As New SplashScreen
-        AddHandler frmSplash.Load, Sub(sender As Object, e As EventArgs) strDBPassword = ConfigurationManager.AppSettings("ConfigDBPassword") & ""
+        AddHandler frmSplash.Load, Sub(sender As Object, e As EventArgs) strDBPassword = strPassword
         Return frmSplash
     End Function
 

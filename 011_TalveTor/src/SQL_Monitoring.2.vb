@@ -32,7 +32,7 @@ Partial Public Class SQL_Monitoring
                     Dim grdData As DataGridView = tpData.Controls.OfType(Of DataGridView)().First()
                     Dim strSheet As String = System.Text.RegularExpressions.Regex.Replace(tpData.Text, "[\[\]:*?/\\]", "_")
                     strSheet = Strings.Left(tbData.TabPages.IndexOf(tpData) + 1 & " " & strSheet, 31)
-                    objWorkbook.Worksheets.Add(strSheet).Cell(1, 1).InsertTable(CType(grdData.DataSource, DataTable), "Tag" & (tbData.TabPages.IndexOf(tpData) + 1))
+                    objWorkbook.Worksheets.Add(strSheet).Cell(1, 1).InsertTable(CType(grdData.DataSource, DataTable), "Table_" & (tbData.TabPages.IndexOf(tpData) + 1))
                 Next
                 objWorkbook.SaveAs(strFileName)
             End Using

@@ -118,7 +118,8 @@ namespace Syncfusion.Windows.Forms.PdfViewer
             pages.Controls.Clear();
             foreach (var b in pageImages) b.Dispose();
             pageImages.Clear();
-            using (var doc = DocLib.Instance.GetDocReader(filePath, new PageDimensions(1.0)))
+            // Read through the managed file API, so paths written with backslashes open under MONO_IOMAP as well.
+            using (var doc = DocLib.Instance.GetDocReader(System.IO.File.ReadAllBytes(filePath), new PageDimensions(1.0)))
             {
                 for (int i = 0; i < doc.GetPageCount(); i++)
                 {

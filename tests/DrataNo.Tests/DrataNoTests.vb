@@ -23,7 +23,7 @@ Public Class DrataNoTests
         frmSplash.Show()
         PumpUntil(Function() OpenForm(Of Report_Builder)() IsNot Nothing AndAlso Not frmSplash.Visible, "SplashScreen opens Report_Builder")
         Dim frmBuilder = OpenForm(Of Report_Builder)()
-        PumpUntil(Function() frmBuilder.lblCompanyName.Text.StartsWith("COMPANY"), "Report_Builder set up")
+        PumpUntil(Function() Not frmBuilder.Timer1.Enabled, "Report_Builder set up")
         Return frmBuilder
     End Function
 
@@ -37,7 +37,7 @@ Public Class DrataNoTests
 
     Private Function GenerateInViewer(ByVal frmBuilder As Report_Builder) As Report_Viewer
         frmBuilder.btnReport.PerformClick()
-        PumpUntil(Function() OpenForm(Of Report_Viewer)() IsNot Nothing AndAlso OpenForm(Of Report_Viewer)().PdfViewerControl1.PageCount > 0, "Report_Viewer shows the PDF", 120)
+        PumpUntil(Function() OpenForm(Of Report_Viewer)() IsNot Nothing AndAlso OpenForm(Of Report_Viewer)().PdfViewerControl1.PageCount > 0, "Report_Viewer shows the PDF " & pdfPath & " " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Name & f.Visible)) & " " & If(OpenForm(Of Report_Viewer)() Is Nothing, "", OpenForm(Of Report_Viewer)().lblProgress.Text & OpenForm(Of Report_Viewer)().pnlWait.Visible), 120)
         Return OpenForm(Of Report_Viewer)()
     End Function
 
@@ -115,7 +115,7 @@ Public Class DrataNoTests
         PumpUntil(Function() Messages.Any(Function(m) m.StartsWith("FILE SAVED")), "save message")
         Dim strSaved As String = modFunctions.SaveFile(strSaveFolder)
         Assert.Equal("FILE SAVED SUCESSFULLY AS " & strSaved, Messages.Last)
-        Assert.Equal(File.ReadAllBytes(pdfPath), File.ReadAllBytes(strSaved))
+        Assert.Equal(File.ReadAllBytes(pdfPath.Replace("\", "/")), File.ReadAllBytes(strSaved))
 
         ' E-signature on and the report not signed: printing is refused before anything prints.
         ApplicationSetup_DT.Rows(0)("ESignature") = clsCryptography.Encrypt("Y")

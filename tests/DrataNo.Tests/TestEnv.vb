@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.Data.SQLite
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -15,9 +14,21 @@ Public Module TestEnv
     Public ReadOnly BaseDir As String = AppDomain.CurrentDomain.BaseDirectory
     Private tmrDialogs As Timer
 
-    ''' <summary>A new config database; returns the folder ApplicationSetup.FilePath names for saved reports.</summary>
+    ''' <summary>
+    ''' DrataNo's settings, as its App.config gives them (the test host reads no config file of
+    ''' this project), and a new config database there. Returns the folder
+    ''' ApplicationSetup.FilePath names for saved reports.
+    ''' </summary>
     Public Function NewConfigDatabase() As String
-        modStartup.LoadSettings()
+        ' As under Application.Run: window messages and worker completions on this thread; dates
+        ' in day/month order, as the builder's pickers show them ("dd/MM/yyyy HH:mm:ss").
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        strDBPath = Path.Combine(BaseDir, "TestDatabase") & Path.DirectorySeparatorChar
+        strConfigDBName = "DrataNoConfigDB.db"
+        strDBPassword = "TalveTorConfig"
+        intApplicationType = 0
+        strCachePath = Path.Combine(BaseDir, "TestCache") & Path.DirectorySeparatorChar
         If File.Exists(strDBPath & strConfigDBName) Then File.Delete(strDBPath & strConfigDBName)
         Directory.CreateDirectory(strDBPath)
         Exec(File.ReadAllText(Path.Combine(BaseDir, "Database", "ConfigDB.sql")))
@@ -76,7 +87,6 @@ Public Module TestEnv
     ''' <summary>Answers every message box with Yes (OK for the others) and keeps its text.</summary>
     Public Sub WatchDialogs()
         If tmrDialogs IsNot Nothing Then Exit Sub
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() File.WriteAllText("/tmp/dn_exit.txt", String.Join(" / ", Messages) & Environment.StackTrace)
         tmrDialogs = New Timer With {.Interval = 50}
         AddHandler tmrDialogs.Tick, Sub()
                                         For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToList
@@ -101,9 +111,9 @@ Public Module TestEnv
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Text of a PDF (poppler's pdftotext).</summary>
+    ''' <summary>Text of a PDF (poppler's pdftotext; the program writes some paths with backslashes).</summary>
     Public Function PdfText(ByVal strPdf As String) As String
-        Dim objInfo As New ProcessStartInfo("pdftotext", """" & strPdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim objInfo As New ProcessStartInfo("pdftotext", """" & strPdf.Replace("\", "/") & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using objProcess = Process.Start(objInfo)
             Dim strText = objProcess.StandardOutput.ReadToEnd()
             objProcess.WaitForExit()

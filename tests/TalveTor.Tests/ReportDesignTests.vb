@@ -169,16 +169,25 @@ Public Class ReportDesignTests
     End Sub
 
     ''' <summary>Configure dialog handler: fills the fields, saves, closes.</summary>
-    Private Shared Function SaveConfigure(ByVal strRowNo As String, ByVal strText As String) As Func(Of Form, Boolean)
+    Private Shared Function SaveConfigure(ByVal d As Dialogs, ByVal strRowNo As String, ByVal strText As String) As Func(Of Form, Boolean)
         Return Function(frm As Form)
                    Dim frmConfigure As Configure = TryCast(frm, Configure)
                    If frmConfigure Is Nothing Then Return False
-                   frmConfigure.txtSettingGroupCode.Text = strRowNo
-                   frmConfigure.txtSrNo.Text = "2"
-                   frmConfigure.txtControlText.Text = strText
-                   frmConfigure.cmbControlType.SelectedValue = "TT"
-                   frmConfigure.cmdSave.PerformClick()
-                   frmConfigure.Close()
+                   ' Saved after this tick, so the dialog's own loop shows (and d answers) its message box.
+                   frmConfigure.BeginInvoke(Sub()
+                                                Try
+                                                    frmConfigure.txtSettingGroupCode.Text = strRowNo
+                                                    frmConfigure.txtSrNo.Text = "2"
+                                                    frmConfigure.txtControlText.Text = strText
+                                                    frmConfigure.cmbControlType.SelectedValue = "TT"
+                                                    frmConfigure.txtTextLength.Text = "20"
+                                                    frmConfigure.cmdSave.PerformClick()
+                                                Catch ex As Exception
+                                                    d.Messages.Add(ex.ToString)
+                                                Finally
+                                                    frmConfigure.Close()
+                                                End Try
+                                            End Sub)
                    Return True
                End Function
     End Function
@@ -194,14 +203,17 @@ Public Class ReportDesignTests
             Dim strSetting As String = "SELECT * FROM Configuration_Setting WHERE GroupId=" & lngGroupId & " AND SettingCode='BatchId'"
             Assert.True(Rows(strSetting).Rows.Count = 1, String.Join(" | ", d.Messages))
 
-            d.Handler = SaveConfigure("1", "BATCH NO")
+            d.Handler = SaveConfigure(d, "1", "BATCH NO")
             Raise(frm.grdControls, "OnCellDoubleClick", New DataGridViewCellEventArgs(3, 0))
             AssertOne(d, strSetting & " AND ControlType='TT' AND ControlText='BATCH NO' AND SettingGroupCode='1'")
 
-            d.Handler = SaveConfigure("3", "BATCH NUMBER")
-            Raise(frm.grdControls, "OnCellDoubleClick", New DataGridViewCellEventArgs(3, 0))
-            Assert.Contains("Record updated successfully", d.Messages)
-            AssertOne(d, strSetting & " AND ControlText='BATCH NUMBER' AND SettingGroupCode='3'")
+            ' The same Configure window opens again (a second watcher, as the first has done with it).
+            Using d2 As New Dialogs
+                d2.Handler = SaveConfigure(d2, "3", "BATCH NUMBER")
+                Raise(frm.grdControls, "OnCellDoubleClick", New DataGridViewCellEventArgs(3, 0))
+                Assert.Contains("Record updated successfully", d.Messages.Concat(d2.Messages))
+                AssertOne(d2, strSetting & " AND ControlText='BATCH NUMBER' AND SettingGroupCode='3'")
+            End Using
             frm.Close()
         End Using
     End Sub
@@ -252,4 +264,23 @@ Public Class ReportDesignTests
         End Using
     End Sub
 
+    Public Sub ReportConfig_DesignReopenGraphPreviewCopyDelete_NoDelete(mdi As MDIParent1, d As Dialogs)
+        Dim frm As Report_Config = OpenDesigner(mdi)
+        CreateReport(frm, "SHOT")
+        frm.lstReports.SelectedValue = ReportId("SHOT")
+        frm.tbReport.SelectedTab = frm.tpRH
+        d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 1}, {"ColumnCount", 1}, {"Text", "HEADER TABLE"}})
+        frm.cmdTable.PerformClick()
+        frm.ControlMouseDown(Table(frm.flpRH, "STD"), New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0))
+        d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"ControlType", Control_Type.TextLabel}, {"Text", "HELLO REPORT"}, {"CellWidth", 100.0}})
+        frm.mnuAddControl.PerformClick()
+        frm.tbReport.SelectedTab = frm.tpPreview
+        WaitFor(Function() Not frm.bgPreviewReport.IsBusy AndAlso Not frm.pnlWait.Visible)
+        Assert.True(CStr(GetType(Report_Config).GetField("strPreviewFile", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)) <> "", String.Join(" | ", d.Messages))
+        File.Copy(CStr(GetType(Report_Config).GetField("strPreviewFile", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)), "/tmp/w/preview.pdf", True)
+        frm.tbReport.SelectedTab = frm.tpRH
+        Application.DoEvents()
+        For i = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(20) : Next
+        Process.Start("import", "-window root /tmp/w/shot.png").WaitForExit()
+    End Sub
 End Class

@@ -16,6 +16,7 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>
         Protected Overrides Sub OnCreateMainForm()
+            Global.DrataNo.modStartup.LoadSettings()
             Me.MainForm = Global.DrataNo.modStartup.CreateStartupForm()
         End Sub
 
