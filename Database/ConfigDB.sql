@@ -191,14 +191,11 @@ CREATE TABLE IF NOT EXISTS Reports_Screen_Lookup (
     ReportScreenLockUpId INTEGER PRIMARY KEY AUTOINCREMENT, ControlCode TEXT, ControlType TEXT, ControlLabel TEXT, DropDownValue TEXT, ReportType TEXT, ControlVisible TEXT
 );
 
+-- SrNo, RowNo, Section, SectionLabel and SectionReserved place a row on TalveTor's Report_Screen_Setup_Bak.
 CREATE TABLE IF NOT EXISTS Reports_Screen (
     ReportScreenId INTEGER PRIMARY KEY AUTOINCREMENT, ReportScreenLockUpId INTEGER, ReportType TEXT, ControlVisible TEXT, ControlVisibleText TEXT,
-    ControlText TEXT, ControlValidation TEXT, ControlTypeText TEXT, ControlDropDwonValue TEXT
-);
-
-CREATE TABLE IF NOT EXISTS Report_Screen (
-    ReportScreenId INTEGER PRIMARY KEY AUTOINCREMENT, ReportType TEXT, SrNo INTEGER DEFAULT 0, RowNo INTEGER DEFAULT 0,
-    SectionType TEXT, Section TEXT, SectionText TEXT, SectionLabel TEXT, SectionDisplay TEXT, SectionReserved TEXT
+    ControlText TEXT, ControlValidation TEXT, ControlTypeText TEXT, ControlDropDwonValue TEXT,
+    SrNo INTEGER DEFAULT 0, RowNo INTEGER, Section TEXT, SectionLabel TEXT, SectionReserved TEXT
 );
 
 -- ---------------------------------------------------------------- scheduler (DrataNo Report_Schedule)
@@ -239,6 +236,30 @@ VALUES (1, 'ADMINISTRATOR', 'admin', '0AAnn%2fX8cZI%3d', 1, 1, 0, 0);
 
 INSERT INTO Reports_Modules (ReportType, ModuleName) VALUES
     ('DL', 'DATA LOG'), ('BH', 'BATCH'), ('SH', 'SHIFT'), ('AL', 'ALARM'), ('AU', 'AUDIT'), ('MKT', 'MKT');
+
+-- Report_Builder's parameter panels (pnl<ControlCode>) and, per report type, the rows Report_Screen_Setup_Bak edits
+-- (RowNo = its table row; Section FDTD and BSDED carry two controls, the second one's Section ends in _1).
+INSERT INTO Reports_Screen_Lookup (ControlCode, ControlType, ControlLabel, DropDownValue, ReportType, ControlVisible) VALUES
+    ('FD', 'DT', 'From Date & Time', '', 'DL,BH,SH,AL,AU,MKT', 'Y'), ('TD', 'DT', 'To Date & Time', '', 'DL,BH,SH,AL,AU,MKT', 'Y'),
+    ('U', 'TD', 'Unit', '', 'DL,BH,SH,AL,AU,MKT', 'N'), ('PR', 'TD', 'Product Name', '', 'DL,BH,SH,AL,AU,MKT', 'N'),
+    ('RN', 'TD', 'Report Name', '', 'DL,BH,SH,AL,AU,MKT', 'Y'), ('TAGS', 'TD', 'Report Parameters', '', 'DL,BH,SH,AL,AU,MKT', 'N'),
+    ('BHN', 'TD', 'Batch', '', 'BH', 'Y'), ('ST', 'DT', 'Start Date & Time', '', 'BH,SH', 'Y'), ('ET', 'DT', 'End Date & Time', '', 'BH,SH', 'Y'),
+    ('TBLT', 'TD', 'Batch Events', '', 'BH', 'N'), ('BS', 'TT', 'Batch Size', '', 'BH', 'N'), ('SH', 'TD', 'Shift', '', 'SH', 'Y'),
+    ('LI', 'TD', 'Time Interval', '', 'DL,BH,SH,AL,AU,MKT', 'N');
+
+WITH S (ControlCode, RowNo, Section, SectionLabel, SectionReserved, OnlyType) AS (VALUES ('FD', 0, 'FDTD', 'From Date Time / To Date Time', 'Y', ''), ('TD', 0, 'FDTD_1', 'From Date Time / To Date Time', 'Y', ''),
+    ('U', 1, 'U', 'Equipment / Reactor', 'N', ''), ('PR', 2, 'PR', 'Product Name', 'N', ''), ('RN', 3, 'RN', 'Report Name', 'Y', ''),
+    ('TAGS', 5, 'TAGS', 'Tag Selection', 'N', ''), ('BHN', 6, 'BHN', 'Batch No', 'N', ''),
+    ('ST', 7, 'BSDED', 'Batch Start Date Time / End Date Time', 'N', 'BH'), ('ET', 7, 'BSDED_1', 'Batch Start Date Time / End Date Time', 'N', 'BH'),
+    ('TBLT', 8, 'TBLT', 'Batch Events', 'N', ''), ('BS', 9, 'BS', 'Batch Size', 'N', ''), ('SH', 10, 'SH', 'Shift Name', 'N', ''),
+    ('ST', 11, 'BSDED', 'Shift Start Date Time / End Date Time', 'N', 'SH'), ('ET', 11, 'BSDED_1', 'Shift Start Date Time / End Date Time', 'N', 'SH'),
+    ('LI', 12, 'LI', 'Log Interval', 'N', ''))
+INSERT INTO Reports_Screen (ReportScreenLockUpId, ReportType, ControlVisible, ControlVisibleText, ControlText, ControlValidation, ControlTypeText,
+    ControlDropDwonValue, SrNo, RowNo, Section, SectionLabel, SectionReserved)
+SELECT RSL.ReportScreenLockUpId, RM.ReportType, RSL.ControlVisible, RSL.ControlVisible, RSL.ControlLabel, 'Y', RSL.ControlType, '',
+    S.RowNo + 1, S.RowNo, S.Section, S.SectionLabel, S.SectionReserved
+FROM S INNER JOIN Reports_Screen_Lookup RSL ON RSL.ControlCode = S.ControlCode
+INNER JOIN Reports_Modules RM ON (',' || RSL.ReportType || ',') LIKE ('%,' || RM.ReportType || ',%') AND (S.OnlyType = '' OR S.OnlyType = RM.ReportType);
 
 INSERT INTO Project_Menu (MenuGroup, MenuName, MenuCommand, UserGroupIds, FormAccess) VALUES
     ('MASTERS', 'GROUPS', 'Groups', '1,2', 'AEDF'),

@@ -41,12 +41,13 @@ Public Class Report_Screen_Setup_Bak
         Try
             For intCounter = 0 To dtSectionDetail.Rows.Count - 1
                 Dim strSectionText As String
-                ' Controls are found by name prefix plus RowNo, so every RowNo in Report_Screen
+                ' Controls are found by name prefix plus RowNo, so every RowNo in Reports_Screen
                 ' needs matching txt and chk controls on the form.
                 objTextBox = Me.tblDataLog.Controls.Find("txt" & dtSectionDetail.Rows(intCounter).Item("RowNo"), True)(0)
                 objCheckBox = Me.tblDataLog.Controls.Find("chk" & dtSectionDetail.Rows(intCounter).Item("RowNo"), True)(0)
-                ' FDTD and BSDED rows have two text boxes, txtN and txtN_1, saved as one value
-                ' joined by "|". For example, "From" and "To" become "From|To".
+                ' FDTD and BSDED rows have two text boxes, txtN and txtN_1, joined by "|" here. For
+                ' example, "From" and "To" become "From|To"; after the loop the two parts go to the
+                ' row's two controls (Section FDTD / FDTD_1).
                 If dtSectionDetail.Rows(intCounter).Item("Section").ToString = "FDTD" Or dtSectionDetail.Rows(intCounter).Item("Section").ToString = "BSDED" Then
                     objTextBox_1 = Me.tblDataLog.Controls.Find("txt" & dtSectionDetail.Rows(intCounter).Item("RowNo") & "_1", True)(0)
                     strSectionText = objTextBox.Text.ToString & "|" & objTextBox_1.Text.ToString
@@ -55,8 +56,8 @@ Public Class Report_Screen_Setup_Bak
                 End If
 
                 ' Column 2 is the Type column. Table row is RowNo + 1 because row 0 holds the
-                ' headers. SectionType is written only when that cell holds a ComboBox; other rows
-                ' keep their stored type.
+                ' headers. The type (ControlTypeText) is written only when that cell holds a
+                ' ComboBox; other rows keep their stored type.
                 Dim strTableControl As Control = Me.tblDataLog.GetControlFromPosition(2, dtSectionDetail.Rows(intCounter).Item("RowNo") + 1)
                 Dim strSectionType As String = String.Empty
                 If Not IsNothing(strTableControl) Then
@@ -68,13 +69,14 @@ Public Class Report_Screen_Setup_Bak
                 ' All row updates are joined with ";" and sent as one batch to the configuration
                 ' database.
                 If strQuery <> "" Then strQuery &= ";"
-                strQuery &= "UPDATE Report_Screen SET SectionText ='" & Replace(strSectionText, "'", "''") & "'"
-                If strSectionType <> "" Then strQuery &= ",SectionType='" & strSectionType & "'"
-                ' The Boolean is concatenated as quoted text, so SectionDisplay is stored as "True" or
-                ' "False".
-                strQuery &= ",SectionDisplay='" & objCheckBox.Checked & "' WHERE ReportType='" & Replace(cmbReportType.SelectedValue.ToString, "'", "''") & "' AND RowNo=" & dtSectionDetail.Rows(intCounter).Item("RowNo") & ""
+                strQuery &= "UPDATE Reports_Screen SET ControlText ='" & Replace(strSectionText, "'", "''") & "'"
+                If strSectionType <> "" Then strQuery &= ",ControlTypeText='" & strSectionType & "'"
+                ' Report_Builder shows the panel when ControlVisibleText is "Y".
+                strQuery &= ",ControlVisibleText='" & IIf(objCheckBox.Checked, "Y", "N") & "' WHERE ReportType='" & Replace(cmbReportType.SelectedValue.ToString, "'", "''") & "' AND RowNo=" & dtSectionDetail.Rows(intCounter).Item("RowNo") & ""
 
             Next
+            strQuery &= ";UPDATE Reports_Screen SET ControlText = CASE WHEN Section IN ('FDTD_1', 'BSDED_1') THEN substr(ControlText, instr(ControlText, '|') + 1)" &
+                " ELSE substr(ControlText, 1, instr(ControlText, '|') - 1) END WHERE Section IN ('FDTD', 'FDTD_1', 'BSDED', 'BSDED_1') AND instr(ControlText, '|') > 0"
 
             ' The success message appears only when the call returns 1.
             If UpdateSQLLiteTabelQuery(strQuery, strConfigDBName, True) = 1 Then
@@ -134,7 +136,10 @@ Public Class Report_Screen_Setup_Bak
             Dim objComboBox As New ComboBox
 
             strReportType = cmbReportType.SelectedValue.ToString
-            strQuery = "SELECT * FROM Report_Screen WHERE ReportType='" & Replace(strReportType, "'", "''") & "'  ORDER BY SrNo"
+            ' One line per RowNo; the two controls of an FDTD or BSDED row give SectionText "From|To".
+            strQuery = "SELECT RowNo, SrNo, MIN(Section) AS Section, SectionLabel, SectionReserved, ControlTypeText AS SectionType, group_concat(ControlText, '|') AS SectionText," &
+                " CASE ControlVisibleText WHEN 'Y' THEN 'True' ELSE 'False' END AS SectionDisplay FROM (SELECT * FROM Reports_Screen WHERE ReportType='" & Replace(strReportType, "'", "''") & "'" &
+                " AND RowNo IS NOT NULL ORDER BY RowNo, Section) GROUP BY RowNo ORDER BY SrNo"
 
             dtSectionDetail = GetSQLiteDataTable(strQuery, strConfigDBName, True, Nothing)
 

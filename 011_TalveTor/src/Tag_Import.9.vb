@@ -1,7 +1,9 @@
 Imports System.ComponentModel
+Imports System.Data.SQLite
 Imports TalveTor_Class.modProjectFuntion
 ''' <summary>
-''' Tag_Import's worker progress and completion, the unit / sub-unit / product cascade and the error grid.
+''' Tag_Import's worker progress and completion, the unit / sub-unit / product cascade, the error grid, and the
+''' Unit / Sub_Unit / Product workbook (download and import).
 ''' </summary>
 Partial Public Class Tag_Import
 
@@ -74,6 +76,108 @@ Partial Public Class Tag_Import
         Next
     End Sub
 
+#Region "Unit, Sub-Unit, Product (USP)"
+
+    ''' <summary>
+    ''' The rows of one sheet of the Unit / Sub_Unit / Product workbook: ID, SrNo, Name, Code and, for sub-units and
+    ''' products, UnitName (the parent unit; a product's units comma-separated).
+    ''' </summary>
+    Private Function DownloadUnit_SubUnit_Products(ByVal strSheet As String) As DataTable
+        If strSheet = "Unit" Then
+            Return GetSQLiteDataTable("SELECT UnitId AS ID, UnitSrno AS SrNo, UnitName AS Name, UnitCode AS Code FROM Units WHERE GroupLevel=0 ORDER BY UnitSrno, UnitName", strConfigDBName, False, Nothing)
+        ElseIf strSheet = "Sub_Unit" Then
+            Return GetSQLiteDataTable("SELECT SU.UnitId AS ID, SU.UnitSrno AS SrNo, SU.UnitName AS Name, SU.UnitCode AS Code, U.UnitName FROM Units SU LEFT JOIN Units U ON U.UnitId=SU.UnitGroupId WHERE SU.GroupLevel=1 ORDER BY U.UnitName, SU.UnitSrno", strConfigDBName, False, Nothing)
+        End If
+        Return GetSQLiteDataTable("SELECT P.ProductId AS ID, '' AS SrNo, P.ProductName AS Name, P.ProductCode AS Code, (SELECT group_concat(U.UnitName, ',') FROM Units U WHERE (',' || P.UnitIds || ',') LIKE '%,' || U.UnitId || ',%') AS UnitName FROM Products P ORDER BY P.ProductName", strConfigDBName, False, Nothing)
+    End Function
+
+    ''' <summary>Units (sheet "Unit") or sub-units (sheet "Sub_Unit", under the unit named in UnitName): ID 0 or blank adds, else updates.</summary>
+    Private Sub Import_Unit_SubUnit_Mapping(ByVal strSheet As String)
+        Dim blnSubUnit As Boolean = strSheet <> "Unit"
+        For r As Integer = 0 To MyExcelDataTable.Rows.Count - 1
+            Dim drRow As DataRow = MyExcelDataTable.Rows(r)
+            UpdateProgressBar(r, MyExcelDataTable.Rows.Count, BackgroundWorker1)
+            Dim lngParentId As Long = 0
+            If blnSubUnit Then lngParentId = UnitIdOf(drRow("UnitName").ToString.Trim, 0)
+            Dim strError As String = ValidateUSPRow(drRow, True)
+            If strError = String.Empty AndAlso blnSubUnit AndAlso lngParentId = 0 Then strError = "Unit Name does not Exist"
+            If strError = String.Empty AndAlso UnitIdOf(drRow("Name").ToString.Trim, IIf(blnSubUnit, 1, 0), Val(drRow("ID") & "")) > 0 Then strError = "Name Already Exist"
+            SaveUSPRow(drRow, strError, "INSERT INTO Units (UnitSrno,GroupLevel,UnitGroupId,UnitName,UnitCode,CreatedBy,ModifedBy) VALUES (@SrNo,@Level,@Parent,@Name,@Code,@Login,@Login)",
+                       "UPDATE Units SET UnitSrno=@SrNo,UnitGroupId=@Parent,UnitName=@Name,UnitCode=@Code,ModifedBy=@Login,ModifedDate=datetime('now','localtime') WHERE UnitId=@ID AND GroupLevel=@Level",
+                       IIf(blnSubUnit, 1, 0), lngParentId)
+        Next
+    End Sub
+
+    ''' <summary>Products of the units named in UnitName (comma-separated): ID 0 or blank adds, else updates.</summary>
+    Private Sub Import_Product_Mapping()
+        For r As Integer = 0 To MyExcelDataTable.Rows.Count - 1
+            Dim drRow As DataRow = MyExcelDataTable.Rows(r)
+            UpdateProgressBar(r, MyExcelDataTable.Rows.Count, BackgroundWorker1)
+            Dim lstUnitIds As New List(Of Long)
+            For Each strUnit As String In drRow("UnitName").ToString.Split(","c)
+                lstUnitIds.Add(Math.Max(UnitIdOf(strUnit.Trim, 0), UnitIdOf(strUnit.Trim, 1)))
+            Next
+            Dim strError As String = ValidateUSPRow(drRow, False)
+            If strError = String.Empty AndAlso lstUnitIds.Contains(0) Then strError = "Unit Name does not Exist"
+            SaveUSPRow(drRow, strError, "INSERT INTO Products (ProductName,ProductCode,UnitIds,CreatedBy,ModifedBy) VALUES (@Name,@Code,@UnitIds,@Login,@Login)",
+                       "UPDATE Products SET ProductName=@Name,ProductCode=@Code,UnitIds=@UnitIds,ModifedBy=@Login,ModifedDate=datetime('now','localtime') WHERE ProductId=@ID",
+                       0, 0, String.Join(",", lstUnitIds))
+        Next
+    End Sub
+
+    ''' <summary>Adds (ID 0 or blank) or updates the row unless strError says what is wrong; a refused row goes to the error grid.</summary>
+    Private Sub SaveUSPRow(ByVal drRow As DataRow, ByVal strError As String, ByVal strInsert As String, ByVal strUpdate As String,
+                           ByVal intLevel As Integer, ByVal lngParentId As Long, Optional ByVal strUnitIds As String = "")
+        If strError = String.Empty AndAlso ExecuteUSP(IIf(Val(drRow("ID") & "") = 0, strInsert, strUpdate), drRow, intLevel, lngParentId, strUnitIds) = 0 Then strError = "ID does not Exist"
+        If strError <> String.Empty Then
+            drRow("ImportError") = strError
+            MyErrorDataTable.ImportRow(drRow)
+        End If
+    End Sub
+
+    ''' <summary>"" or what is wrong with the row: ID and SrNo numeric, Name and Code filled.</summary>
+    Private Function ValidateUSPRow(ByVal drRow As DataRow, ByVal blnSrNo As Boolean) As String
+        If drRow("ID").ToString.Trim <> String.Empty AndAlso Not IsNumeric(drRow("ID")) Then Return "ID should be numeric value"
+        If blnSrNo AndAlso Not IsNumeric(drRow("SrNo")) Then Return "SrNo should be numeric value"
+        If drRow("Name").ToString.Trim = String.Empty Then Return "Name Cannot be Blank"
+        If drRow("Code").ToString.Trim = String.Empty Then Return "Code Cannot be Blank"
+        Return String.Empty
+    End Function
+
+    ''' <summary>The id of the unit (level 0) or sub-unit (level 1) of that name other than lngExceptId, else 0.</summary>
+    Private Function UnitIdOf(ByVal strName As String, ByVal intLevel As Integer, Optional ByVal lngExceptId As Long = 0) As Long
+        Using objConn As New SQLiteConnection("data source =" & strDBPath & strConfigDBName & ";Password =" & strDBPassword)
+            objConn.Open()
+            Using objCmd As New SQLiteCommand("SELECT UnitId FROM Units WHERE UnitName=@Name AND GroupLevel=@Level AND UnitId<>@ID", objConn)
+                objCmd.Parameters.AddWithValue("@Name", strName)
+                objCmd.Parameters.AddWithValue("@Level", intLevel)
+                objCmd.Parameters.AddWithValue("@ID", lngExceptId)
+                Return Val(objCmd.ExecuteScalar() & "")
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Runs an insert or update of the row's values; returns the rows written.</summary>
+    Private Function ExecuteUSP(ByVal strSQL As String, ByVal drRow As DataRow, ByVal intLevel As Integer, ByVal lngParentId As Long, Optional ByVal strUnitIds As String = "") As Integer
+        Using objConn As New SQLiteConnection("data source =" & strDBPath & strConfigDBName & ";Password =" & strDBPassword)
+            objConn.Open()
+            Using objCmd As New SQLiteCommand(strSQL, objConn)
+                objCmd.Parameters.AddWithValue("@ID", Val(drRow("ID") & ""))
+                objCmd.Parameters.AddWithValue("@SrNo", Val(drRow("SrNo") & ""))
+                objCmd.Parameters.AddWithValue("@Name", drRow("Name").ToString.Trim)
+                objCmd.Parameters.AddWithValue("@Code", drRow("Code").ToString.Trim)
+                objCmd.Parameters.AddWithValue("@Level", intLevel)
+                objCmd.Parameters.AddWithValue("@Parent", lngParentId)
+                objCmd.Parameters.AddWithValue("@UnitIds", strUnitIds)
+                objCmd.Parameters.AddWithValue("@Login", strLoginName & "")
+                Return objCmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Function
+
+#End Region
+
+    ' Not written yet (tag mapping and graph sheets, formula check): each throws, and the worker logs it.
     Private Sub Import_Tag_Mapping()
         Throw New NotImplementedException("Import_Tag_Mapping")
     End Sub
@@ -83,20 +187,11 @@ Partial Public Class Tag_Import
     Private Sub Import_Graph_Tag_Mapping()
         Throw New NotImplementedException("Import_Graph_Tag_Mapping")
     End Sub
-    Private Sub Import_Unit_SubUnit_Mapping(ByVal strSheet As String)
-        Throw New NotImplementedException("Import_Unit_SubUnit_Mapping")
-    End Sub
-    Private Sub Import_Product_Mapping()
-        Throw New NotImplementedException("Import_Product_Mapping")
-    End Sub
     Private Function Download_Graph_Settings() As DataTable
         Throw New NotImplementedException("Download_Graph_Settings")
     End Function
     Private Function Download_Graph_Tag_Mapping() As DataTable
         Throw New NotImplementedException("Download_Graph_Tag_Mapping")
-    End Function
-    Private Function DownloadUnit_SubUnit_Products(ByVal strSheet As String) As DataTable
-        Throw New NotImplementedException("DownloadUnit_SubUnit_Products")
     End Function
     Private Function ValidateFormulaField(ByVal strValue As String, ByVal strType As String) As String
         Throw New NotImplementedException("ValidateFormulaField")

@@ -77,7 +77,7 @@ namespace Syncfusion.Windows.Forms.PdfViewer
         public PdfViewerControl()
         {
             ToolbarSettings = new ToolbarSettings(toolBar);
-            toolBar.ItemClicked += ToolBar_ItemClicked;
+            foreach (ToolStripItem item in toolBar.Items) item.Click += (s, e) => ToolBarButton_Click((ToolStripItem)s);
             Controls.Add(pages);
             Controls.Add(toolBar);
         }
@@ -181,13 +181,13 @@ namespace Syncfusion.Windows.Forms.PdfViewer
             }
         }
 
-        void ToolBar_ItemClicked(object sender, ToolStripItemClickedEventArgs e)
+        void ToolBarButton_Click(ToolStripItem button)
         {
             var args = new ButtonClickedEventArgs();
-            ButtonClicked?.Invoke(e.ClickedItem, args);
+            ButtonClicked?.Invoke(button, args);
             if (args.CancelDefaultAction) return;
-            if (e.ClickedItem.Name == "Print") Print(true);
-            else if (e.ClickedItem.Name == "Save" && loadedFile != null)
+            if (button.Name == "Print") Print(true);
+            else if (button.Name == "Save" && loadedFile != null)
             {
                 using (var dlg = new SaveFileDialog { Filter = "PDF|*.pdf", FileName = System.IO.Path.GetFileName(loadedFile) })
                     if (dlg.ShowDialog(this) == DialogResult.OK) System.IO.File.Copy(loadedFile, dlg.FileName, true);

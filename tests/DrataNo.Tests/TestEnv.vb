@@ -4,9 +4,9 @@ Imports System.Data.SQLite
 
 ''' <summary>
 ''' What DrataNo's jobs need, made the way the programs have it: the config database from
-''' Database/ConfigDB.sql at the place DrataNo's settings (this project's App.config) name, a
-''' report designed as TalveTor's designer stores it, and the report screen rows of the data-log
-''' report type. Message boxes are answered (Yes/OK) and their texts kept in Messages.
+''' Database/ConfigDB.sql (its first-start rows hold the report screen rows) where DrataNo's
+''' settings name it, and a report designed as TalveTor's designer stores it. Message boxes are
+''' answered (Yes/OK) and their texts kept in Messages.
 ''' </summary>
 Public Module TestEnv
 
@@ -35,10 +35,6 @@ Public Module TestEnv
         Dim strSaveFolder As String = Path.Combine(BaseDir, "Saved_" & Guid.NewGuid().ToString("N").Substring(0, 8))
         ' Five client installations (not "NA", which would end other processes of the test host's name).
         Exec("UPDATE ApplicationSetup SET ClientInstallation=@p0, FilePath=@p1, Display_DateTime='N'", clsCryptography.Encrypt("5"), strSaveFolder)
-        For Each strRow In {"FD|DT|FROM DATE", "TD|DT|TO DATE", "RN|TD|REPORT NAME"}
-            Dim strPart = strRow.Split("|"c)
-            Exec("INSERT INTO Reports_Screen_Lookup (ControlCode, ControlType, ControlLabel, DropDownValue, ReportType, ControlVisible) VALUES (@p0, @p1, @p2, '', 'DL', 'Y')", strPart(0), strPart(1), strPart(2))
-        Next
         Messages.Clear()
         Return strSaveFolder
     End Function
@@ -57,9 +53,10 @@ Public Module TestEnv
         End Using
     End Function
 
-    ''' <summary>A data-log report whose header shows its name and whose body holds one label.</summary>
+    ''' <summary>A data-log report: company in the page header, its name in the report header, one label in the body.</summary>
     Public Function AddReport(ByVal strName As String, ByVal strOutput As String) As Long
         Dim lngReportId = Exec("INSERT INTO Reports (ReportName,ReportAlias,ReportCode,ReportType,ReportOutPut,PaperOrientation,PageMarigns,PageSize,RHControlFlow,DSControlFlow,RFControlFlow) VALUES (@p0,@p0,'RPT-01','DL',@p1,'P','20,20,90,40','A4','V','V','V')", strName, strOutput)
+        AddLabelTable(lngReportId, "PH", modStructures.Control_Type.CompanyName, "")
         AddLabelTable(lngReportId, "RH", modStructures.Control_Type.ReportName, "")
         AddLabelTable(lngReportId, "DS", modStructures.Control_Type.TextLabel, "Boiler house readings")
         Return lngReportId

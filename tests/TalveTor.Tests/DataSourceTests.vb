@@ -103,6 +103,34 @@ Public Class DataSourceTests
     End Sub
 
     <Fact>
+    Public Sub ManualSource_MovesSqlSourceToAnotherDatabase()
+        Dim strOld As String = NewPlantDatabase(), strNew As String = NewPlantDatabase()
+        Dim lngSource As Long = AddSource("SQL", strOld, "localhost", strOld)
+        Using d As New Dialogs
+            Dim frm As Manual_Source = OpenFromMenu(Of Manual_Source)(LogIn("admin", "admin"), "Manual_Source")
+            SelectText(frm.cmbSourceType, "SQL")
+            SelectText(frm.cmbSQLSourceConfig, "localhost (" & strOld & ")")
+            Assert.Equal({strOld, "SQL", "localhost", SqlUser}, {frm.lblSourceDataBaseValue.Text, frm.lblSourceAuthValue.Text, frm.cmbSQLServer.Text, frm.txtSQLUserName.Text})
+            frm.cmdSQLServer.PerformClick()
+            Assert.Contains("localhost", frm.cmbSQLServer.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            frm.cmbSQLServer.Text = "localhost"
+            frm.cmbSQLDatabase.PerformClick()
+            Assert.Contains(strNew, frm.cmbDatabase.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            frm.cmbDatabase.Text = strNew
+            frm.cmdConnectivitySQL.PerformClick()
+            Assert.Equal("DATABASE CONNECTION SUCCESSFUL", d.Messages.Last)
+            frm.cmdSQLUpdate.PerformClick()
+            Assert.Equal("RECORD UPDATED SUCESSFULLY", d.Messages.Last)
+            Assert.Equal(strNew, Rows("SELECT SourceDataBase FROM Source_Config WHERE SourceId=" & lngSource).Rows(0)(0))
+
+            ' Windows authentication empties and locks the login fields.
+            frm.cmbAuthentication.SelectedIndex = 0
+            Assert.Equal({"", "True"}, {frm.txtSQLUserName.Text, frm.txtSQLPassword.ReadOnly.ToString})
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ManualSource_SetsOpcHdaAndProficyServersFromTheirStandIns()
         Dim strHDA As String = NewName("HDA_"), strPFH As String = NewName("PFH_")
         HistorianStore.Write(strHDA, "Line1.Flow", New DateTime(2026, 12, 14, 10, 0, 0), 5.5)
@@ -233,6 +261,85 @@ Public Class DataSourceTests
             WaitFor(Function() frm.cmdProcessFile.Enabled)
             Assert.Equal(3, frm.grdErrorGrid.Rows.Count)
             Assert.Equal(2, frm.grdErrorGrid.Rows.Cast(Of DataGridViewRow).Count(Function(r) r.Cells("ImportError").Value = "Tag Path Already Exist"))
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TagImport_ExportsTagListOfSourceFromTemplate()
+        Dim strAlias As String = NewName("Export_")
+        Dim lngSource As Long = AddSource("SQL", strAlias, "127.0.0.1", "master")
+        For Each strTag In {"Exp.Flow", "Exp.Level"}
+            InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId,SourceType,TagGroup,TagName,TagPath,TagId,TagStatus) VALUES (" & lngSource & ",'SQL','DL','" & strTag & "','" & strTag & "','7','0')", strConfigDBName, False)
+        Next
+        ' The templates ship beside the program (StartupPath\Sample), here the test host.
+        Dim strSample As String = Path.Combine(Application.StartupPath, "Sample")
+        Directory.CreateDirectory(strSample)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sample", "Tag_List.xlsx"), Path.Combine(strSample, "Tag_List.xlsx"), True)
+        Dim strFolder As String = Path.Combine(strDBPath, strAlias)
+        Directory.CreateDirectory(strFolder)
+        Using d As New Dialogs
+            Dim frm As Tag_Import = OpenFromMenu(Of Tag_Import)(LogIn("admin", "admin"), "Tag_Import")
+            frm.cmbAction.SelectedIndex = 0
+            frm.cmbActionType.SelectedValue = "TCD"
+            frm.cmbSource.SelectedValue = lngSource
+            frm.txtExcelFilePath.Text = strFolder
+            frm.cmdProcessFile.PerformClick()
+            WaitFor(Function() frm.cmdProcessFile.Enabled)
+            Assert.Equal("DATA EXPORTED SUCCESSFULLY", d.Messages.Last)
+            Dim dtSheet As DataTable = New clsNPOI_Excel().GetDataTableFromExcel(Path.Combine(strFolder, strAlias & "_TCD_" & lngSource & ".xlsx"), "SourceId")
+            Assert.Equal({"TagConfigId", "TagGroup", "TagName", "TagPath", "TagId", "TagStatus"}, dtSheet.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+            Assert.Equal({"DL|Exp.Flow|7", "DL|Exp.Level|7"}, dtSheet.Rows.Cast(Of DataRow).Select(Function(r) r("TagGroup") & "|" & r("TagPath") & "|" & r("TagId")))
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TagImport_CreatesUnitsSubUnitsAndProductsThenExportsThem()
+        TestDb.Init()
+        Dim strUnit As String = NewName("USP_")
+        Dim strFolder As String = Path.Combine(strDBPath, strUnit)
+        Directory.CreateDirectory(strFolder)
+        Dim strFile As String = Path.Combine(strFolder, "Unit_SubUnit_Product.xlsx")
+        Dim objExcel As New clsNPOI_Excel
+        For Each objSheet In {Tuple.Create("Unit", {"0|1|" & strUnit & "|U1"}), Tuple.Create("Sub_Unit", {"0|1|" & strUnit & " SUB|S1|" & strUnit, "0|2|ORPHAN|S2|NO SUCH UNIT"}),
+                              Tuple.Create("Product", {"0||" & strUnit & " PRODUCT|P1|" & strUnit & "," & strUnit & " SUB"})}
+            Dim dtSheet As New DataTable
+            For Each strColumn As String In {"ID", "SrNo", "Name", "Code", "UnitName"}.Take(IIf(objSheet.Item1 = "Unit", 4, 5))
+                dtSheet.Columns.Add(strColumn)
+            Next
+            For Each strRow As String In objSheet.Item2
+                dtSheet.Rows.Add(strRow.Split("|"c))
+            Next
+            objExcel.WriteExcelWithNPOI(strFile, objSheet.Item1, dtSheet, Nothing, Nothing)
+        Next
+        Dim strSample As String = Path.Combine(Application.StartupPath, "Sample")
+        Directory.CreateDirectory(strSample)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sample", "Unit_SubUnit_Product_Mapping.xlsx"), Path.Combine(strSample, "Unit_SubUnit_Product_Mapping.xlsx"), True)
+
+        Using d As New Dialogs
+            Dim frm As Tag_Import = OpenFromMenu(Of Tag_Import)(LogIn("admin", "admin"), "Tag_Import")
+            frm.cmbAction.SelectedIndex = 1
+            frm.cmbActionType.SelectedValue = "USP"
+            frm.txtExcelFilePath.Text = strFile
+            frm.cmdProcessFile.PerformClick()
+            WaitFor(Function() frm.cmdProcessFile.Enabled)
+            Assert.Equal("SOME RECORDS ARE NOT IMPORTED, PLEASE CHECK THE ERROR LIST", d.Messages.Last)
+            Assert.Equal({"ORPHAN|Unit Name does not Exist"}, frm.grdErrorGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Name").Value & "|" & r.Cells("ImportError").Value)))
+            Dim lngUnit As Long = Rows("SELECT UnitId FROM Units WHERE GroupLevel=0 AND UnitName='" & strUnit & "'").Rows(0)(0)
+            Dim lngSub As Long = Rows("SELECT UnitId FROM Units WHERE GroupLevel=1 AND UnitGroupId=" & lngUnit & " AND UnitName='" & strUnit & " SUB'").Rows(0)(0)
+            Assert.Equal(lngUnit & "," & lngSub, CStr(Rows("SELECT UnitIds FROM Products WHERE ProductName='" & strUnit & " PRODUCT'").Rows(0)(0)))
+
+            ' The export writes the same three lists into the template.
+            frm.cmbAction.SelectedIndex = 0
+            frm.cmbActionType.SelectedValue = "USP"
+            frm.txtExcelFilePath.Text = strFolder
+            File.Delete(strFile)
+            frm.cmdProcessFile.PerformClick()
+            WaitFor(Function() frm.cmdProcessFile.Enabled)
+            Assert.Equal("DATA EXPORTED SUCCESSFULLY", d.Messages.Last)
+            Dim dtSubUnits As DataTable = objExcel.GetDataTableFromExcel(strFile, "Sub_Unit")
+            Assert.Contains(lngSub & "|" & strUnit & " SUB|" & strUnit, dtSubUnits.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ID") & "|" & r("Name") & "|" & r("UnitName"))))
             frm.Close()
         End Using
     End Sub

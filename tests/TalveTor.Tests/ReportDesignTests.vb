@@ -68,9 +68,9 @@ Public Class ReportDesignTests
     End Sub
 
     ''' <summary>Adds a control of the type with the text into the cell under the point of the table.</summary>
-    Private Shared Sub AddControl(ByVal d As Dialogs, ByVal frm As Report_Config, ByVal objSender As Control, ByVal intType As Control_Type, ByVal strText As String)
+    Private Shared Sub AddControl(ByVal d As Dialogs, ByVal frm As Report_Config, ByVal objSender As Control, ByVal intType As Control_Type, ByVal strText As String, ByVal dblWidth As Double)
         frm.ControlMouseDown(objSender, New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0))
-        d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"ControlType", intType}, {"Text", strText}, {"CellWidth", 50.0}})
+        d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"ControlType", intType}, {"Text", strText}, {"CellWidth", dblWidth}})
         frm.mnuAddControl.PerformClick()
     End Sub
 
@@ -86,10 +86,10 @@ Public Class ReportDesignTests
 
             ' A standard table in the report header, one label with text in its first cell.
             frm.tbReport.SelectedTab = frm.tpRH
-            d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 1}, {"ColumnCount", 2}, {"Text", "HEADER TABLE"}})
+            d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 1}, {"ColumnCount", 1}, {"Text", "HEADER TABLE"}})
             frm.cmdTable.PerformClick()
-            AssertOne(d, "SELECT * FROM Reports_Tables WHERE ReportId=" & lngReportId & " AND ReportSection='RH' AND TableType='STD' AND TableCols=2 AND TableTitle='HEADER TABLE'")
-            AddControl(d, frm, Table(frm.flpRH, "STD"), Control_Type.TextLabel, "HELLO REPORT")
+            AssertOne(d, "SELECT * FROM Reports_Tables WHERE ReportId=" & lngReportId & " AND ReportSection='RH' AND TableType='STD' AND TableCols=1 AND TableTitle='HEADER TABLE'")
+            AddControl(d, frm, Table(frm.flpRH, "STD"), Control_Type.TextLabel, "HELLO REPORT", 100)
             AssertOne(d, "SELECT * FROM Reports_Tables_Cells_Controls C JOIN Reports_Tables_Cells_Controls_Tags T ON T.ControlId=C.ControlId WHERE C.ReportId=" & lngReportId &
                          " AND C.ControlType=" & CInt(Control_Type.TextLabel) & " AND T.ControlText='HELLO REPORT'")
 
@@ -99,7 +99,7 @@ Public Class ReportDesignTests
             frm = OpenDesigner(mdi)
             frm.lstReports.SelectedValue = lngReportId
             Dim tblHeader As TableLayoutPanel = Table(frm.flpRH, "STD")
-            Assert.Equal(2, tblHeader.ColumnCount)
+            Assert.Equal(1, tblHeader.ColumnCount)
             Assert.Equal("HELLO REPORT", tblHeader.GetControlFromPosition(0, 0).Controls(0).Text)
 
             ' A data table (cells for every row and column) with a tag control, and a chart with two series.
@@ -109,8 +109,8 @@ Public Class ReportDesignTests
             d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 2}, {"ColumnCount", 2}})
             frm.cmdDataTable.PerformClick()
             Assert.Equal(4, Rows("SELECT C.* FROM Reports_Tables_Cells C JOIN Reports_Tables T ON T.TableId=C.TableId WHERE T.ReportId=" & lngReportId & " AND T.TableType='DAT'").Rows.Count)
-            AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(0, 1), Control_Type.ReportTag, "")
-            AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(1, 1), Control_Type.Graph, "")
+            AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(0, 1), Control_Type.ReportTag, "", 50)
+            AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(1, 1), Control_Type.Graph, "", 50)
             AssertOne(d, "SELECT * FROM Reports_Tables_Cells_Controls WHERE ReportId=" & lngReportId & " AND ControlType=" & CInt(Control_Type.ReportTag))
 
             Dim lblGraph As Control = Table(frm.flpDS, "DAT").GetControlFromPosition(1, 1).Controls(0)
@@ -141,7 +141,11 @@ Public Class ReportDesignTests
             WaitFor(Function() Not frm.bgPreviewReport.IsBusy AndAlso Not frm.pnlWait.Visible)
             Dim strPreview As String = CStr(GetType(Report_Config).GetField("strPreviewFile", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm))
             Assert.True(File.Exists(strPreview), String.Join(" | ", d.Messages))
-            Assert.Equal("%PDF", File.ReadAllText(strPreview).Substring(0, 4))
+            Dim objText As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & strPreview.Replace("\", "/") & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim strText As String = objText.StandardOutput.ReadToEnd()
+            objText.WaitForExit()
+            Assert.Contains("HEADER TABLE", strText)
+            Assert.Contains("HELLO REPORT", strText)
 
             ' Copy the report header section to a second report, then delete the first with all its rows.
             frm.tbReport.SelectedTab = frm.tpRH
@@ -248,39 +252,27 @@ Public Class ReportDesignTests
     <Fact>
     Public Sub ReportScreenSetup_SetShownPanelsAndSave()
         Using d As New Dialogs
-            Assert.Equal(1, UpdateSQLLiteTabelQuery("INSERT INTO Report_Screen (ReportType, SrNo, RowNo, Section, SectionText, SectionLabel, SectionDisplay, SectionReserved) VALUES " &
-                          "('DL', 1, 0, 'FDTD', 'From|To', 'DATE', 'True', 'Y'), ('DL', 2, 1, 'UN', 'Unit', 'UNIT', 'False', 'N')", strConfigDBName, False))
             Dim frm As Report_Screen_Setup_Bak = OpenFromMenu(Of Report_Screen_Setup_Bak)(LogIn("admin", "admin"), "Report_Screen_Setup_Bak")
             frm.cmbReportType.SelectedValue = "DL"
             Assert.False(frm.chk1.Checked)
             Assert.False(frm.chk0.Enabled)
             frm.chk1.Checked = True
             frm.txt1.Text = "Plant Unit"
+            frm.txt0.Text = "From"
+            frm.txt0_1.Text = "To"
             frm.cmdUpdate.PerformClick()
             Assert.Contains("RECORDS UPDATED SUCCESSFULLY", d.Messages)
-            AssertOne(d, "SELECT * FROM Report_Screen WHERE ReportType='DL' AND RowNo=1 AND SectionDisplay='True' AND SectionText='Plant Unit'")
-            AssertOne(d, "SELECT * FROM Report_Screen WHERE ReportType='DL' AND RowNo=0 AND SectionText='From|To'")
             frm.Close()
+            ' What Report_Builder (DrataNo) reads for a data log report: its Reports_Screen_Lookup rows, each with its Reports_Screen row.
+            Dim dtScreen As DataTable = Rows("SELECT RSL.ControlCode, RS.ControlVisibleText, RS.ControlText FROM Reports_Screen_Lookup RSL" &
+                " INNER JOIN Reports_Screen RS ON RS.ReportScreenLockUpId=RSL.ReportScreenLockUpId AND (',' || RS.ReportType || ',') LIKE '%,DL,%'" &
+                " WHERE (',' || RSL.ReportType || ',') LIKE '%,DL,%' OR RSL.ReportType=''")
+            Dim objShown = dtScreen.Rows.Cast(Of DataRow).Where(Function(r) r("ControlVisibleText").ToString = "Y").ToDictionary(Function(r) r("ControlCode").ToString, Function(r) r("ControlText").ToString)
+            Assert.Equal("Plant Unit", objShown("U"))
+            Assert.Equal("From", objShown("FD"))
+            Assert.Equal("To", objShown("TD"))
+            Assert.False(objShown.ContainsKey("PR"))
         End Using
     End Sub
 
-    Public Sub ReportConfig_DesignReopenGraphPreviewCopyDelete_NoDelete(mdi As MDIParent1, d As Dialogs)
-        Dim frm As Report_Config = OpenDesigner(mdi)
-        CreateReport(frm, "SHOT")
-        frm.lstReports.SelectedValue = ReportId("SHOT")
-        frm.tbReport.SelectedTab = frm.tpRH
-        d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 1}, {"ColumnCount", 1}, {"Text", "HEADER TABLE"}})
-        frm.cmdTable.PerformClick()
-        frm.ControlMouseDown(Table(frm.flpRH, "STD"), New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0))
-        d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"ControlType", Control_Type.TextLabel}, {"Text", "HELLO REPORT"}, {"CellWidth", 100.0}})
-        frm.mnuAddControl.PerformClick()
-        frm.tbReport.SelectedTab = frm.tpPreview
-        WaitFor(Function() Not frm.bgPreviewReport.IsBusy AndAlso Not frm.pnlWait.Visible)
-        Assert.True(CStr(GetType(Report_Config).GetField("strPreviewFile", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)) <> "", String.Join(" | ", d.Messages))
-        File.Copy(CStr(GetType(Report_Config).GetField("strPreviewFile", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)), "/tmp/w/preview.pdf", True)
-        frm.tbReport.SelectedTab = frm.tpRH
-        Application.DoEvents()
-        For i = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(20) : Next
-        Process.Start("import", "-window root /tmp/w/shot.png").WaitForExit()
-    End Sub
 End Class
