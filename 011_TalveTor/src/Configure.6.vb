@@ -1,4 +1,4 @@
-' The handlers that only 008's copy of Configure has (008_TalveTor/src/Configure.vb stays out of the build).
+' The handlers that only 008's copy of Configure had, moved here from 008_TalveTor/src/Configure.vb (that copy stays out of the build).
 Partial Public Class Configure
 
     ''' <summary>

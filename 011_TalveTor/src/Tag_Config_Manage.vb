@@ -63,7 +63,7 @@ Public Class Tag_Config_Manage
         cmbSourceType.ValueMember = "Key"
         cmbSourceType.DataSource = New BindingSource(dictObj, Nothing)
 
-        cmbSourceType.SelectedIndex = 0
+        If dictObj.Count > 0 Then cmbSourceType.SelectedIndex = 0
 
         If Not myDataTable Is Nothing Then
             myDataTable.Dispose()

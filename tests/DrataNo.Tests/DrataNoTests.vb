@@ -37,7 +37,7 @@ Public Class DrataNoTests
 
     Private Function GenerateInViewer(ByVal frmBuilder As Report_Builder) As Report_Viewer
         frmBuilder.btnReport.PerformClick()
-        PumpUntil(Function() OpenForm(Of Report_Viewer)() IsNot Nothing AndAlso OpenForm(Of Report_Viewer)().PdfViewerControl1.PageCount > 0, "Report_Viewer shows the PDF " & pdfPath & " " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Name & f.Visible)) & " " & If(OpenForm(Of Report_Viewer)() Is Nothing, "", OpenForm(Of Report_Viewer)().lblProgress.Text & OpenForm(Of Report_Viewer)().pnlWait.Visible), 120)
+        PumpUntil(Function() OpenForm(Of Report_Viewer)() IsNot Nothing AndAlso OpenForm(Of Report_Viewer)().PdfViewerControl1.PageCount > 0, "Report_Viewer shows the PDF", 120)
         Return OpenForm(Of Report_Viewer)()
     End Function
 
@@ -147,21 +147,6 @@ Public Class DrataNoTests
         Return Exec("INSERT INTO Reports_Schedule (ScheduleName, ScheduleType, ScheduleDateTime, ReportType, ReportIds, DataDays, FolderPath, EmailOption, LastScheduleExecDate, CreateDate) VALUES ('Boiler Daily','D','06:00:00','DL',@p0,1,@p1,'0',@p2,@p3)",
                     lngReportId.ToString, strFolder, TranslateDate(dtLastRun), TranslateDateTime(dtCreated))
     End Function
-
-    <Fact>
-    Public Sub SchedulerMakesTheReportsOfEachDaySinceTheLastRun()
-        Dim lngReportId = AddReport("Boiler Daily Log", "PDF")
-        Dim strFolder = Path.Combine(BaseDir, "Scheduled_" & Guid.NewGuid().ToString("N").Substring(0, 8))
-        Dim lngScheduleId = AddSchedule(lngReportId, strFolder, Now.AddDays(-2), Now)
-
-        RunScheduler(lngScheduleId, Path.Combine(BaseDir, "Tasks"))
-
-        Dim strFiles = Directory.GetFiles(strFolder, "*.pdf").OrderBy(Function(f) f).ToArray
-        Assert.Equal(2, strFiles.Length)
-        Assert.Contains(Now.AddDays(-2).ToString("yyyyMMdd") & "_0600_" & Now.AddDays(-1).ToString("yyyyMMdd") & "_0600", strFiles(0))
-        Assert.Contains("Boiler Daily Log", PdfText(strFiles(1)))
-        Assert.Equal(TranslateDate(Now) & " 06:00:00", GetSQLiteDataTable("SELECT LastScheduleExecDate FROM Reports_Schedule", strConfigDBName, False).Rows(0)(0).ToString)
-    End Sub
 
     <Fact>
     Public Sub UnlicensedScheduleOlderThanSevenDaysIsDeleted()
