@@ -158,7 +158,7 @@ CREATE TABLE IF NOT EXISTS Reports_Tables_Cells_Controls (
 
 CREATE TABLE IF NOT EXISTS Reports_Tables_Cells_Controls_Tags (
     ControlTagId INTEGER PRIMARY KEY AUTOINCREMENT, ControlId INTEGER, ReportId INTEGER, UnitId INTEGER, ProductId INTEGER,
-    TagConfigId INTEGER DEFAULT 0, TagType TEXT, TagCount INTEGER DEFAULT 0, RowNo INTEGER DEFAULT 0, ColumnNo INTEGER DEFAULT 0,
+    TagConfigId INTEGER DEFAULT 0, TagType TEXT, TagCount INTEGER DEFAULT 0,
     ControlText TEXT, ControlColor TEXT, ControlFonts TEXT, ControlFormat TEXT, ControlVisibility INTEGER DEFAULT 1,
     ControlDataPosition INTEGER DEFAULT 0, DataPosition_Condition TEXT,
     ReplaceTextCondition TEXT, ReplaceFontCondition TEXT, ReplaceColorCondition TEXT,

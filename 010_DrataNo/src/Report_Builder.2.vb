@@ -289,7 +289,7 @@ Partial Public Class Report_Builder
         pnlNoSelection.BringToFront()
         pnlNoSelection.Dock = DockStyle.Fill
     End Sub
-    Private Sub BatchSelection_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub BatchSelection_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs)
         Application.Exit()
     End Sub
     Public Sub New()

@@ -262,6 +262,14 @@ Partial Public Class Report_Builder
         lblLogDateTime.Text = TranslateDateTime(Now)
     End Sub
 
+    ''' <summary>
+    ''' Closing the builder ends the program (the hidden SplashScreen is the main form). Joined
+    ''' once closed: Application.Exit raises FormClosing again, so from FormClosing it would recurse.
+    ''' </summary>
+    Private Sub Report_Builder_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        BatchSelection_FormClosing(sender, Nothing)
+    End Sub
+
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Me.Close()
     End Sub

@@ -149,6 +149,21 @@ Public Class DrataNoTests
     End Function
 
     <Fact>
+    Public Sub SchedulerMakesTheReportOfEachDaySinceTheLastRun()
+        Dim lngReportId = AddReport("Boiler Daily Log", "PDF")
+        Dim strFolder = Path.Combine(BaseDir, "Scheduled_" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Dim lngScheduleId = AddSchedule(lngReportId, strFolder, Now.AddDays(-2), Now)
+
+        RunScheduler(lngScheduleId, Path.Combine(BaseDir, "Tasks"))
+
+        Dim strFiles = Directory.GetFiles(strFolder, "*.pdf").OrderBy(Function(f) f).ToArray
+        Assert.Equal(2, strFiles.Length)
+        Assert.EndsWith("Boiler Daily Log_" & Now.AddDays(-2).ToString("yyyyMMdd") & "_0600_" & Now.AddDays(-1).ToString("yyyyMMdd") & "_0600.pdf", strFiles(0))
+        Assert.Contains("Boiler Daily Log", PdfText(strFiles(1)))
+        Assert.Equal(CDate(Now.ToString("yyyy-MM-dd") & " 06:00:00"), CDate(GetSQLiteDataTable("SELECT LastScheduleExecDate FROM Reports_Schedule", strConfigDBName, False).Rows(0)(0)))
+    End Sub
+
+    <Fact>
     Public Sub UnlicensedScheduleOlderThanSevenDaysIsDeleted()
         Dim lngReportId = AddReport("Boiler Daily Log", "PDF")
         Dim strFolder = Path.Combine(BaseDir, "Scheduled_" & Guid.NewGuid().ToString("N").Substring(0, 8))

@@ -66,7 +66,7 @@ Public Module TestEnv
         Dim lngTable = Exec("INSERT INTO Reports_Tables (ReportId,ReportSection,TableSrNo,TableNo,TableType,TableRows,TableCols,TableTitle,TableFlowBreak,SpacingBefore,SpacingAfter,PageBreakAfter,CustomFunction,CustomFunction_Parameter,SummarySectionDisplay) VALUES (@p0,@p1,1,'T1','STD',1,1,'','0',5,5,0,'','','')", lngReportId, strSection)
         Dim lngCell = Exec("INSERT INTO Reports_Tables_Cells (TableId,ReportId,RowNo,RowSpan,ColumnNo,ColSpan,RowType,CellBgColor,CellBorder,CellAlignment,CellWidth,CellHeight,CellPadding) VALUES (@p0,@p1,0,0,0,0,'H','White',15,32,100,0,'2,2,2,2')", lngTable, lngReportId)
         Dim lngControl = Exec("INSERT INTO Reports_Tables_Cells_Controls (CellId,ReportId,ControlType) VALUES (@p0,@p1,@p2)", lngCell, lngReportId, intControlType)
-        Exec("INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlId,ReportId,TagConfigId,TagType,RowNo,ColumnNo,ControlText,ControlColor,ControlFonts,ControlFormat,ControlVisibility,ControlDataPosition,DataPosition_Condition,ReplaceTextCondition,ReplaceFontCondition,ReplaceColorCondition) VALUES (@p0,@p1,0,'S',0,0,@p2,'#000000','Arial, 9pt','','1',@p3,'','','','')",
+        Exec("INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlId,ReportId,TagConfigId,TagType,ControlText,ControlColor,ControlFonts,ControlFormat,ControlVisibility,ControlDataPosition,DataPosition_Condition,ReplaceTextCondition,ReplaceFontCondition,ReplaceColorCondition) VALUES (@p0,@p1,0,'S',@p2,'#000000','Arial, 9pt','','1',@p3,'','','','')",
              lngControl, lngReportId, strText, CInt(modStructures.ControlDataPosition.Current_Value))
     End Sub
 

@@ -79,8 +79,8 @@ Public Class ReportFixture
         Dim lngCellId = InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells (TableId,ReportId,RowNo,RowSpan,ColumnNo,ColSpan,RowType,CellBgColor,CellBorder,CellAlignment,CellWidth,CellHeight,CellPadding) VALUES (" &
                                                  lngTableId & "," & lngReportId & "," & intRow & ",0," & intCol & ",0,'" & IIf(intRow = 0, "H", "D") & "','White',15,32," & intWidth & ",0,'2,2,2,2')", strConfigDBName, False)
         Dim lngControlId = InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells_Controls (CellId,ReportId,ControlType) VALUES (" & lngCellId & "," & lngReportId & "," & CInt(intControlType) & ")", strConfigDBName, False)
-        Return InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlId,ReportId,TagConfigId,TagType,RowNo,ColumnNo,ControlText,ControlColor,ControlFonts,ControlFormat,ControlVisibility,ControlDataPosition,DataPosition_Condition,ReplaceTextCondition,ReplaceFontCondition,ReplaceColorCondition) VALUES (" &
-                                        lngControlId & "," & lngReportId & "," & lngTagConfigId & ",'" & IIf(lngTagConfigId > 0, "N", "S") & "'," & intRow & "," & intCol & ",'" & strText & "','#000000','Arial, 9pt','" & strFormat & "','1'," & CInt(intDataPosition) & ",'','','','')", strConfigDBName, False)
+        Return InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlId,ReportId,TagConfigId,TagType,ControlText,ControlColor,ControlFonts,ControlFormat,ControlVisibility,ControlDataPosition,DataPosition_Condition,ReplaceTextCondition,ReplaceFontCondition,ReplaceColorCondition) VALUES (" &
+                                        lngControlId & "," & lngReportId & "," & lngTagConfigId & ",'" & IIf(lngTagConfigId > 0, "N", "S") & "','" & strText & "','#000000','Arial, 9pt','" & strFormat & "','1'," & CInt(intDataPosition) & ",'','','','')", strConfigDBName, False)
     End Function
 
     ''' <summary>A chart control (GraphType "L" line, "B" bar) with one series per tag, as uc_Graph saves it.</summary>
