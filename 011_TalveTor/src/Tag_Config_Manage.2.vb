@@ -72,7 +72,7 @@ Partial Public Class Tag_Config_Manage
             cmbSourceType.Focus()
             Return Nothing
         End If
-        Dim dtSource As DataTable = GetSQLiteDataTable("Select * FROM Source_Config Where SourceId=" & Val(cmbSourceType.SelectedValue), strConfigDBName, True, Nothing)
+        Dim dtSource As DataTable = GetConfigDataTable("Select * FROM Source_Config Where SourceId=@p0", CLng(Val(cmbSourceType.SelectedValue)))
         If dtSource Is Nothing OrElse dtSource.Rows.Count = 0 Then Return Nothing
         Dim drSource As DataRow = dtSource.Rows(0)
         Dim dtTags As New DataTable

@@ -74,10 +74,17 @@ Public Class modProjectFuntion
 
     ''' <summary>"Y" when the report type's screen shows the control with this code (Reports_Screen_Lookup), else "N".</summary>
     Public Shared Function ControlDisply_ReportScreen(ByVal strReportType As String, ByVal strControlCode As String) As String
-        Dim dt As DataTable = GetSQLiteDataTable("SELECT RSL.ControlVisible FROM Reports_Screen_Lookup RSL WHERE RSL.ControlCode='" & ReplaceStr1(strControlCode) &
-            "' AND ((',' || RSL.ReportType || ',') LIKE '%," & ReplaceStr1(strReportType) & ",%' OR RSL.ReportType='')", strConfigDBName, True, Nothing)
-        If IsNothing(dt) OrElse dt.Rows.Count = 0 Then Return "N"
-        Return IIf(dt.Rows(0)("ControlVisible").ToString = "N", "N", "Y")
+        Using objConn As New System.Data.SQLite.SQLiteConnection("data source =" & strDBPath & strConfigDBName & ";Password =" & strDBPassword)
+            Using objCmd As New System.Data.SQLite.SQLiteCommand("SELECT RSL.ControlVisible FROM Reports_Screen_Lookup RSL WHERE RSL.ControlCode=@Code" &
+                " AND ((',' || RSL.ReportType || ',') LIKE @Type OR RSL.ReportType='')", objConn)
+                objCmd.Parameters.AddWithValue("@Code", strControlCode)
+                objCmd.Parameters.AddWithValue("@Type", "%," & strReportType & ",%")
+                objConn.Open()
+                Dim objValue As Object = objCmd.ExecuteScalar()
+                If objValue Is Nothing Then Return "N"
+                Return IIf(objValue.ToString = "N", "N", "Y")
+            End Using
+        End Using
     End Function
 
     ''' <summary>Fills the combo with the units and sub-units after a "Select" row named by strName.</summary>

@@ -377,4 +377,47 @@ Public Class DataSourceTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TagImport_MapsTagsToReportControlsAndListsTheBadOne()
+        Dim lngSource As Long = AddSource("SQL", NewName("Map_"), "127.0.0.1", "master")
+        Dim strTag As String = NewName("Map.Flow.")
+        Dim lngTag As Long = InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId,SourceType,TagGroup,TagName,TagPath,TagId,TagStatus) VALUES (" & lngSource & ",'SQL','DL','Flow','" & strTag & "','7','0')", strConfigDBName, False)
+        Dim lngUnit As Long = InsertSQLLiteRecordQuery("INSERT INTO Units (UnitName,UnitCode,GroupLevel,UnitGroupId) VALUES ('" & NewName("MAPUNIT_") & "','U',0,0)", strConfigDBName, False)
+        ' A report with one data table: the header cell of column 1 and one tag control below it.
+        Dim lngReport As Long = InsertSQLLiteRecordQuery("INSERT INTO Reports (ReportName,ReportType,UnitId,ProductId) VALUES ('" & NewName("MapReport_") & "','D','All','All')", strConfigDBName, False)
+        Dim lngTable As Long = InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables (ReportId,ReportSection,TableSrNo,TableType,TableRows,TableCols) VALUES (" & lngReport & ",'D',1,'DAT',2,1)", strConfigDBName, False)
+        InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells (TableId,ReportId,RowNo,ColumnNo,RowType) VALUES (" & lngTable & "," & lngReport & ",0,1,'H')", strConfigDBName, False)
+        Dim lngCell As Long = InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells (TableId,ReportId,RowNo,ColumnNo,RowType) VALUES (" & lngTable & "," & lngReport & ",1,1,'D')", strConfigDBName, False)
+        Dim lngControl As Long = InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells_Controls (CellId,ReportId,ControlType) VALUES (" & lngCell & "," & lngReport & ",2)", strConfigDBName, False)
+
+        ' The Tag_Mapping sheet in the columns its export writes; the second row names a tag that does not exist.
+        Dim dtSheet As New DataTable
+        For Each strColumn As String In {"ControlId", "ControlTagId", "UnitId", "UnitName", "ProductId", "ProductName", "ControlText", "TagPath", "TagType", "ControlVisibility",
+                                         "TagResolution", "ControlFonts", "ControlColor", "FormulaForText_TagPath", "FormulaForText_Operator", "FormulaForText_Value",
+                                         "FormulaForText_FormulaResult", "FormulaForFont_TagPath", "FormulaForFont_Operator", "FormulaForFont_Value", "FormulaForFont_FormulaResult",
+                                         "FormulaForColor_TagPath", "FormulaForColor_Operator", "FormulaForColor_Value", "FormulaForColor_FormulaResult", "TagText", "ControlDataPosition"}
+            dtSheet.Columns.Add(strColumn)
+        Next
+        dtSheet.Rows.Add({lngControl, "0", lngUnit, "0", "", "", "", strTag, "F", "1", "2", "", "Blue"}.Concat(Enumerable.Repeat("", 13)).Concat({"First_Value"}).ToArray)
+        dtSheet.Rows.Add({lngControl, "0", lngUnit, "0", "", "", "", "No.Such.Tag", "F", "1", "2", "", ""}.Concat(Enumerable.Repeat("", 13)).Concat({"Current_Value"}).ToArray)
+        Dim strFile As String = Path.Combine(strDBPath, "Map_TM_" & lngReport & ".xlsx")
+        Dim objExcel As New clsNPOI_Excel
+        objExcel.WriteExcelWithNPOI(strFile, "Tag_Mapping", dtSheet, Nothing, Nothing)
+        Assert.Equal("", objExcel.strExcelError)
+
+        Using d As New Dialogs
+            Dim frm As Tag_Import = OpenFromMenu(Of Tag_Import)(LogIn("admin", "admin"), "Tag_Import")
+            frm.cmbAction.SelectedIndex = 1
+            frm.cmbActionType.SelectedValue = "TM"
+            frm.cmbSource.SelectedValue = lngReport
+            frm.txtExcelFilePath.Text = strFile
+            frm.cmdProcessFile.PerformClick()
+            WaitFor(Function() frm.cmdProcessFile.Enabled)
+            Assert.Equal("SOME RECORDS ARE NOT IMPORTED, PLEASE CHECK THE ERROR LIST", d.Messages.Last)
+            Assert.Equal({"No.Such.Tag|TagPath does not Exist"}, frm.grdErrorGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("TagPath").Value & "|" & r.Cells("ImportError").Value)))
+            Assert.Equal({lngTag & "|" & lngUnit & "|2|Blue|4"}, Rows("SELECT TagConfigId,UnitId,ControlFormat,ControlColor,ControlDataPosition FROM Reports_Tables_Cells_Controls_Tags WHERE ControlId=" & lngControl).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+            frm.Close()
+        End Using
+    End Sub
+
 End Class
