@@ -70,8 +70,14 @@ Partial Public Class SQL_Config
         Return True
     End Function
 
+    ''' <summary>
+    ''' The report engine reads a PCS alarm / event source's project UID from Source_Config.BadQualityValue
+    ''' (clsCreateReport_1_1 PCS7_AlarmEvent_TableSQlQuery), but no screen or query says where the UID is taken from:
+    ''' the source is saved without it, and the user is told so.
+    ''' </summary>
     Private Sub SavePCSSourceProjectId()
-        Throw New NotImplementedException("SavePCSSourceProjectId")
+        WriteErrorLogFileXml("SavePCSSourceProjectId", "PCS PROJECT ID IS NOT SAVED", txtSQLAlias.Text, String.Empty, String.Empty, TranslateDateTime(Now), String.Empty)
+        MsgBox("PCS PROJECT ID IS NOT SAVED", MsgBoxStyle.Information)
     End Sub
 
     Private Sub cmdSQLServer_Click(sender As Object, e As EventArgs) Handles cmdSQLServer.Click

@@ -4,7 +4,8 @@ Imports System.Data.SQLite
 Imports TalveTor_Class.modProjectFuntion
 ''' <summary>
 ''' Tag_Import's worker progress and completion, the unit / sub-unit / product cascade, the error grid, and the
-''' Unit / Sub_Unit / Product workbook (download and import).
+''' Unit / Sub_Unit / Product workbook, the Tag_Mapping, Graph_Settings and Graph_Tag_Mapping sheets (download and import)
+''' and the check of a sheet's formula columns.
 ''' </summary>
 Partial Public Class Tag_Import
 

@@ -13,7 +13,6 @@ namespace MessagingToolkit.QRCode.Codec
 
         public ENCODE_MODE QRCodeEncodeMode { get; set; } = ENCODE_MODE.BYTE;
         public ERROR_CORRECTION QRCodeErrorCorrect { get; set; } = ERROR_CORRECTION.M;
-        public int QRCodeScale { get; set; } = 4;
 
         public Bitmap Encode(string content, Encoding encoding)
         {
@@ -21,9 +20,7 @@ namespace MessagingToolkit.QRCode.Codec
             using (var generator = new QRCodeGenerator())
             using (var data = generator.CreateQrCode(content, level, encoding is UTF8Encoding, encoding is UTF8Encoding))
             using (var code = new QRCoder.QRCode(data))
-                return code.GetGraphic(QRCodeScale);
+                return code.GetGraphic(4);
         }
-
-        public Bitmap Encode(string content) => Encode(content, Encoding.UTF8);
     }
 }

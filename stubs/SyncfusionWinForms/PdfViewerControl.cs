@@ -219,10 +219,9 @@ namespace Syncfusion.Windows.PdfViewer
 
 namespace Syncfusion.Licensing
 {
-    /// <summary>Stand-in for Syncfusion's licence registration: it keeps the key it is given and licenses nothing.</summary>
+    /// <summary>Stand-in for Syncfusion's licence registration: it takes the key and licenses nothing.</summary>
     public static class SyncfusionLicenseProvider
     {
-        public static string RegisteredKey { get; private set; }
-        public static void RegisterLicense(string licenseKey) { RegisteredKey = licenseKey; }
+        public static void RegisterLicense(string licenseKey) { }
     }
 }

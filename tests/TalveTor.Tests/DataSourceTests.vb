@@ -383,12 +383,13 @@ Public Class DataSourceTests
         Dim strTag As String = NewName("Map.Flow.")
         Dim lngTag As Long = InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId,SourceType,TagGroup,TagName,TagPath,TagId,TagStatus) VALUES (" & lngSource & ",'SQL','DL','Flow','" & strTag & "','7','0')", strConfigDBName, False)
         Dim lngUnit As Long = InsertSQLLiteRecordQuery("INSERT INTO Units (UnitName,UnitCode,GroupLevel,UnitGroupId) VALUES ('" & NewName("MAPUNIT_") & "','U',0,0)", strConfigDBName, False)
-        ' A report with one data table: the header cell of column 1 and one tag control below it.
+        ' A report with one data table: the header cell of column 1 and one tag control below it, its tag not yet chosen.
         Dim lngReport As Long = InsertSQLLiteRecordQuery("INSERT INTO Reports (ReportName,ReportType,UnitId,ProductId) VALUES ('" & NewName("MapReport_") & "','D','All','All')", strConfigDBName, False)
         Dim lngTable As Long = InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables (ReportId,ReportSection,TableSrNo,TableType,TableRows,TableCols) VALUES (" & lngReport & ",'D',1,'DAT',2,1)", strConfigDBName, False)
         InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells (TableId,ReportId,RowNo,ColumnNo,RowType) VALUES (" & lngTable & "," & lngReport & ",0,1,'H')", strConfigDBName, False)
         Dim lngCell As Long = InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells (TableId,ReportId,RowNo,ColumnNo,RowType) VALUES (" & lngTable & "," & lngReport & ",1,1,'D')", strConfigDBName, False)
         Dim lngControl As Long = InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells_Controls (CellId,ReportId,ControlType) VALUES (" & lngCell & "," & lngReport & ",2)", strConfigDBName, False)
+        Dim lngControlTag As Long = InsertSQLLiteRecordQuery("INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlId,ReportId,UnitId,ProductId,TagConfigId) VALUES (" & lngControl & "," & lngReport & "," & lngUnit & ",0,0)", strConfigDBName, False)
 
         ' The Tag_Mapping sheet in the columns its export writes; the second row names a tag that does not exist.
         Dim dtSheet As New DataTable
@@ -398,8 +399,8 @@ Public Class DataSourceTests
                                          "FormulaForColor_TagPath", "FormulaForColor_Operator", "FormulaForColor_Value", "FormulaForColor_FormulaResult", "TagText", "ControlDataPosition"}
             dtSheet.Columns.Add(strColumn)
         Next
-        dtSheet.Rows.Add({lngControl, "0", lngUnit, "0", "", "", "", strTag, "F", "1", "2", "", "Blue"}.Concat(Enumerable.Repeat("", 13)).Concat({"First_Value"}).ToArray)
-        dtSheet.Rows.Add({lngControl, "0", lngUnit, "0", "", "", "", "No.Such.Tag", "F", "1", "2", "", ""}.Concat(Enumerable.Repeat("", 13)).Concat({"Current_Value"}).ToArray)
+        dtSheet.Rows.Add({lngControl, lngControlTag, lngUnit, "0", "", "", "", strTag, "F", "1", "2", "", "Blue"}.Concat(Enumerable.Repeat("", 13)).Concat({"First_Value"}).ToArray)
+        dtSheet.Rows.Add({lngControl, lngControlTag, lngUnit, "0", "", "", "", "No.Such.Tag", "F", "1", "2", "", ""}.Concat(Enumerable.Repeat("", 13)).Concat({"Current_Value"}).ToArray)
         Dim strFile As String = Path.Combine(strDBPath, "Map_TM_" & lngReport & ".xlsx")
         Dim objExcel As New clsNPOI_Excel
         objExcel.WriteExcelWithNPOI(strFile, "Tag_Mapping", dtSheet, Nothing, Nothing)
@@ -416,6 +417,22 @@ Public Class DataSourceTests
             Assert.Equal("SOME RECORDS ARE NOT IMPORTED, PLEASE CHECK THE ERROR LIST", d.Messages.Last)
             Assert.Equal({"No.Such.Tag|TagPath does not Exist"}, frm.grdErrorGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("TagPath").Value & "|" & r.Cells("ImportError").Value)))
             Assert.Equal({lngTag & "|" & lngUnit & "|2|Blue|4"}, Rows("SELECT TagConfigId,UnitId,ControlFormat,ControlColor,ControlDataPosition FROM Reports_Tables_Cells_Controls_Tags WHERE ControlId=" & lngControl).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+
+            ' The export of the same list shows the mapped tag.
+            Dim strSample As String = Path.Combine(Application.StartupPath, "Sample")
+            Directory.CreateDirectory(strSample)
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sample", "Tag_Mapping.xlsx"), Path.Combine(strSample, "Tag_Mapping.xlsx"), True)
+            Dim strFolder As String = Path.Combine(strDBPath, NewName("MapExport_"))
+            Directory.CreateDirectory(strFolder)
+            frm.cmbAction.SelectedIndex = 0
+            frm.cmbActionType.SelectedValue = "TM"
+            frm.cmbSource.SelectedValue = lngReport
+            frm.txtExcelFilePath.Text = strFolder
+            frm.cmdProcessFile.PerformClick()
+            WaitFor(Function() frm.cmdProcessFile.Enabled)
+            Assert.Equal("DATA EXPORTED SUCCESSFULLY", d.Messages.Last)
+            Dim dtExport As DataTable = objExcel.GetDataTableFromExcel(Directory.GetFiles(strFolder, "*_TM_" & lngReport & ".xlsx").Single, "Tag_Mapping")
+            Assert.Equal({lngControlTag & "|" & strTag & "|First_Value"}, dtExport.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ControlTagId") & "|" & r("TagPath") & "|" & r("ControlDataPosition"))))
             frm.Close()
         End Using
     End Sub
