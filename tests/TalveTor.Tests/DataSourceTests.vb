@@ -303,7 +303,7 @@ Public Class DataSourceTests
         Dim strFile As String = Path.Combine(strFolder, "Unit_SubUnit_Product.xlsx")
         Dim objExcel As New clsNPOI_Excel
         For Each objSheet In {Tuple.Create("Unit", {"0|1|" & strUnit & "|U1"}), Tuple.Create("Sub_Unit", {"0|1|" & strUnit & " SUB|S1|" & strUnit, "0|2|ORPHAN|S2|NO SUCH UNIT"}),
-                              Tuple.Create("Product", {"0||" & strUnit & " PRODUCT|P1|" & strUnit & "," & strUnit & " SUB"})}
+                              Tuple.Create("Product", {"0||" & strUnit & " PRODUCT|PX1|" & strUnit & "," & strUnit & " SUB"})}
             Dim dtSheet As New DataTable
             For Each strColumn As String In {"ID", "SrNo", "Name", "Code", "UnitName"}.Take(IIf(objSheet.Item1 = "Unit", 4, 5))
                 dtSheet.Columns.Add(strColumn)

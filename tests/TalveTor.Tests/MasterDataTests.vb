@@ -127,6 +127,7 @@ Public Class MasterDataTests
             frmSub.txtSrNo.Text = "1" : frmSub.txtName.Text = "SUBUNIT_T1" : frmSub.txtCode.Text = "SU1"
             frmSub.frmtoolBar.cmdSave.PerformClick()
             Dim dtSub As DataTable = Rows("SELECT * FROM Units WHERE UnitName='SUBUNIT_T1'")
+            Assert.True(dtSub.Rows.Count = 1, String.Join(" | ", d.Messages))
             Assert.Equal(1L, CLng(dtSub.Rows(0)("GroupLevel")))
             Assert.Equal(lngUnit, CLng(dtSub.Rows(0)("UnitGroupId")))
             d.Handler = PickInSearch("SUBUNIT_T1", 0)
@@ -145,6 +146,7 @@ Public Class MasterDataTests
                 If CType(frmProducts.chkUnit.Items(i), DataRowView)("UnitId") = lngUnit Then frmProducts.chkUnit.SetItemChecked(i, True)
             Next
             frmProducts.frmtoolBar.cmdSave.PerformClick()
+            Assert.True(Count("SELECT ProductId FROM Products WHERE ProductName='PROD_T1'") = 1, String.Join(" | ", d.Messages))
             Assert.Equal(lngUnit.ToString, Rows("SELECT UnitIds FROM Products WHERE ProductName='PROD_T1'").Rows(0)(0))
             d.Handler = PickInSearch("PROD_T1", 0)
             frmProducts.frmtoolBar.cmdFind.PerformClick()

@@ -1,10 +1,10 @@
 Imports System.Data.SQLite
 
 ''' <summary>
-''' Config-database statements of the report designer (Report_Config, uc_Graph) with the values as
+''' Config-database statements of TalveTor and DrataNo with the values as
 ''' parameters (@p0, @p1, ...), on the same connection settings as modSQLite.
 ''' </summary>
-Friend Module modReportDesignQuery
+Public Module modConfigQuery
 
     Private Function NewConfigCommand(ByVal objConn As SQLiteConnection, ByVal strQuery As String, ByVal objValues() As Object) As SQLiteCommand
         Dim objCmd As New SQLiteCommand(strQuery, objConn)
