@@ -258,10 +258,10 @@ Partial Public Class Tag_Import
         For intCol As Integer = 0 To strGraphSettingColumns.GetLength(0) - 1
             strColumns &= "," & IIf(strGraphSettingColumns(intCol, 1) = String.Empty, "TC.TagPath", "RTCCT." & strGraphSettingColumns(intCol, 1)) & " AS [" & strGraphSettingColumns(intCol, 0) & "]"
         Next
-        Return GetSQLiteDataTable("SELECT RTCCT.ControlId,RTCCT.ControlTagId,RTCCT.UnitId,U.UnitName,RTCCT.ProductId,P.ProductName,RTCCT.ControlText AS [Graph Control]" & strColumns &
+        Return GetConfigDataTable("SELECT RTCCT.ControlId,RTCCT.ControlTagId,RTCCT.UnitId,U.UnitName,RTCCT.ProductId,P.ProductName,RTCCT.ControlText AS [Graph Control]" & strColumns &
                                   " FROM Reports_Tables_Cells_Controls_Tags RTCCT INNER JOIN Reports_Tables_Cells_Controls RTCC ON RTCC.ControlId=RTCCT.ControlId" &
                                   " LEFT JOIN Tag_Configuration TC ON TC.TagConfigId=RTCCT.TagConfigId LEFT JOIN Units U ON U.UnitId=RTCCT.UnitId LEFT JOIN Products P ON P.ProductId=RTCCT.ProductId" &
-                                  " WHERE RTCCT.ReportId=" & Val(strSource_Report_Id) & " AND RTCC.ControlType=120 ORDER BY RTCCT.ControlId,U.UnitName,P.ProductName", strConfigDBName, True, Nothing)
+                                  " WHERE RTCCT.ReportId=@p0 AND RTCC.ControlType=120 ORDER BY RTCCT.ControlId,U.UnitName,P.ProductName", Val(strSource_Report_Id))
     End Function
 
     ''' <summary>Graph_Settings sheet: updates the graph settings of each listed graph control tag.</summary>
@@ -313,11 +313,11 @@ Partial Public Class Tag_Import
 
     ''' <summary>One row per series (Reports_Tables_Cells_Controls_Tags_Graph) of the report's graph control tags, in the columns of the Graph_Tag_Mapping sheet.</summary>
     Private Function Download_Graph_Tag_Mapping() As DataTable
-        Return GetSQLiteDataTable("SELECT RTCCT.ControlTagId,G.GraphTagId,RTCCT.UnitId,U.UnitName,RTCCT.ProductId,P.ProductName,RTCCT.ControlText AS [Graph Control],TC.TagPath," &
+        Return GetConfigDataTable("SELECT RTCCT.ControlTagId,G.GraphTagId,RTCCT.UnitId,U.UnitName,RTCCT.ProductId,P.ProductName,RTCCT.ControlText AS [Graph Control],TC.TagPath," &
                                   "G.Series_Title AS [Series Title],G.Series_Color AS [Series Color],G.Series_Axsis AS [Series Axsis]" &
                                   " FROM Reports_Tables_Cells_Controls_Tags_Graph G INNER JOIN Reports_Tables_Cells_Controls_Tags RTCCT ON RTCCT.ControlTagId=G.ControlTagId" &
                                   " LEFT JOIN Tag_Configuration TC ON TC.TagConfigId=G.TagConfigId LEFT JOIN Units U ON U.UnitId=RTCCT.UnitId LEFT JOIN Products P ON P.ProductId=RTCCT.ProductId" &
-                                  " WHERE RTCCT.ReportId=" & Val(strSource_Report_Id) & " ORDER BY RTCCT.ControlId,G.GraphTagId", strConfigDBName, True, Nothing)
+                                  " WHERE RTCCT.ReportId=@p0 ORDER BY RTCCT.ControlId,G.GraphTagId", Val(strSource_Report_Id))
     End Function
 
     ''' <summary>Graph_Tag_Mapping sheet: GraphTagId 0 or blank adds a series to the graph control tag, else updates that series.</summary>

@@ -18,8 +18,8 @@ Public Class modProjectFuntion
         Return String.Join(",", lstIds)
     End Function
 
-    Private Shared Sub FillCheckList(ByVal objList As CheckedListBox, ByVal strQuery As String, ByVal strValue As String, ByVal strText As String)
-        Dim dt As DataTable = GetSQLiteDataTable(strQuery, strConfigDBName, True, Nothing)
+    Private Shared Sub FillCheckList(ByVal objList As CheckedListBox, ByVal strQuery As String, ByVal strValue As String, ByVal strText As String, ParamArray objValues() As Object)
+        Dim dt As DataTable = GetConfigDataTable(strQuery, objValues)
         If IsNothing(dt) Then Exit Sub
         objList.DataSource = dt
         objList.DisplayMember = strText
@@ -37,11 +37,15 @@ Public Class modProjectFuntion
     ''' <summary>Products that belong to any of the units in strUnitIds (comma-separated).</summary>
     Public Shared Sub PopulateProductListBox(ByVal objList As CheckedListBox, ByVal strUnitIds As String)
         Dim lstWhere As New List(Of String)
+        Dim lstValues As New List(Of Object)
         For Each strId As String In (strUnitIds & "").Split(","c)
-            If IsNumeric(strId) Then lstWhere.Add("(',' || UnitIds || ',') LIKE '%," & CLng(strId) & ",%'")
+            If IsNumeric(strId) Then
+                lstWhere.Add("(',' || UnitIds || ',') LIKE @p" & lstValues.Count)
+                lstValues.Add("%," & CLng(strId) & ",%")
+            End If
         Next
         If lstWhere.Count = 0 Then lstWhere.Add("1=0")
-        FillCheckList(objList, "SELECT ProductId, ProductName FROM Products WHERE " & String.Join(" OR ", lstWhere) & " ORDER BY ProductName", "ProductId", "ProductName")
+        FillCheckList(objList, "SELECT ProductId, ProductName FROM Products WHERE " & String.Join(" OR ", lstWhere) & " ORDER BY ProductName", "ProductId", "ProductName", lstValues.ToArray())
     End Sub
 
     ''' <summary>Paper orientation of a report: value P or L, as the report engine reads it.</summary>
