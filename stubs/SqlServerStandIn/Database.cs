@@ -1,7 +1,9 @@
 // SQL Server stand-in: one SQL Server database = one SQLite file "<name>.db" in the data folder. Runs a
-// batch statement by statement: USE, CREATE/DROP DATABASE and BACKUP DATABASE ... TO DISK are done here;
-// every other statement is translated (SqlTranslator) and handed on to SQLite, and its result set or row
-// count goes back to the client. T-SQL functions the project calls are SQLite functions (TSqlFunctions).
+// batch statement by statement: USE, CREATE/DROP DATABASE, BACKUP DATABASE ... TO DISK (a copy of the file),
+// RESTORE DATABASE ... FROM DISK (the copy put back) and SqlBulkCopy's metadata query and INSERT BULK (its
+// rows follow in a bulk load packet, BulkLoad) are done here; every other statement is translated
+// (SqlTranslator) and handed on to SQLite, and its result set or row count goes back to the client. T-SQL
+// functions the project calls are SQLite functions (TSqlFunctions).
 using System.Text.RegularExpressions;
 using Microsoft.Data.Sqlite;
 using SQLitePCL;
@@ -13,6 +15,7 @@ public class Database : IDisposable
     public string Name;
     public SqliteConnection Conn;
     readonly HashSet<string> attached = new(StringComparer.OrdinalIgnoreCase);
+    string bulkTable;
 
     public static string FileOf(string name) => Path.Combine(Program.DataFolder, name + ".db");
     public static bool ValidName(string name) => name != "" && name.IndexOfAny(Path.GetInvalidFileNameChars()) < 0 && !name.StartsWith('.');
@@ -71,9 +74,74 @@ public class Database : IDisposable
                 Done(w, inProc, 0, 0, false);
                 continue;
             }
+            if ((m = Regex.Match(s, @"^RESTORE\s+DATABASE\s+\[?([^\]\s]+)\]?\s+FROM\s+DISK\s*=\s*(?:N?'([^']*)'|(@\w+))", RegexOptions.IgnoreCase)).Success)
+            {
+                string disk = m.Groups[2].Success ? m.Groups[2].Value : Convert.ToString(parameters?.FirstOrDefault(p => p.name.Equals(m.Groups[3].Value, StringComparison.OrdinalIgnoreCase)).value);
+                Restore(m.Groups[1].Value, disk, w);
+                Done(w, inProc, 0, 0, false);
+                continue;
+            }
+            // SqlBulkCopy asks for its destination's columns (FMTONLY: no rows), then for each column's collation
+            // as sp_tablecollations_100 gives it (colid, name, tds_collation_100, collation_name).
+            if ((m = Regex.Match(s, @"^SET\s+FMTONLY\s+ON\s+(.+?)\s+SET\s+FMTONLY\s+OFF\s+exec\s+\S*\.\.sp_tablecollations_\d+\s+N'(.*)'$", RegexOptions.IgnoreCase | RegexOptions.Singleline)).Success)
+            {
+                RunSqlite(m.Groups[1].Value, parameters, w, inProc, true);
+                string table = Regex.Match(m.Groups[2].Value.Replace("''", "'"), @"\[((?:[^\]]|\]\])*)\]$").Groups[1].Value.Replace("]]", "]");
+                RunSqlite("SELECT cid + 1 AS colid, name, NULL AS tds_collation_100, CASE WHEN type LIKE '%char%' OR type LIKE '%text%' THEN 'SQL_Latin1_General_CP1_CI_AS' END AS collation_name FROM pragma_table_info(@table)",
+                    new() { ("@table", table) }, w, inProc);
+                continue;
+            }
+            if ((m = Regex.Match(s, @"^insert\s+bulk\s+(.+?)\s*\(", RegexOptions.IgnoreCase | RegexOptions.Singleline)).Success)
+            {
+                bulkTable = m.Groups[1].Value;
+                Done(w, inProc, 0, 0, false);
+                continue;
+            }
             RunSqlite(s, parameters, w, inProc);
         }
         return useDb;
+    }
+
+    /// <summary>The rows of a bulk load into the table INSERT BULK named: COLMETADATA gives the columns and their
+    /// types, each ROW token one row, inserted with its values as the types give them, all in one transaction.</summary>
+    public void BulkLoad(TdsReader r, TokenWriter w, bool is72)
+    {
+        var columns = new List<(string name, (int, int, int) type)>();
+        r.Byte(); // COLMETADATA
+        for (int i = 0, n = r.UInt16(); i < n; i++)
+        {
+            if (is72) r.UInt16();
+            r.UInt16(); r.UInt16(); // user type, flags
+            var type = r.TypeInfo();
+            columns.Add((r.Chars(r.Byte()), type));
+        }
+        var tr = SqlTranslator.Translate($"INSERT INTO {bulkTable} ({string.Join(", ", columns.Select(c => "[" + c.name + "]"))}) VALUES ({string.Join(", ", columns.Select((c, i) => "?" + (i + 1)))})", Name);
+        bulkTable = null;
+        foreach (string other in tr.OtherDatabases) Attach(other);
+        var db = Conn.Handle;
+        if (raw.sqlite3_prepare_v2(db, tr.Sql, out sqlite3_stmt stmt) != raw.SQLITE_OK) throw Error(raw.sqlite3_errmsg(db).utf8_to_string());
+        long rows = 0;
+        using (stmt)
+        {
+            raw.sqlite3_exec(db, "BEGIN");
+            try
+            {
+                for (; r.At(0xD1); rows++)
+                {
+                    r.Byte();
+                    for (int c = 0; c < columns.Count; c++) Bind(stmt, c + 1, r.Value(columns[c].type));
+                    if (raw.sqlite3_step(stmt) != raw.SQLITE_DONE) throw Error(raw.sqlite3_errmsg(db).utf8_to_string());
+                    raw.sqlite3_reset(stmt);
+                }
+                raw.sqlite3_exec(db, "COMMIT");
+            }
+            catch
+            {
+                raw.sqlite3_exec(db, "ROLLBACK");
+                throw;
+            }
+        }
+        w.Done(0x0010, 0, rows);
     }
 
     void Backup(string name, string disk, TokenWriter w)
@@ -96,7 +164,27 @@ public class Database : IDisposable
         w.Info(3014, $"BACKUP DATABASE successfully processed {new FileInfo(target).Length / 8192 + 1} pages.");
     }
 
-    void RunSqlite(string tsql, List<(string name, object value)> parameters, TokenWriter w, bool inProc)
+    /// <summary>Restores a backup made by Backup: its file is copied back into the database's file.</summary>
+    void Restore(string name, string disk, TokenWriter w)
+    {
+        if (!ValidName(name)) throw new SqlError(102, $"Incorrect syntax near '{name}'.");
+        if (name.Equals(Name, StringComparison.OrdinalIgnoreCase)) throw new SqlError(3101, "Exclusive access could not be obtained because the database is in use.");
+        string source = disk.Replace('\\', '/');
+        try
+        {
+            using var from = new SqliteConnection($"Data Source={source};Mode=ReadOnly;Pooling=False");
+            from.Open();
+            using var to = Open(name);
+            from.BackupDatabase(to.Conn);
+        }
+        catch (Exception ex)
+        {
+            throw new SqlError(3201, $"Cannot open backup device '{disk}'. Operating system error: {ex.Message}");
+        }
+        w.Info(3014, $"RESTORE DATABASE successfully processed {new FileInfo(source).Length / 8192 + 1} pages.");
+    }
+
+    void RunSqlite(string tsql, List<(string name, object value)> parameters, TokenWriter w, bool inProc, bool fmtOnly = false)
     {
         var tr = SqlTranslator.Translate(tsql, Name);
         foreach (string other in tr.OtherDatabases) Attach(other);
@@ -119,8 +207,8 @@ public class Database : IDisposable
                     }
                 int cols = raw.sqlite3_column_count(stmt);
                 var rows = new List<object[]>();
-                int rc;
-                while ((rc = raw.sqlite3_step(stmt)) == raw.SQLITE_ROW)
+                int rc = raw.SQLITE_DONE;
+                while (!fmtOnly && (rc = raw.sqlite3_step(stmt)) == raw.SQLITE_ROW)
                 {
                     var row = new object[cols];
                     for (int c = 0; c < cols; c++)

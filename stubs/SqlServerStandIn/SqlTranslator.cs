@@ -1,7 +1,7 @@
 // SQL Server stand-in: turns the T-SQL the project's own statements use into SQLite SQL. Only what the code
 // sends is covered: [bracketed] names (SQLite reads them as they are), dbo. and three-part names, TOP n,
-// N'..' literals, + joining strings, ISNULL, LEN, (NOLOCK), sys.databases / sys.tables, the date-part
-// argument of DATEADD/DATEDIFF, CONVERT's type argument, CAST(.. AS datetime), and SQL Server's
+// N'..' literals, + joining strings, ISNULL, LEN, @@TRANCOUNT, (NOLOCK), sys.databases / sys.tables, the
+// date-part argument of DATEADD/DATEDIFF, CONVERT's type argument, CAST(.. AS datetime), and SQL Server's
 // CREATE TABLE (IDENTITY, CLUSTERED, ON [PRIMARY], (MAX)), and PIVOT. String literals are never touched.
 using System.Text;
 using System.Text.RegularExpressions;
@@ -61,6 +61,7 @@ public static class SqlTranslator
         s = Regex.Replace(s, @"\bISNULL\s*\(", "IFNULL(", I);
         s = Regex.Replace(s, @"\bLEN\s*\(", "LENGTH(", I);
         s = Regex.Replace(s, @"@@IDENTITY\b", "SCOPE_IDENTITY()", I);
+        s = Regex.Replace(s, @"@@TRANCOUNT\b", "TRANCOUNT()", I);
         s = Regex.Replace(s, @"\b(DATEADD|DATEDIFF|DATEPART)\s*\(\s*(\w+)\s*,", "$1('$2',", I);
         s = Regex.Replace(s, @"\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\w+\s*\))?)\s*,", "CONVERT('$1',", I);
         s = CastToDate(s);

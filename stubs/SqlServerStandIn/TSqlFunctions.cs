@@ -1,5 +1,5 @@
 // SQL Server stand-in: the T-SQL functions the project's statements call, as SQLite functions on each
-// database connection: GETDATE, QUOTENAME, OBJECT_ID, DB_NAME, SCOPE_IDENTITY, DATEADD, DATEDIFF,
+// database connection: GETDATE, QUOTENAME, OBJECT_ID, DB_NAME, SCOPE_IDENTITY, TRANCOUNT, DATEADD, DATEDIFF,
 // DATEPART, CONVERT, FORMAT. Dates are stored as text "yyyy-MM-dd HH:mm:ss[.fff]", which sorts and
 // compares as the dates do.
 using System.Globalization;
@@ -27,6 +27,7 @@ public static class TSqlFunctions
         c.CreateFunction("QUOTENAME", (string s) => s == null ? null : "[" + s.Replace("]", "]]") + "]");
         c.CreateFunction("DB_NAME", () => d.Name);
         c.CreateFunction("SCOPE_IDENTITY", () => raw.sqlite3_last_insert_rowid(c.Handle), isDeterministic: false);
+        c.CreateFunction("TRANCOUNT", () => raw.sqlite3_get_autocommit(c.Handle) != 0 ? 0 : 1, isDeterministic: false);
         c.CreateFunction("OBJECT_ID", (string name) => ObjectId(d, name));
         c.CreateFunction("OBJECT_ID", (string name, string type) => ObjectId(d, name));
         c.CreateFunction("DATEADD", (string part, double n, object date) =>

@@ -1,6 +1,7 @@
 // SQL Server stand-in: one client connection speaking TDS 7.x (MS-TDS): pre-login (with TLS when the client
 // requires encryption), LOGIN7 with a SQL login checked against logins.txt, SQL batches, RPC calls
-// (sp_executesql with its parameters) and attention. Statements are run by Database.cs.
+// (sp_executesql with its parameters), bulk load data (after INSERT BULK) and attention. Statements are run by
+// Database.cs.
 using System.Net.Security;
 using System.Net.Sockets;
 using System.Text;
@@ -9,7 +10,7 @@ namespace SqlServerStandIn;
 
 public class TdsSession
 {
-    const byte PktSqlBatch = 1, PktRpc = 3, PktReply = 4, PktAttention = 6, PktLogin7 = 16, PktPrelogin = 18;
+    const byte PktSqlBatch = 1, PktRpc = 3, PktBulkLoad = 7, PktReply = 4, PktAttention = 6, PktLogin7 = 16, PktPrelogin = 18;
 
     readonly TcpClient client;
     Stream io;
@@ -39,6 +40,7 @@ public class TdsSession
                     case PktLogin7: if (!Login(payload)) return; break;
                     case PktSqlBatch: Send(Batch(payload)); break;
                     case PktRpc: Send(Rpc(payload)); break;
+                    case PktBulkLoad: Send(BulkLoad(payload)); break;
                     case PktAttention: var w = new TokenWriter(this); w.Done(0x0020, 0, 0); Send(w); break;
                     default: var e = new TokenWriter(this); e.Error(40000, "The SQL Server stand-in does not handle TDS packet type " + type + ".", 16); e.Done(2, 0, 0); Send(e); break;
                 }
@@ -247,6 +249,15 @@ public class TdsSession
         Execute(w, sql, named, true);
         w.ReturnStatus(0);
         w.DoneProc(w.Failed ? 2 : 0, 0);
+        return w;
+    }
+
+    /// <summary>SqlBulkCopy's rows, sent after its INSERT BULK statement.</summary>
+    TokenWriter BulkLoad(byte[] p)
+    {
+        var w = new TokenWriter(this);
+        try { db.BulkLoad(new TdsReader(p, 0), w, Is72); }
+        catch (Exception ex) { w.Error(ex is SqlError e ? e.Number : 50000, ex.Message, 16); w.Done(2, 0, 0); }
         return w;
     }
 

@@ -1,6 +1,7 @@
 // SQL Server stand-in: writes TDS response tokens (MS-TDS 2.2.7): LOGINACK, ENVCHANGE, INFO/ERROR, result
 // sets (COLMETADATA + ROW with int, bigint, float, bit, decimal, datetime, nvarchar, varbinary columns),
-// DONE/DONEINPROC/DONEPROC and RETURNSTATUS. TdsReader reads RPC parameter values (TYPE_INFO + data).
+// DONE/DONEINPROC/DONEPROC and RETURNSTATUS. TdsReader reads RPC parameter values and bulk load
+// rows (TYPE_INFO + data).
 using System.Globalization;
 using System.Text;
 
@@ -116,7 +117,8 @@ public class TokenWriter
         else if ((decl.Contains("dec") || decl.Contains("numeric") || decl.Contains("money")) && All(isNumber))
         {
             col.Type = DecimalN; col.Size = 17;
-            var m = System.Text.RegularExpressions.Regex.Match(decl, @"\(\s*\d+\s*,\s*(\d+)\s*\)");
+            // SQLite gives "[decimal](10,2)" as declared type "decimal](10,2".
+            var m = System.Text.RegularExpressions.Regex.Match(decl, @"\(\s*\d+\s*,\s*(\d+)");
             col.Scale = m.Success ? int.Parse(m.Groups[1].Value) : decl.Contains("money") ? 4 : 0;
         }
         else if ((decl.Contains("float") || decl.Contains("real") || decl.Contains("doub")) && All(isNumber)) { col.Type = FltN; col.Size = 8; }
@@ -191,56 +193,70 @@ public class TokenWriter
     }
 }
 
-/// <summary>Reads the parameters of an RPC request: name, TYPE_INFO and value (MS-TDS 2.2.5).</summary>
+/// <summary>Reads the parameters of an RPC request (name, TYPE_INFO and value) and the column types and rows of a
+/// bulk load (MS-TDS 2.2.5, 2.2.6.1).</summary>
 public class TdsReader
 {
     readonly byte[] p; int pos;
     public TdsReader(byte[] p, int pos) { this.p = p; this.pos = pos; }
     public bool End => pos >= p.Length || p[pos] == 0xFF || p[pos] == 0x80;
+    public bool At(int token) => pos < p.Length && p[pos] == token;
     public int Byte() => p[pos++];
     public int UInt16() { int v = BitConverter.ToUInt16(p, pos); pos += 2; return v; }
     byte[] Take(int n) { var b = p[pos..(pos + n)]; pos += n; return b; }
     public string Chars(int n) => Encoding.Unicode.GetString(Take(n * 2));
 
-    public object TypedValue()
+    public object TypedValue() => Value(TypeInfo());
+
+    /// <summary>TYPE_INFO: the type, its maximum length (or -1) and its scale.</summary>
+    public (int type, int max, int scale) TypeInfo()
     {
         int type = Byte();
-        int fixedLen = type switch { 0x1F => 0, 0x30 or 0x32 => 1, 0x34 => 2, 0x38 or 0x3A or 0x3B or 0x7A => 4, 0x3C or 0x3D or 0x3E or 0x7F => 8, _ => -1 };
-        if (fixedLen >= 0) return fixedLen == 0 ? null : Decode(type, Take(fixedLen), 0);
         switch (type)
         {
             case 0x24: case 0x26: case 0x68: case 0x6D: case 0x6E: case 0x6F: // GUID, INTN, BITN, FLTN, MONEYN, DATETIMN
-                { Byte(); int len = Byte(); return len == 0 ? null : Decode(type, Take(len), 0); }
-            case 0x6A: case 0x6C: // DECIMALN, NUMERICN
-                { Byte(); Byte(); int scale = Byte(); int len = Byte(); return len == 0 ? null : Decode(type, Take(len), scale); }
-            case 0x28: { int len = Byte(); return len == 0 ? null : Decode(type, Take(len), 0); } // DATEN
-            case 0x29: case 0x2A: case 0x2B: // TIMEN, DATETIME2N, DATETIMEOFFSETN
-                { int scale = Byte(); int len = Byte(); return len == 0 ? null : Decode(type, Take(len), scale); }
+                return (type, Byte(), 0);
+            case 0x6A: case 0x6C: // DECIMALN, NUMERICN: length, precision, scale
+                { int max = Byte(); Byte(); return (type, max, Byte()); }
+            case 0x29: case 0x2A: case 0x2B: return (type, -1, Byte()); // TIMEN, DATETIME2N, DATETIMEOFFSETN
             case 0xA5: case 0xA7: case 0xAD: case 0xAF: case 0xE7: case 0xEF: // var/fixed binary and (n)char types
                 {
                     int max = UInt16();
                     if (type != 0xA5 && type != 0xAD) Take(5); // collation
-                    byte[] data;
-                    if (max == 0xFFFF)
-                    {
-                        long total = BitConverter.ToInt64(p, pos); pos += 8;
-                        if (total == -1) return null;
-                        var ms = new MemoryStream();
-                        for (int chunk; (chunk = BitConverter.ToInt32(p, pos)) != 0;) { pos += 4; ms.Write(Take(chunk)); }
-                        pos += 4;
-                        data = ms.ToArray();
-                    }
-                    else
-                    {
-                        int len = UInt16();
-                        if (len == 0xFFFF) return null;
-                        data = Take(len);
-                    }
-                    return type == 0xE7 || type == 0xEF ? Encoding.Unicode.GetString(data)
-                         : type == 0xA7 || type == 0xAF ? Encoding.Latin1.GetString(data) : data;
+                    return (type, max, 0);
                 }
-            default: throw new SqlError(8016, $"The SQL Server stand-in does not take RPC parameters of TDS type 0x{type:X2}.");
+            default:
+                if (FixedLength(type) >= 0 || type == 0x28) return (type, -1, 0); // DATEN has no TYPE_INFO
+                throw new SqlError(8016, $"The SQL Server stand-in does not take values of TDS type 0x{type:X2}.");
         }
+    }
+
+    static int FixedLength(int type) => type switch { 0x1F => 0, 0x30 or 0x32 => 1, 0x34 => 2, 0x38 or 0x3A or 0x3B or 0x7A => 4, 0x3C or 0x3D or 0x3E or 0x7F => 8, _ => -1 };
+
+    /// <summary>One value of the type TYPE_INFO gave (MS-TDS 2.2.5.5).</summary>
+    public object Value((int type, int max, int scale) t)
+    {
+        int fixedLen = FixedLength(t.type);
+        if (fixedLen >= 0) return fixedLen == 0 ? null : Decode(t.type, Take(fixedLen), 0);
+        if (t.type < 0xA5) { int len = Byte(); return len == 0 ? null : Decode(t.type, Take(len), t.scale); }
+        byte[] data;
+        if (t.max == 0xFFFF)
+        {
+            long total = BitConverter.ToInt64(p, pos); pos += 8;
+            if (total == -1) return null;
+            var ms = new MemoryStream();
+            for (int chunk; (chunk = BitConverter.ToInt32(p, pos)) != 0;) { pos += 4; ms.Write(Take(chunk)); }
+            pos += 4;
+            data = ms.ToArray();
+        }
+        else
+        {
+            int len = UInt16();
+            if (len == 0xFFFF) return null;
+            data = Take(len);
+        }
+        return t.type == 0xE7 || t.type == 0xEF ? Encoding.Unicode.GetString(data)
+             : t.type == 0xA7 || t.type == 0xAF ? Encoding.Latin1.GetString(data) : data;
     }
 
     static object Decode(int type, byte[] b, int scale)
