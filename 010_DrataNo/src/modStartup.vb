@@ -15,6 +15,8 @@ Public Module modStartup
         strDBPath = SettingFolder("ConfigDBPath")
         strConfigDBName = ConfigurationManager.AppSettings("ConfigDBName") & ""
         strDBPassword = ConfigurationManager.AppSettings("ConfigDBPassword") & ""
+        ' the audit routine of the shared custom-function class (CreateAuditLog) reads the same config database
+        clsCustomizeFunction.strDBPath = strDBPath : clsCustomizeFunction.strConfigDBName = strConfigDBName : clsCustomizeFunction.strDBPassword = strDBPassword
         strCachePath = SettingFolder("CachePath")
     End Sub
 

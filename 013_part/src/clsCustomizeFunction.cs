@@ -3,6 +3,13 @@ using System.ComponentModel;
 using System.Reflection;
 using System.Data;
 using System.Transactions;
+using System.Collections.Generic;
+using System.Data.SQLite;
+#if NETFRAMEWORK
+using System.Data.SqlClient;
+#else
+using Microsoft.Data.SqlClient;
+#endif
 
 ///Class Name must remain as "clsCustomizeFunction"
 ///Function name must equal to Custom Function mentioned in Reports
@@ -32,6 +39,8 @@ public class clsCustomizeFunction
     public DataTable dtReportFormDataTable;
     public int intLogInterval;    
     public string ErrorFileName = String.Empty;
+    /// <summary>The config database (folder ending with a separator, file name, password) the audit routine reads; each program sets them at start from its settings.</summary>
+    public static string strDBPath = String.Empty, strConfigDBName = String.Empty, strDBPassword = String.Empty;
     #endregion
 
     #region Private Members
@@ -261,6 +270,67 @@ public class clsCustomizeFunction
         strCustomFuncName = "ManageAuditLog";
         strCustomFuncParameter = AuditSourceId + "," + UserName;
         CustomizeAudit(null, LogStr, ref exception);
+    }
+    #endregion
+
+    #region Audit Functions
+    /// <summary>
+    /// The audit routine the programs name for CustomizeAudit ("View Report", "Menu Click", "E-Signature", CreateAuditLog's
+    /// text): one Log_Audit row (the table TalveTor's Report_Module_Setup makes in the audit database, with the columns
+    /// UpdateUserAuditTrail writes) on the SQL source whose SourceId is the first part of strCustomFuncParameter, written only
+    /// when ApplicationSetup.AuditLog is "Y". The user is the parameter's second part ("AuditSourceId,UserName"), else the
+    /// parameter table's ApplicationUserName; the new value is the table's rows as "name=value", but for those holding a
+    /// whole table as JSON (the form's Form_Data, the signer's Esigndata with the password). CustomizeAudit logs a failure.
+    /// </summary>
+    private void ManageAuditLog(DataTable Report_Para_DT, string AuditTagName, Exception exception)
+    {
+        string[] strParameter = (strCustomFuncParameter ?? String.Empty).Split(',');
+        string strUserName = strParameter.Length > 1 ? strParameter[1] : String.Empty;
+        List<string> lstNewValue = new List<string>();
+        DataTable dtSource = new DataTable();
+        using (SQLiteConnection objConfigConn = new SQLiteConnection("data source =" + strDBPath + strConfigDBName + ";Password =" + strDBPassword))
+        using (SQLiteCommand objConfigCmd = new SQLiteCommand("SELECT SC.* FROM Source_Config SC, ApplicationSetup A WHERE SC.SourceId=@SourceId AND A.AuditLog='Y'", objConfigConn))
+        {
+            objConfigCmd.Parameters.AddWithValue("@SourceId", strParameter[0]);
+            new SQLiteDataAdapter(objConfigCmd).Fill(dtSource);
+        }
+        if (dtSource.Rows.Count == 0) return;
+
+        if (Report_Para_DT != null)
+            foreach (DataRow drPara in Report_Para_DT.Rows)
+            {
+                string strValue = drPara["value"].ToString();
+                if (drPara["name"].ToString() == "ApplicationUserName" && strUserName == String.Empty) strUserName = strValue;
+                if (!strValue.StartsWith("[") && !strValue.StartsWith("{")) lstNewValue.Add(drPara["name"] + "=" + strValue);
+            }
+        string strNewValue = String.Join(", ", lstNewValue);
+
+        DataRow drSource = dtSource.Rows[0];
+        SqlConnectionStringBuilder objBuilder = new SqlConnectionStringBuilder();
+        objBuilder.DataSource = drSource["SourceServer"] + (drSource["SourcePort"].ToString() == String.Empty || drSource["SourcePort"].ToString() == "1433" ? String.Empty : "," + drSource["SourcePort"]);
+        objBuilder.InitialCatalog = drSource["SourceDataBase"].ToString();
+        objBuilder.TrustServerCertificate = true;
+        if (drSource["SourceAuthentication"].ToString() == "S")
+        {
+            objBuilder.UserID = drSource["SourceUserName"].ToString();
+            objBuilder.Password = drSource["SourcePassword"].ToString();
+        }
+        else objBuilder.IntegratedSecurity = true;
+        using (SqlConnection objConn = new SqlConnection(objBuilder.ConnectionString))
+        using (SqlCommand objCmd = new SqlCommand("INSERT INTO Log_Audit (LogDate,UserId,LoginName,UserName,Parameter,OldValue,NewValue,Comments) VALUES (@LogDate,@UserId,@LoginName,@UserName,@Parameter,@OldValue,@NewValue,@Comments)", objConn))
+        {
+            objCmd.Parameters.AddWithValue("@LogDate", DateTime.Now);
+            objCmd.Parameters.AddWithValue("@UserId", 0L);
+            objCmd.Parameters.AddWithValue("@LoginName", strUserName);
+            objCmd.Parameters.AddWithValue("@UserName", strUserName);
+            // Parameter and NewValue are cut to the sizes of their Log_Audit columns (100 and 500).
+            objCmd.Parameters.AddWithValue("@Parameter", AuditTagName.Length > 100 ? AuditTagName.Substring(0, 100) : AuditTagName);
+            objCmd.Parameters.AddWithValue("@OldValue", String.Empty);
+            objCmd.Parameters.AddWithValue("@NewValue", strNewValue.Length > 500 ? strNewValue.Substring(0, 500) : strNewValue);
+            objCmd.Parameters.AddWithValue("@Comments", String.Empty);
+            objConn.Open();
+            objCmd.ExecuteNonQuery();
+        }
     }
     #endregion
 }

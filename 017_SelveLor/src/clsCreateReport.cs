@@ -99,6 +99,9 @@ namespace SelveLor
             exception = null;
             ErrorFileName = strErrorFileName + "_" + DateTime.Now.Year.ToString() + Functions.MakeString(DateTime.Now.Month.ToString(), 2) + Functions.MakeString(DateTime.Now.Day.ToString(), 2) + ".xml";
             ESignApplicable = "N";
+            Reports_ESignature_Log = null;
+            try
+            {
             clsCstmz.strCustomFuncName = "ManageAuditLog";
             clsCstmz.strCustomFuncParameter = Report_DS.Tables[0].Rows[0]["AuditSourceId"].ToString();
             clsCstmz.ErrorFileName = ErrorFileName;
@@ -109,8 +112,6 @@ namespace SelveLor
             clsCstmz.CustomizeAudit(null, string.Empty, ref exception);
             if (Convert.ToInt64(Report_DS.Tables[1].Rows[0]["ESignatureLevel"]) > 0L) ESignApplicable = "Y";
             if (Report_DS.Tables.Contains(Peltetra_Enum.Report_Table.Reports_ESignature_Log.ToString())) Reports_ESignature_Log = Report_DS?.Tables[(int)Peltetra_Enum.Report_Table.Reports_ESignature_Log].Copy(); else Reports_ESignature_Log = null;
-            try
-            {
                 if (Report_DS != null && Report_DS.Tables.Count > 0)
                 {
                     SourceDS = null;

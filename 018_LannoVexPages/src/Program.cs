@@ -27,6 +27,7 @@ string root = builder.Environment.ContentRootPath;
 ClsDeclaration.strDBPath = Path.GetFullPath(settings["ConfigDBFolder"] ?? "", root) + Path.DirectorySeparatorChar;
 ClsDeclaration.strConfigDBName = settings["ConfigDBName"];
 ClsDeclaration.strDBPassword = settings["ConfigDBPassword"];
+clsCustomizeFunction.strDBPath = ClsDeclaration.strDBPath; clsCustomizeFunction.strConfigDBName = ClsDeclaration.strConfigDBName; clsCustomizeFunction.strDBPassword = ClsDeclaration.strDBPassword;
 ClsDeclaration.strCachePath = Path.GetFullPath(settings["CacheFolder"] ?? "Cache", root) + Path.DirectorySeparatorChar;
 Directory.CreateDirectory(ClsDeclaration.strCachePath);
 

@@ -420,6 +420,7 @@ namespace MelviRel.Controllers
             }
             if (exception != null) strResult = strResult + Environment.NewLine + exception.Message.Replace("\\", "");
             objCustomFunctions.strCustomFuncName = "ManageAuditLog";
+            objCustomFunctions.strCustomFuncParameter = ClsDeclaration.AuditSourceId.ToString() + "," + GetEsignData.Rows[0]["LoginName"].ToString();
             objCustomFunctions.CustomizeAudit(dt_ReportData, "E-Signature", ref exception);
             CSData.Message = strResult;
             CSData.Data = strCsarializedData;
