@@ -81,11 +81,24 @@ public class ApiTests
     }
 
     [Fact]
-    public void AuditRoutes_RunTheCustomHooksAndAnswerEmpty()
+    public void MenuClick_IsWrittenToTheAuditTrail_OnlyWhileAuditLogIsY()
     {
         using var api = app.NewApiClient();
-        var result = WebAppFixture.Api(api, "ManageAuditTrail", new[] { new { name = "hdnPageName", value = "Batch Reports" } });
-        Assert.Equal("", (string)result["Message"]);
+        string page = "Batch Reports " + Guid.NewGuid().ToString("N");
+        var click = new[] { new { name = "hdnPageName", value = page }, new { name = "ApplicationUserName", value = "qa1" } };
+        try
+        {
+            app.SetAuditLog("Y");
+            Assert.Equal("", (string)WebAppFixture.Api(api, "ManageAuditTrail", click)["Message"]);
+        }
+        finally { app.SetAuditLog("N"); }
+        var row = WebAppFixture.AuditRows("Menu Click").Single(r => r["NewValue"].ToString().Contains(page));
+        Assert.Equal("qa1", row["UserName"]);
+        Assert.Equal("hdnPageName=" + page + ", ApplicationUserName=qa1", row["NewValue"]);
+
+        // AuditLog "N": the same click answers the same and writes nothing.
+        Assert.Equal("", (string)WebAppFixture.Api(api, "ManageAuditTrail", click)["Message"]);
+        Assert.Single(WebAppFixture.AuditRows("Menu Click"), r => r["NewValue"].ToString().Contains(page));
         Assert.Equal(HttpStatusCode.OK, api.GetAsync("/ReportBuiderApi/UserActivity").Result.StatusCode);
     }
 

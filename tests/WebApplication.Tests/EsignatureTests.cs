@@ -13,27 +13,9 @@ namespace WebApplication.Tests;
 public class EsignatureTests
 {
     private readonly WebAppFixture app;
-    private static readonly Lazy<bool> logTable = new Lazy<bool>(CreateEsignLog);
+    public EsignatureTests(WebAppFixture fixture) { app = fixture; _ = WebAppFixture.LogDatabase.Value; }
 
-    public EsignatureTests(WebAppFixture fixture) { app = fixture; _ = logTable.Value; }
-
-    private static string Conn(string database) =>
-        "Data Source=127.0.0.1;Initial Catalog=" + database + ";User ID=" + WebAppFixture.SqlUser + ";Password=" + WebAppFixture.SqlPassword + ";TrustServerCertificate=True";
-
-    private static bool CreateEsignLog()
-    {
-        string vb = File.ReadAllText(Path.Combine(WebAppFixture.RepoRoot, "011_TalveTor", "src", "Report_Module_Setup.4.vb"));
-        string script = Regex.Match(vb, "Return \"(CREATE TABLE \\[dbo\\]\\.\\[E_Signature_Log\\].*?)\"", RegexOptions.Singleline).Groups[1].Value;
-        using (var master = new SqlConnection(Conn("master")))
-        {
-            master.Open();
-            new SqlCommand("CREATE DATABASE [" + WebAppFixture.EsignDatabase + "]", master).ExecuteNonQuery();
-        }
-        using var db = new SqlConnection(Conn(WebAppFixture.EsignDatabase));
-        db.Open();
-        new SqlCommand(script, db).ExecuteNonQuery();
-        return true;
-    }
+    private static string Conn(string database) => WebAppFixture.SqlConn(database);
 
     /// <summary>The report form as the report-builder page posts it, with the signer's Esigndata.</summary>
     private static List<Dictionary<string, string>> ReportForm()
@@ -131,5 +113,28 @@ public class EsignatureTests
         using var db = new SqlConnection(Conn(WebAppFixture.EsignDatabase));
         db.Open();
         Assert.Equal(0, Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM E_Signature_Log WHERE ReportId=999", db).ExecuteScalar()));
+    }
+
+    [Fact]
+    public void Approval_IsWrittenToTheAuditTrail_WithTheSigner_ButNotThePassword()
+    {
+        using var api = app.NewApiClient();
+        var form = ReportForm();
+        form.Single(f => f["name"] == "EsignGroup")["value"] = "3"; // a group and period the other tests don't sign
+        form.Single(f => f["name"] == "FromDate")["value"] = "16-12-2026 06:00";
+        form.Single(f => f["name"] == "ToDate")["value"] = "16-12-2026 14:00";
+        form.Add(Signer("", "qa1", "qa-pw", "QA"));
+        try
+        {
+            app.SetAuditLog("Y");
+            Assert.Equal(0, (int)WebAppFixture.Api(api, "EsignApproval", form)["Status"]);
+        }
+        finally { app.SetAuditLog("N"); }
+        var row = WebAppFixture.AuditRows("E-Signature").Last();
+        Assert.Equal("qa1", row["LoginName"]);
+        // The form's fields, but for those holding JSON (Form_Data, and Esigndata with the password).
+        Assert.StartsWith("ReportName=1, ReportName_Print=Batch Summary, ", row["NewValue"].ToString());
+        Assert.EndsWith("FromDate=16-12-2026 06:00, ToDate=16-12-2026 14:00, AddonText1_Print=line clear, EsignGroup=3", row["NewValue"].ToString());
+        Assert.DoesNotContain("qa-pw", row["NewValue"].ToString());
     }
 }

@@ -102,14 +102,14 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, 
         cmd.ExecuteNonQuery();
     }
 
-    /// <summary>Opens the report-builder page of group 11 as the menu links it, fills the form and submits it.</summary>
-    private HttpResponseMessage SubmitForm(string reportId, string from, string to)
+    /// <summary>Opens the report-builder page of group 11 as the menu links it, fills the form and submits it ("" = no report chosen).</summary>
+    private HttpResponseMessage SubmitForm(string reportId, string from, string to, HttpClient browser = null)
     {
-        using var browser = app.NewBrowser();
+        browser ??= app.NewBrowser();
         string page = browser.GetStringAsync("/Home/ReportBuilder?para=" + clsCryptography.Encrypt("GP=" + GroupId + "#PGP=0#PGNM=Boiler")).Result;
         var form = Regex.Matches(page, "<input type=\"hidden\" name=\"([^\"]+)\" value=\"([^\"]*)\"").ToDictionary(m => m.Groups[1].Value, m => WebUtility.HtmlDecode(m.Groups[2].Value));
         form["__RequestVerificationToken"] = Regex.Match(page, "name=\"__RequestVerificationToken\" type=\"hidden\" value=\"([^\"]+)\"").Groups[1].Value;
-        Assert.Contains("<option value=\"" + reportId + "\">", page);
+        if (reportId != "") Assert.Contains("<option value=\"" + reportId + "\">", page);
         form["ReportId"] = reportId;
         form["FromDateTime"] = from;
         form["ToDateTime"] = to;
@@ -176,5 +176,29 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, 
         var data = new System.Data.DataTable();
         data.ReadXml(log);
         Assert.Contains(data.Select("LogDateTime >= '" + since + "'"), r => r["Error"].ToString().StartsWith("Source_DS.Tables[SourceId] has no Row Count"));
+    }
+
+    [Fact]
+    public void NoReportChosen_ShowsThePagesError_WithStatus200()
+    {
+        var response = SubmitForm("", "2026-01-01T09:59", "2026-01-01T11:00");
+        Assert.Equal(HttpStatusCode.OK, response.StatusCode);
+        Assert.Contains("<div class=\"error\">There is no row at position 0.</div>", response.Content.ReadAsStringAsync().Result);
+    }
+
+    [Fact]
+    public void ViewedReport_IsWrittenToTheAuditTrail_WithTheUser()
+    {
+        using var browser = app.NewBrowser();
+        WebAppFixture.Login(browser, "qa1", "qa-pw");
+        try
+        {
+            app.SetAuditLog("Y");
+            SavePdf(SubmitForm("11", "2026-01-01T09:59", "2026-01-01T11:00", browser));
+        }
+        finally { app.SetAuditLog("N"); }
+        var row = WebAppFixture.AuditRows("View Report").Last();
+        Assert.Equal("qa1", row["UserName"]);
+        Assert.Contains("ReportId=11, FromDateTime=2026-01-01 09:59", row["NewValue"].ToString());
     }
 }

@@ -6,6 +6,7 @@ using System.Net.Sockets;
 using System.Runtime.InteropServices;
 using System.Text;
 using System.Text.RegularExpressions;
+using Microsoft.Data.SqlClient;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 
@@ -80,6 +81,46 @@ public class WebAppFixture : IDisposable
         return dir;
     }
 
+    public static string SqlConn(string database) =>
+        "Data Source=127.0.0.1;Initial Catalog=" + database + ";User ID=" + SqlUser + ";Password=" + SqlPassword + ";TrustServerCertificate=True";
+
+    /// <summary>The log database (EsignDatabase, also the audit source 21) with the tables TalveTor's Report_Module_Setup makes in it.</summary>
+    public static readonly Lazy<bool> LogDatabase = new Lazy<bool>(() =>
+    {
+        string vb = File.ReadAllText(Path.Combine(RepoRoot, "011_TalveTor", "src", "Report_Module_Setup.4.vb")) + File.ReadAllText(Path.Combine(RepoRoot, "011_TalveTor", "src", "Report_Module_Setup.6.vb"));
+        using (var master = new SqlConnection(SqlConn("master")))
+        {
+            master.Open();
+            new SqlCommand("CREATE DATABASE [" + EsignDatabase + "]", master).ExecuteNonQuery();
+        }
+        using var db = new SqlConnection(SqlConn(EsignDatabase));
+        db.Open();
+        foreach (string table in new[] { "E_Signature_Log", "Log_Audit" })
+            new SqlCommand(Regex.Match(vb, "Return \"(CREATE TABLE \\[dbo\\]\\.\\[" + table + "\\].*?)\"", RegexOptions.Singleline).Groups[1].Value, db).ExecuteNonQuery();
+        return true;
+    });
+
+    /// <summary>Sets ApplicationSetup.AuditLog ("Y" writes the audit trail) of the running program's config database.</summary>
+    public void SetAuditLog(string flag)
+    {
+        _ = LogDatabase.Value;
+        using var conn = new SQLiteConnection("data source =" + Path.Combine(Folder, "Database", "ConfigDB.db") + ";Password =" + DbPassword);
+        conn.Open();
+        var cmd = new SQLiteCommand("UPDATE ApplicationSetup SET AuditLog = @flag", conn);
+        cmd.Parameters.AddWithValue("@flag", flag);
+        cmd.ExecuteNonQuery();
+    }
+
+    /// <summary>The Log_Audit rows of the audit source with this Parameter (what was done), oldest first.</summary>
+    public static List<System.Data.DataRow> AuditRows(string parameter)
+    {
+        var table = new System.Data.DataTable();
+        var select = new SqlDataAdapter("SELECT * FROM Log_Audit WHERE Parameter = @parameter ORDER BY LogAuditId", SqlConn(EsignDatabase));
+        select.SelectCommand.Parameters.AddWithValue("@parameter", parameter);
+        select.Fill(table);
+        return table.Rows.Cast<System.Data.DataRow>().ToList();
+    }
+
     /// <summary>The config database as the schema file makes it, with a menu group, its report form, units and e-signature setup.</summary>
     private static void CreateConfigDatabase(string file)
     {
@@ -102,9 +143,11 @@ INSERT INTO Configuration_Setting (GroupId, SettingGroupCode, SettingCode, SrNo,
   (2, 'A', 'AddonText1', 5, 'TT', 'Operator note', 'Y', '', '', 'N', '', 'Y'),
   (3, 'A', 'ReportName', 1, 'TD', 'Report', 'Y', 'SELECT ReportId, ReportName FROM Reports', 'PopulateDropdown', 'Y', '', 'N');
 INSERT INTO Esignature_Comment (Comment, Esignature_Group) VALUES ('Reviewed', '1'), ('Approved', '1,2'), ('Rejected', '2');
+INSERT INTO Source_Config (SourceId, SourceType, SourceAuthentication, SourceServer, SourcePort, SourceDataBase, SourceUserName, SourcePassword)
+  VALUES (21, 'SQL', 'S', '127.0.0.1', '1433', @db, @user, @password);
 UPDATE ApplicationSetup SET ESignature = @esign, ESignatureLevel = 2, ESignatureComment1 = '1', EsignatureGroup1 = 'QA', EsignatureGroup2 = 'Supervisors',
   ValidateGroupLocal = 'N', LogIntervalFilter = 'N', SourceAuthentication = 'S', SourceServer = '127.0.0.1', SourceDataBase = @db,
-  SourceUserName = @user, SourcePassword = @password;";
+  SourceUserName = @user, SourcePassword = @password, AuditSourceId = 21, AuditLog = 'N';";
         using var rows = new SQLiteCommand(sql, conn);
         rows.Parameters.AddWithValue("@esign", clsCryptography.Encrypt("Y"));
         rows.Parameters.AddWithValue("@db", EsignDatabase);
