@@ -218,12 +218,14 @@ INSERT INTO ApplicationSetup (CompanyName, ApplicationName, App_DBVersion, Brand
     ClientInstallation, LicenseTempDays, LicenseExtendedDays, ESignature, ESignatureLevel, ValidateESiganture,
     FullScreenApperance, AllowResize, AuditLog, PrintLog, AllowSave, AllowPrint, ValidatePrint,
     SourceAuthentication, SourceServer, SourceDataBase, SourceUserName, SourcePassword, SourcePort, AuditSourceId,
-    Display_DateTime, Display_Draft_Watermark, WaterMark, FilePath, LogIntervalFilter, SortRecordBy)
+    Display_DateTime, Display_Draft_Watermark, WaterMark, FilePath, LogIntervalFilter, SortRecordBy,
+    LogoSectionColor, ReportTypeColor, ControlSectionColor, CompanyFontDetails, ReportTypeFontDetails)
 VALUES ('COMPANY', 'REPORTS', '2.2.1.0', 0, '', '', '', '',
     'qeU4IpCvzJI%3d', '', '', '53QX0yIbIEU%3d', 0, 'N',
     'N', 'Y', 'N', 'N', 'Y', 'Y', 'N',
     'S', '127.0.0.1', '', '', '', '1433', 0,
-    'Y', '', '', '', '', 'ASC');
+    'Y', '', '', '', '', 'ASC',
+    'MidnightBlue', 'SteelBlue', 'White', 'Microsoft Sans Serif, 14.25pt|White', 'Microsoft Sans Serif, 10.2pt, style=Bold|White|SteelBlue');
 
 INSERT INTO Users_Group (UserGroupId, GroupName) VALUES (1, 'ADMINISTRATOR'), (2, 'USER');
 

@@ -81,7 +81,13 @@ Public NotInheritable Class Report_Schedule
         BackgroundWorker1.RunWorkerAsync()
 
     End Sub
-    Private Sub PopulateTagDataTable()
+    ''' <summary>
+    ''' The report's tags (Reports_Tag_DataTable: tag rows joined with their Source_Config) for the report in
+    ''' Reports_DT and the unit, sub-unit and product of ReportFormDataTable, as both report engines read them.
+    ''' Shared: the report builder fills the table the same way for its choices.
+    ''' </summary>
+    Friend Shared Sub PopulateTagDataTable()
+        Dim strQuery As String
         Try
             '----------------------------- Populate Tag Table ----------------------------- 
             Dim Cond As String = String.Empty

@@ -107,6 +107,8 @@ Partial Public Class Report_Builder
                         pnlTableControlPanel.Visible = False
                     End If
                 End If
+                ' SetDefaultControls left every row at 0 %: a panel shown gets its row's height back.
+                If pnlTableControlPanel.Visible Then tblControls.RowStyles.Item(tblControls.GetRow(pnlTableControlPanel)).SizeType = SizeType.AutoSize
 
                 'Label Text and Visible Section
                 objControls = pnlTableControlPanel.Controls.Find("lbl" & MyDataTable.Rows(i).Item("ControlCode"), True)

@@ -667,6 +667,10 @@ Partial Public Class Report_Builder
             End If
         End If
 
+        ' The report's tags for the chosen unit, sub-unit and product, read as the scheduler reads them ('DYT'
+        ' tables got theirs above).
+        If Reports_Tables_DT.Select("TableType='DYT'").Count = 0 Then Report_Schedule.PopulateTagDataTable()
+
         ' The e-signature record is looked up only when ESignature decrypts to "Y" and
         ' ValidateESiganture is "Y".
         If Decrypt(ApplicationSetup_DT.Rows(0).Item("ESignature")).ToString = "Y" Then

@@ -420,7 +420,8 @@ Public Class clsPageHeader
                 WriteErrorLogFile("OnCloseDocument" & vbCrLf & ex.Message)
             End Try
 
-            PageNoTemplate.ShowText(writer.PageNumber.ToString())
+            ' The total: at close iTextSharp has already counted the page that would follow the last one.
+            PageNoTemplate.ShowText((writer.PageNumber - 1).ToString())
             PageNoTemplate.EndText()
         End If
 

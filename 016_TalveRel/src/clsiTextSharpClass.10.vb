@@ -18,7 +18,9 @@ Partial Public Class clsiTextSharpClass
         ' image in the second cell.
         strTempString1 = "Page " & objWriter.PageNumber & " of "
 
-        Dim objFont As iTextSharp.text.pdf.BaseFont = PageNumberFonts.BaseFont
+        ' A font iTextSharp has not registered (FontFactory finds no system fonts on Linux) has no BaseFont:
+        ' the text is then measured with the standard font it is drawn with.
+        Dim objFont As iTextSharp.text.pdf.BaseFont = PageNumberFonts.GetCalculatedBaseFont(False)
         Dim dblTextStringWidth As Double = objFont.GetWidthPoint(strTempString1, PageNumberFonts.Size)
         Dim dblTextStringHeight As Double = objFont.GetAscentPoint(strTempString1, PageNumberFonts.Size) - objFont.GetDescentPoint(strTempString1, PageNumberFonts.Size)
 

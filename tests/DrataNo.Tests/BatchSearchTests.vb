@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Report_Builder's batch search: a batch report whose SQL source (on the SQL Server stand-in,
 ''' stubs/SqlServerStandIn) logs rows with batch id and number; the search lists the batches of the
-''' From/To period, and the batch chosen sets the start and end times.
+''' From/To period, the batch chosen sets the start and end times, and its report is generated.
 ''' </summary>
 Public Class BatchSearchTests
     Implements IDisposable
@@ -53,6 +53,12 @@ Public Class BatchSearchTests
         Assert.Equal(TranslateDateTime(dtDay.AddHours(14)), frmBuilder.dtpST.Text)
         Assert.Equal(TranslateDateTime(dtDay.AddHours(18)), frmBuilder.dtpET.Text)
         Assert.Equal("B-12", CStr(frmBuilder.cmbBHN.SelectedItem.Value))
+
+        ' The batch's report: its period passes the check against the actual batch span.
+        DrataNoTests.GenerateInViewer(frmBuilder)
+        Assert.Empty(Messages)
+        Assert.Equal(TranslateDateTime(dtDay.AddHours(14)), ReportFormDataTable.Rows(0)("BatchStartTime"))
+        Assert.Equal("BATCH-12", ReportFormDataTable.Rows(0)("BatchNo"))
     End Sub
 
 End Class

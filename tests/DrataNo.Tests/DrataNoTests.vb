@@ -18,7 +18,7 @@ Public Class DrataNoTests
         CloseForms()
     End Sub
 
-    Private Function StartBuilder() As Report_Builder
+    Friend Shared Function StartBuilder() As Report_Builder
         Dim frmSplash As SplashScreen = modStartup.CreateStartupForm()
         frmSplash.Show()
         PumpUntil(Function() OpenForm(Of Report_Builder)() IsNot Nothing AndAlso Not frmSplash.Visible, "SplashScreen opens Report_Builder")
@@ -27,7 +27,7 @@ Public Class DrataNoTests
         Return frmBuilder
     End Function
 
-    Private Sub PickReport(ByVal frmBuilder As Report_Builder, ByVal lngReportId As Long, ByVal dtFrom As DateTime, ByVal dtTo As DateTime)
+    Friend Shared Sub PickReport(ByVal frmBuilder As Report_Builder, ByVal lngReportId As Long, ByVal dtFrom As DateTime, ByVal dtTo As DateTime)
         frmBuilder.cmdDataLogReport.PerformClick()
         PumpUntil(Function() frmBuilder.cmbRN.Items.Count > 1, "report list of the data-log type")
         frmBuilder.cmbRN.SelectedIndex = frmBuilder.cmbRN.Items.Cast(Of Object).ToList.FindIndex(Function(i) CLng(i.Value) = lngReportId)
@@ -35,13 +35,13 @@ Public Class DrataNoTests
         frmBuilder.dtpTD.Value = dtTo
     End Sub
 
-    Private Function GenerateInViewer(ByVal frmBuilder As Report_Builder) As Report_Viewer
+    Friend Shared Function GenerateInViewer(ByVal frmBuilder As Report_Builder) As Report_Viewer
         frmBuilder.btnReport.PerformClick()
         PumpUntil(Function() OpenForm(Of Report_Viewer)() IsNot Nothing AndAlso OpenForm(Of Report_Viewer)().PdfViewerControl1.PageCount > 0, "Report_Viewer shows the PDF", 120)
         Return OpenForm(Of Report_Viewer)()
     End Function
 
-    Private Sub ClickToolbar(ByVal frmViewer As Report_Viewer, ByVal strButton As String)
+    Friend Shared Sub ClickToolbar(ByVal frmViewer As Report_Viewer, ByVal strButton As String)
         Dim tsBar = frmViewer.PdfViewerControl1.Controls.OfType(Of ToolStrip).First
         tsBar.Items(strButton).PerformClick()
     End Sub

@@ -20,10 +20,9 @@ Public Module TestEnv
     ''' ApplicationSetup.FilePath names for saved reports.
     ''' </summary>
     Public Function NewConfigDatabase() As String
-        ' As under Application.Run: window messages and worker completions on this thread; dates
-        ' in day/month order, as the builder's pickers show them ("dd/MM/yyyy HH:mm:ss").
+        ' As under Application.Run: window messages and worker completions on this thread. The culture is the
+        ' program's own: Mono takes it from LANG, which .ci/run sets as the README's start commands do.
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         strDBPath = Path.Combine(BaseDir, "TestDatabase") & Path.DirectorySeparatorChar
         strConfigDBName = "DrataNoConfigDB.db"
         strDBPassword = "TalveTorConfig"

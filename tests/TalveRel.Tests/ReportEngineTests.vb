@@ -37,6 +37,7 @@ Public Class ReportEngineTests
         Assert.True(File.Exists(strPdf), strPdf)
         Dim strText = ReportFixture.PdfText(strPdf)
         Assert.Contains("Sunrise Pharma Ltd", strText)
+        Assert.Contains("Page 1 of 1", strText)
         Assert.Contains("Reactor Log", strText)
         Assert.Contains("Reactor R-101", strText)
         Assert.Contains("Temperature", strText)
