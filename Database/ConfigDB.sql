@@ -1,4 +1,4 @@
--- Config database (SQLite, encrypted with SQLCipher through System.Data.SQLite's Password=) shared by TalveTor,
+-- Config database (SQLite, encrypted by SQLite3 Multiple Ciphers through System.Data.SQLite's Password=) shared by TalveTor,
 -- DrataNo and the web application: every table and column their code reads or writes, and the rows a first start
 -- needs (one administrator, the ApplicationSetup row - unlicensed -, report modules, the TalveTor menu).
 -- Make the file with Database/create-config-db.sh <file> <password>, or run this text on a new file opened with

@@ -174,7 +174,8 @@ Public Module modSQLite
 
 
             MyCommand = New SQLiteCommand(strQuery, SQLiteConn)
-            Return MyCommand.ExecuteReader
+            ' The connection closes when the caller closes the reader.
+            Return MyCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
 
         Catch ex As Exception
@@ -183,7 +184,6 @@ Public Module modSQLite
 
         Finally
             If Not IsNothing(MyDataAdapter) Then MyDataAdapter.Dispose()
-            If Not IsNothing(SQLiteConn) Then If SQLiteConn.State = ConnectionState.Open Then SQLiteConn.Close()
         End Try
 
 

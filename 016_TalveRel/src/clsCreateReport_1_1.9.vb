@@ -153,12 +153,16 @@ Partial Public Class clsCreateReport_1_1
 
             MyTableDataTable = TableDataTable(CLng(MyReports_Tables.Rows(intSourceTableLoop)("TableId")), MyReports_Tables.Rows(intSourceTableLoop)("TableType").ToString)
             objItextSharp = New clsiTextSharpClass(ReportId, strReportSection, PdfWriter, pdfDoc, ReportDisplayFormat, objBackGroundWorker, MyTableDataTable, Nothing)
+            ' clsiTextSharpClass counts all the section's tables as Reports_Tables_DT holds them; a horizontal group
+            ' is only some of them, so its table is found there by TableId.
+            Dim intTableIndex As Integer = intSourceTableLoop
+            If Not objHorizontalTable Is Nothing Then intTableIndex = Reports_Tables_DT.Select("ReportId=" & ReportId & " And ReportSection='" & strReportSection & "'").ToList().FindIndex(Function(r) r("TableId").Equals(MyReports_Tables.Rows(intSourceTableLoop)("TableId")))
             If MyReports_Tables.Rows(intSourceTableLoop)("TableType") = "SPT" Then
-                objItextSharp.CreateTable_Split(intSourceTableLoop, MyTableDataTable, objHorizontalTable)
+                objItextSharp.CreateTable_Split(intTableIndex, MyTableDataTable, objHorizontalTable)
             ElseIf MyReports_Tables.Rows(intSourceTableLoop)("TableType") = "DPT" Then
-                objItextSharp.CreateTable_DatePivot(intSourceTableLoop, MyTableDataTable, objHorizontalTable)
+                objItextSharp.CreateTable_DatePivot(intTableIndex, MyTableDataTable, objHorizontalTable)
             Else
-                objTable = objItextSharp.CreateTable(intSourceTableLoop, MyTableDataTable)
+                objTable = objItextSharp.CreateTable(intTableIndex, MyTableDataTable)
                 If Not objTable Is Nothing Then
                     objTable.SpacingAfter = CSng(Val(MyReports_Tables.Rows(intSourceTableLoop)("SpacingAfter").ToString))
                     objTable.SpacingBefore = CSng(Val(MyReports_Tables.Rows(intSourceTableLoop)("SpacingBefore").ToString))

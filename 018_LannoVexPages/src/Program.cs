@@ -6,10 +6,11 @@ using Localisation.Services;
 // The menu partial's code is a compiled Razor view class (Shared/_TopLayoutMenu.cshtml.cs); register it under its view path.
 [assembly: Microsoft.AspNetCore.Razor.Hosting.RazorCompiledItem(typeof(LannoVex.Pages.Shared.Pages_Shared__TopLayoutMenu), "mvc.1.0.view", "/Pages/Shared/_TopLayoutMenu.cshtml")]
 
-// System.Data.SQLite asks for e_sqlite3; off Windows the machine's SQLCipher library serves it (the config database has a password).
+// System.Data.SQLite asks for e_sqlite3; off Windows SQLite3 Multiple Ciphers (package SQLite3MC.PCLRaw.lib) serves it,
+// as for the desktop programs (the config database has a password).
 if (!OperatingSystem.IsWindows())
     NativeLibrary.SetDllImportResolver(typeof(SQLiteConnection).Assembly, (name, assembly, path) =>
-        name == "e_sqlite3" ? NativeLibrary.Load("libsqlcipher.so.0") : IntPtr.Zero);
+        name == "e_sqlite3" ? NativeLibrary.Load("sqlite3mc", assembly, path) : IntPtr.Zero);
 
 var builder = WebApplication.CreateBuilder(args);
 builder.Services.AddRazorPages();

@@ -20,6 +20,15 @@ Public Class modSQLiteTests
     End Sub
 
     <Fact>
+    Public Sub ReaderRowsCanBeReadAndAWriteFollows()
+        Using rdrUser As System.Data.SQLite.SQLiteDataReader = GetSQLiteDataReader("Select LoginName from Users Where LoginName='admin'", strConfigDBName)
+            Assert.True(rdrUser.Read())
+            Assert.Equal("admin", rdrUser("LoginName"))
+        End Using
+        Assert.True(InsertSQLLiteRecordQuery("Insert Into Units (UnitSrno,UnitName,UnitCode,UnitDesc,CreatedBy,ModifedBy) Values (2,'PUMP','P1','WATER','admin','admin')", strConfigDBName, False) > 0)
+    End Sub
+
+    <Fact>
     Public Sub BadQueryIsCaughtAndLogged()
         Dim objEx As Exception = Nothing
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "PdfReport"))

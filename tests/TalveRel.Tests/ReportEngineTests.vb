@@ -47,6 +47,23 @@ Public Class ReportEngineTests
     End Sub
 
     <Fact>
+    Public Sub HorizontalReportHeaderPutsTheTablesOfEachRankSideBySide()
+        ' ControlFlow "H": RANK() OVER numbers the tables by TableSrNo within their TableFlowBreak, and each number
+        ' is one row of tables side by side: break 1 {Alpha, Beta} and break 2 {Gamma} give Alpha beside Gamma, then Beta.
+        Dim lngReportId = objFixture.AddReport("Horizontal Header", "PDF")
+        UpdateSQLLiteTabelQuery("UPDATE Reports SET RHControlFlow='H' WHERE ReportId=" & lngReportId, strConfigDBName, False)
+        Dim strLabels() = {"Alpha", "Beta", "Gamma"}, intBreaks() = {1, 1, 2}
+        For intTable = 0 To 2
+            Dim lngTable = objFixture.AddTable(lngReportId, "RH", intTable + 1, "STD", 1, 1)
+            UpdateSQLLiteTabelQuery("UPDATE Reports_Tables SET TableFlowBreak='" & intBreaks(intTable) & "' WHERE TableId=" & lngTable, strConfigDBName, False)
+            objFixture.AddCell(lngReportId, lngTable, 0, 0, 30, Control_Type.TextLabel, strLabels(intTable) & " table")
+        Next
+        Dim strText = ReportFixture.PdfText(objFixture.RunReport(lngReportId, ReportFixture.LogDay.AddHours(10), ReportFixture.LogDay.AddHours(10).AddMinutes(2)))
+
+        Assert.Matches("Alpha table +Gamma table *\n\s*Beta table", strText)
+    End Sub
+
+    <Fact>
     Public Sub XlsReportHoldsTheSameValues()
         Dim lngReportId = DesignLogReport("Reactor Log XLS", "XLS")
         Dim strFile = objFixture.RunReport(lngReportId, ReportFixture.LogDay.AddHours(10), ReportFixture.LogDay.AddHours(10).AddMinutes(2))

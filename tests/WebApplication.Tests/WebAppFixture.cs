@@ -33,7 +33,7 @@ public class WebAppFixture : IDisposable
     {
         if (!OperatingSystem.IsWindows())
             NativeLibrary.SetDllImportResolver(typeof(SQLiteConnection).Assembly, (name, assembly, path) =>
-                name == "e_sqlite3" ? NativeLibrary.Load("libsqlcipher.so.0") : IntPtr.Zero);
+                name == "e_sqlite3" ? NativeLibrary.Load("sqlite3mc", assembly, path) : IntPtr.Zero);
     }
 
     public WebAppFixture()
