@@ -48,11 +48,12 @@ Public Class ReportEngineTests
 
     <Fact>
     Public Sub HorizontalReportHeaderPutsTheTablesOfEachRankSideBySide()
-        ' ControlFlow "H": RANK() OVER numbers the tables by TableSrNo within their TableFlowBreak, and each number
-        ' is one row of tables side by side: break 1 {Alpha, Beta} and break 2 {Gamma} give Alpha beside Gamma, then Beta.
+        ' ControlFlow "H": RANK() OVER numbers the tables by TableSrNo within their TableFlowBreak, and each number is
+        ' one row of tables side by side. The designer's flow break (Table_Flow_Break.Yes) on Beta: {Alpha, Gamma} with 0
+        ' and {Beta} with 1 give Alpha beside Beta, then Gamma.
         Dim lngReportId = objFixture.AddReport("Horizontal Header", "PDF")
         UpdateSQLLiteTabelQuery("UPDATE Reports SET RHControlFlow='H' WHERE ReportId=" & lngReportId, strConfigDBName, False)
-        Dim strLabels() = {"Alpha", "Beta", "Gamma"}, intBreaks() = {1, 1, 2}
+        Dim strLabels() = {"Alpha", "Beta", "Gamma"}, intBreaks() = {0, 1, 0}
         For intTable = 0 To 2
             Dim lngTable = objFixture.AddTable(lngReportId, "RH", intTable + 1, "STD", 1, 1)
             UpdateSQLLiteTabelQuery("UPDATE Reports_Tables SET TableFlowBreak='" & intBreaks(intTable) & "' WHERE TableId=" & lngTable, strConfigDBName, False)
@@ -60,7 +61,7 @@ Public Class ReportEngineTests
         Next
         Dim strText = ReportFixture.PdfText(objFixture.RunReport(lngReportId, ReportFixture.LogDay.AddHours(10), ReportFixture.LogDay.AddHours(10).AddMinutes(2)))
 
-        Assert.Matches("Alpha table +Gamma table *\n\s*Beta table", strText)
+        Assert.Matches("Alpha table +Beta table *\n\s*Gamma table", strText)
     End Sub
 
     <Fact>

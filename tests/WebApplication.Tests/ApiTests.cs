@@ -43,7 +43,7 @@ public class ApiTests
         Assert.Equal(new[] { "Col0", "Col1" }, Rows(text).Single().Keys);
         Assert.Equal("Dryer D1", Rows(text).Single()["Col1"]);
 
-        var error = WebAppFixture.Api(api, "PopulateDropdown", new[] { Control("SELECT Nothing FROM NoSuchTable") });
+        var error = WebAppFixture.Api(api, "PopulateDropdown", new[] { Control("SELECT UnitName FROM NoSuchTable") });
         Assert.Contains("no such table: NoSuchTable", (string)error["Message"]);
         Assert.Equal("", (string)error["Data"]);
     }
