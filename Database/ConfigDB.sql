@@ -99,7 +99,7 @@ CREATE VIEW IF NOT EXISTS OPC_Master AS
 
 CREATE TABLE IF NOT EXISTS Tag_Configuration (
     TagConfigId INTEGER PRIMARY KEY AUTOINCREMENT, SourceId INTEGER, SourceType TEXT, TagGroup TEXT, TagName TEXT,
-    TagPath TEXT, TagDesc TEXT, TagId TEXT, TagStatus TEXT,
+    TagPath TEXT, TagDesc TEXT, TagId TEXT, TagStatus TEXT DEFAULT '0',
     CreatedBy TEXT, CreatedDate TEXT DEFAULT (datetime('now','localtime')), ModifedBy TEXT, ModifedDate TEXT DEFAULT (datetime('now','localtime'))
 );
 
@@ -275,6 +275,5 @@ INSERT INTO Project_Menu (MenuGroup, MenuName, MenuCommand, UserGroupIds, FormAc
     ('TAGS', 'TAG IMPORT', 'Tag_Import', '1', 'AEDF'),
     ('REPORTS', 'REPORT DESIGN', 'Report_Config', '1', 'AEDF'),
     ('REPORTS', 'CONFIGURATION SETTINGS', 'ConfigurationSettings', '1', 'AEDF'),
-    ('REPORTS', 'CONFIGURE', 'Configure', '1', 'AEDF'),
     ('REPORTS', 'REPORT SCREEN SETUP', 'Report_Screen_Setup_Bak', '1', 'AEDF'),
     ('SETUP', 'REPORT MODULE SETUP', 'Report_Module_Setup', '1', 'AEDF');

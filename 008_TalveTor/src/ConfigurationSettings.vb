@@ -596,6 +596,9 @@ Public Class ConfigurationSettings
                 ConfigureScreen.txtDropdownValue.Text = dt.Rows(0).Item("ControlDropDownValue").ToString
                 ConfigureScreen.txtNote.Text = dt.Rows(0).Item("ControlNote").ToString
                 ConfigureScreen.txtDefaultValue.Text = dt.Rows(0).Item("ControlDefaultValue").ToString
+                ConfigureScreen.txtTextLength.Text = dt.Rows(0).Item("ControlTextLength").ToString
+                ConfigureScreen.chkPartOfFileName.Checked = dt.Rows(0).Item("Part_of_FileName").ToString = "Y"
+                ConfigureScreen.chkPartOfFolderName.Checked = dt.Rows(0).Item("Part_of_FolderName").ToString = "Y"
 
                 ' Empty stored values fall back to the defaults: populate on load N, display
                 ' control Y, header N.
@@ -605,8 +608,8 @@ Public Class ConfigurationSettings
 
                 ConfigureScreen.txtWebMethod.Text = dt.Rows(0).Item("Webmethod").ToString
                 ConfigureScreen.txtSqlQuery.Text = dt.Rows(0).Item("SqlQuery").ToString
-                ' Val turns an empty SourceId into 0.
-                ConfigureScreen.cmbSourceId.SelectedValue = Val(dt.Rows(0).Item("SourceId").ToString)
+                ' Val turns an empty SourceId into 0; the list's values are Long, and only a Long matches them.
+                ConfigureScreen.cmbSourceId.SelectedValue = CLng(Val(dt.Rows(0).Item("SourceId").ToString))
                 ConfigureScreen.cmbImageClass.SelectedIndex = ConfigureScreen.cmbImageClass.FindString(dt.Rows(0).Item("ControlImageClass").ToString())
                 ' Only the exact text Required ticks the box.
                 ConfigureScreen.chkControlValidate.Checked = IIf(dt.Rows(0).Item("ControlValidate").ToString = "Required", True, False)

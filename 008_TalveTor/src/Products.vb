@@ -176,7 +176,7 @@ Public Class Products
 #Region "Public Function"
     Public Sub DisplayOperation(ByVal lngRecordId As Long, ByVal myTempDataSet As DataSet, ByVal RecordIndex As Long)
         Dim intIndex As Integer
-        For Each intIndex In chkUnit.CheckedIndices
+        For Each intIndex In chkUnit.CheckedIndices.Cast(Of Integer).ToList
             chkUnit.SetItemCheckState(intIndex, CheckState.Unchecked)
         Next
 

@@ -16,7 +16,7 @@ Partial Public Class Configure
             End If
         Next
         ' Clears leftover checks so the list starts empty until a grid cell is opened for editing.
-        For Each j In chkControlsList.CheckedIndices
+        For Each j In chkControlsList.CheckedIndices.Cast(Of Integer).ToList
             chkControlsList.SetItemCheckState(j, CheckState.Unchecked)
         Next
         ToolTip1.SetToolTip(TooltipForJSGrid, "These are javascript/JS functions to be called on this controls events." & vbCrLf &
@@ -164,7 +164,7 @@ Partial Public Class Configure
         grdJSEvents.Rows(arrPara(2)).Cells(strGrdCellName).Value = strControlsSelected
 
         ' Unchecks everything so the next cell opened starts only with its own values.
-        For Each j In chkControlsList.CheckedIndices
+        For Each j In chkControlsList.CheckedIndices.Cast(Of Integer).ToList
             Me.chkControlsList.SetItemCheckState(j, CheckState.Unchecked)
         Next
     End Sub

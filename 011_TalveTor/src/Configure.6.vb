@@ -99,8 +99,8 @@ Partial Public Class Configure
             txtDropdownValue.Enabled = False
             txtDropdownValue.Text = ""
             cmbSourceId.Enabled = False
-            ' Resets the source to its entry with value 0, which the save writes as NULL.
-            cmbSourceId.SelectedValue = 0
+            ' Resets the source to its entry with value 0 (a Long, as the list's values), which the save writes as NULL.
+            cmbSourceId.SelectedValue = 0L
             txtSqlQuery.Enabled = False
             txtSqlQuery.Text = ""
             txtTextLength.Enabled = False
@@ -109,7 +109,7 @@ Partial Public Class Configure
             txtDropdownValue.Enabled = False
             txtDropdownValue.Text = ""
             cmbSourceId.Enabled = False
-            cmbSourceId.SelectedValue = 0
+            cmbSourceId.SelectedValue = 0L
             txtSqlQuery.Enabled = False
             txtSqlQuery.Text = ""
             txtMinValue.Enabled = False

@@ -4,7 +4,7 @@ Imports System.IO
 ''' <summary>
 ''' The report designer's code: report list by type (and unit), one section panel per report
 ''' section (PH, PHL, PHR, RH, DS, RF, PF) rebuilt from Reports_Tables, _Cells and _Controls,
-''' table buttons, the properties dialogs (TableCellControlProperties, uc_Graph, uc_Reports),
+''' table buttons, the properties dialogs (TableCellControlProperties, uc_Graph, ucTagConfig, uc_Reports),
 ''' copying a section (CopySection), delete and the preview made by the report engine.
 ''' </summary>
 Partial Public Class Report_Config
@@ -23,6 +23,9 @@ Partial Public Class Report_Config
         Catch ex As Exception
             objWebBrowser = Nothing
         End Try
+        ' A control's context menu also opens its tag (ucTagConfig).
+        ObjSubMenuItem = New ToolStripMenuItem("Tag Configuration") With {.Name = "mnuTagConfig"}
+        contextProperties.Items.Add(ObjSubMenuItem)
         bolDesignMode = True
         blnFormLoad = True
         PopulateReportType(cmbReportType)
@@ -333,6 +336,34 @@ Partial Public Class Report_Config
         DisplayReport()
     End Sub
 
+    Private Sub contextProperties_Opening(sender As Object, e As CancelEventArgs) Handles contextProperties.Opening
+        ObjSubMenuItem.Visible = ControlId > 0
+    End Sub
+
+    ''' <summary>Opens ucTagConfig for the control under the mouse: the tag its cell shows.</summary>
+    Private Sub ObjSubMenuItem_Click(sender As Object, e As EventArgs) Handles ObjSubMenuItem.Click
+        If ControlId <= 0 Then
+            MsgBox("PLEASE SELECT CONTROL", vbInformation)
+            Exit Sub
+        End If
+        If objTagConfig Is Nothing OrElse objTagConfig.IsDisposed Then
+            objTagConfig = New ucTagConfig
+            Me.Controls.Add(objTagConfig)
+        End If
+        objTagConfig.lngRecordId = lngRecordId
+        objTagConfig.lngControlId = ControlId
+        objTagConfig.strReportType = ReportType()
+        ShowCentred(objTagConfig, objTagConfig.Timer1)
+    End Sub
+
+    ''' <summary>Shows a settings panel over the middle of the designer and starts its loading timer.</summary>
+    Private Sub ShowCentred(ByVal objPanel As UserControl, ByVal tmrLoad As Timer)
+        objPanel.Location = New Point(Math.Max(0, (ClientSize.Width - objPanel.Width) \ 2), Math.Max(0, (ClientSize.Height - objPanel.Height) \ 2))
+        objPanel.Visible = True
+        objPanel.BringToFront()
+        tmrLoad.Enabled = True
+    End Sub
+
     Private Sub ShowGraph()
         If objGraph Is Nothing OrElse objGraph.IsDisposed Then
             objGraph = New uc_Graph
@@ -342,10 +373,7 @@ Partial Public Class Report_Config
         objGraph.lngControlId = ControlId
         objGraph.strReportType = ReportType()
         objGraph.intControlType = Control_Type.Graph
-        objGraph.Location = New Point(Math.Max(0, (ClientSize.Width - objGraph.Width) \ 2), Math.Max(0, (ClientSize.Height - objGraph.Height) \ 2))
-        objGraph.Visible = True
-        objGraph.BringToFront()
-        objGraph.Timer1.Enabled = True
+        ShowCentred(objGraph, objGraph.Timer1)
     End Sub
 #End Region
 
@@ -363,10 +391,7 @@ Partial Public Class Report_Config
         End If
         objReports.txtReportId.Text = IIf(blnEdit, lngRecordId.ToString, String.Empty)
         objReports.strReportType = ReportType()
-        objReports.Location = New Point(Math.Max(0, (ClientSize.Width - objReports.Width) \ 2), Math.Max(0, (ClientSize.Height - objReports.Height) \ 2))
-        objReports.Visible = True
-        objReports.BringToFront()
-        objReports.Timer1.Enabled = True
+        ShowCentred(objReports, objReports.Timer1)
     End Sub
 
     Private Sub objReports_VisibleChanged(sender As Object, e As EventArgs)
@@ -459,6 +484,7 @@ Partial Public Class Report_Config
         If bgPreviewReport.IsBusy Then bgPreviewReport.CancelAsync()
         If objWebBrowser IsNot Nothing Then objWebBrowser.Dispose()
         If objGraph IsNot Nothing Then objGraph.Dispose()
+        If objTagConfig IsNot Nothing Then objTagConfig.Dispose()
         If objReports IsNot Nothing Then objReports.Dispose()
         Try
             If strPreviewFile <> String.Empty AndAlso File.Exists(strPreviewFile) Then File.Delete(strPreviewFile)
@@ -470,9 +496,6 @@ Partial Public Class Report_Config
 End Class
 
 ' User controls that Report_Config declares and nothing in the repo defines.
-Public Class ucTagConfig
-    Inherits UserControl
-End Class
 Public Class uc_WhereClause
     Inherits UserControl
 End Class

@@ -262,6 +262,19 @@ Public Class DataSourceTests
             Assert.Equal(3, frm.grdErrorGrid.Rows.Count)
             Assert.Equal(2, frm.grdErrorGrid.Rows.Cast(Of DataGridViewRow).Count(Function(r) r.Cells("ImportError").Value = "Tag Path Already Exist"))
             frm.Close()
+
+            ' An imported tag opens in TAG CONFIGURATION as active (found by its path).
+            Dim frmTags As Tag_Config_Manage = OpenFromMenu(Of Tag_Config_Manage)(LogIn("admin", "admin"), "Tag_Config_Manage")
+            d.Handler = Function(frmOpen As Form)
+                            Dim frmSearch As Search_Form = TryCast(frmOpen, Search_Form)
+                            If frmSearch Is Nothing OrElse frmSearch.Timer1.Enabled Then Return False
+                            frmSearch.cmbFilter.SelectedIndex = 2
+                            Return PickInSearch("Imp.Flow", 0)(frmSearch)
+                        End Function
+            frmTags.frmtoolBar.cmdFind.PerformClick()
+            Assert.Equal("Imp.Flow", frmTags.txtTagPath.Text)
+            Assert.True(frmTags.optActive.Checked)
+            frmTags.Close()
         End Using
     End Sub
 

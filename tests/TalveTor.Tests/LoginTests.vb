@@ -13,6 +13,9 @@ Public Class LoginTests
             Assert.Equal("admin", strLoginName)
             ' The menu comes from Project_Menu: an entry per screen, grouped by MenuGroup.
             Assert.Equal(New String() {"MASTERS", "SOURCES", "TAGS", "REPORTS", "SETUP", "EXIT"}, mdi.mnuMain.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToArray())
+            ' Configure is the editor CONFIGURATION SETTINGS opens for a row: it has no menu entry.
+            Assert.NotNull(MenuItem(mdi, "ConfigurationSettings"))
+            Assert.Null(MenuItem(mdi, "Configure"))
             Dim frm As Units = OpenFromMenu(Of Units)(mdi, "Units")
             Assert.Same(mdi, frm.MdiParent)
             Assert.Equal("UNITS", frm.Text)

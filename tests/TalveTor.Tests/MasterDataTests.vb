@@ -164,4 +164,25 @@ Public Class MasterDataTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Products_NavigateShowsEachProductsUnits()
+        Using d As New Dialogs
+            Dim lngUnit1 As Long = InsertSQLLiteRecordQuery("INSERT INTO Units (UnitName, UnitCode, GroupLevel, UnitGroupId) VALUES ('NAV_U1', 'N1', 0, 0)", strConfigDBName, False)
+            Dim lngUnit2 As Long = InsertSQLLiteRecordQuery("INSERT INTO Units (UnitName, UnitCode, GroupLevel, UnitGroupId) VALUES ('NAV_U2', 'N2', 0, 0)", strConfigDBName, False)
+            For Each strProduct As String In {"NAV_A|" & lngUnit1, "NAV_B|" & lngUnit2, "NAV_C|" & lngUnit1 & "," & lngUnit2}
+                InsertSQLLiteRecordQuery("INSERT INTO Products (ProductName, ProductCode, UnitIds) VALUES ('" & strProduct.Split("|"c)(0) & "', 'N', '" & strProduct.Split("|"c)(1) & "')", strConfigDBName, False)
+            Next
+            Dim frm As Products = OpenFromMenu(Of Products)(LogIn("admin", "admin"), "Products")
+            Dim fnUnits As Func(Of String) = Function() String.Join(",", frm.chkUnit.CheckedItems.Cast(Of DataRowView).Select(Function(r) r("UnitName")))
+            d.Handler = PickInSearch("NAV_", 0)
+            frm.frmtoolBar.cmdFind.PerformClick()
+            Assert.Equal({"NAV_A", "NAV_U1"}, {frm.txtName.Text, fnUnits()})
+            frm.frmtoolBar.cmdNext.PerformClick()
+            Assert.Equal({"NAV_B", "NAV_U2"}, {frm.txtName.Text, fnUnits()})
+            frm.frmtoolBar.cmdNext.PerformClick()
+            Assert.Equal({"NAV_C", "NAV_U1,NAV_U2"}, {frm.txtName.Text, fnUnits()})
+            frm.Close()
+        End Using
+    End Sub
+
 End Class

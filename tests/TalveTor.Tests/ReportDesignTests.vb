@@ -167,13 +167,90 @@ Public Class ReportDesignTests
         End Using
     End Sub
 
+    ''' <summary>SQL run on the SQL Server stand-in (127.0.0.1:1433).</summary>
+    Private Shared Sub SqlRun(ByVal strDatabase As String, ByVal ParamArray strStatements() As String)
+        Using objConn As New Data.SqlClient.SqlConnection("Data Source=127.0.0.1;Initial Catalog=" & strDatabase & ";User ID=sa;password=StandIn#2026")
+            objConn.Open()
+            For Each strSQL As String In strStatements
+                Using objCmd As New Data.SqlClient.SqlCommand(strSQL, objConn)
+                    objCmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>DrataNo as the task scheduler starts it: mode 1 in its settings (this config database), the schedule id as argument.</summary>
+    Private Shared Sub RunScheduler(ByVal lngScheduleId As Long)
+        Dim strBase As String = AppDomain.CurrentDomain.BaseDirectory
+        File.WriteAllText(Path.Combine(strBase, "DrataNo.exe.config"), "<?xml version=""1.0"" encoding=""utf-8""?><configuration><appSettings>" &
+            "<add key=""ConfigDBPath"" value=""" & strDBPath & """/><add key=""ConfigDBName"" value=""" & strConfigDBName & """/>" &
+            "<add key=""ConfigDBPassword"" value=""" & strDBPassword & """/><add key=""ApplicationType"" value=""1""/><add key=""CachePath"" value=""Cache""/>" &
+            "</appSettings><dllmap dll=""e_sqlite3"" target=""libsqlcipher.so.0""/></configuration>")
+        Dim objInfo As New ProcessStartInfo("mono", """" & Path.Combine(strBase, "DrataNo.exe") & """ " & lngScheduleId) With {.UseShellExecute = False, .WorkingDirectory = strBase}
+        objInfo.EnvironmentVariables("MONO_IOMAP") = "all"
+        objInfo.EnvironmentVariables("TASKSCHEDULER_STORE") = Path.Combine(strDBPath, "Tasks")
+        Using objProcess As Process = Process.Start(objInfo)
+            Assert.True(objProcess.WaitForExit(180000), "DrataNo scheduler run did not end")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportDesign_CellTagsShowLoggedValuesInScheduledReport()
+        ' Yesterday's logged values of two tags of a SQL source on the stand-in.
+        Dim strLog As String = "RDLog_" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim strDay As String = Today.AddDays(-1).ToString("yyyy-MM-dd")
+        SqlRun("master", "CREATE DATABASE [" & strLog & "]")
+        SqlRun(strLog, "CREATE TABLE ProcessLog (LogDateTime datetime, TT101 float, PT201 float)",
+               "INSERT INTO ProcessLog VALUES ('" & strDay & " 10:00:00', 21.5, 1.25)", "INSERT INTO ProcessLog VALUES ('" & strDay & " 10:01:00', 22.75, 1.5)")
+        Using d As New Dialogs
+            Dim lngSource As Long = InsertSQLLiteRecordQuery("INSERT INTO Source_Config (SourceType, SourceAlias, SourceAuthentication, SourceServer, SourcePort, SourceDataBase, SourceUserName, SourcePassword, TableType, DataTable, DateTimeCol)" &
+                " VALUES ('SQL', '" & strLog & "', 'S', '127.0.0.1', '1433', '" & strLog & "', 'sa', 'StandIn#2026', 'C', 'ProcessLog', 'LogDateTime')", strConfigDBName, False)
+            Dim lngTags() As Long = {"TT101", "PT201"}.Select(Function(t) InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId, SourceType, TagName, TagPath, TagId) VALUES (" & lngSource & ", 'SQL', 'RD " & t & "', '" & t & "', '" & t & "')", strConfigDBName, False)).ToArray
+
+            ' A data table: a heading and a tag control in each column; each tag chosen in the tag control's menu.
+            Dim frm As Report_Config = OpenDesigner(LogIn("admin", "admin"))
+            CreateReport(frm, "RD_TAGS")
+            Dim lngReportId As Long = ReportId("RD_TAGS")
+            frm.lstReports.SelectedValue = lngReportId
+            frm.tbReport.SelectedTab = frm.tpDS
+            d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 2}, {"ColumnCount", 2}})
+            frm.cmdDataTable.PerformClick()
+            For intCol As Integer = 0 To 1
+                AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(intCol, 0), Control_Type.TextLabel, {"TEMPERATURE", "PRESSURE"}(intCol), 50)
+                frm.ControlMouseDown(Table(frm.flpDS, "DAT").GetControlFromPosition(intCol, 1), New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0))
+                d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"ControlType", Control_Type.ReportTag}, {"DateFormat", "2"}, {"CellWidth", 50.0}})
+                frm.mnuAddControl.PerformClick()
+                frm.ControlMouseDown(Table(frm.flpDS, "DAT").GetControlFromPosition(intCol, 1).Controls(0), New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))
+                frm.ObjSubMenuItem.PerformClick()
+                Dim ucTag As ucTagConfig = frm.Controls.OfType(Of ucTagConfig).Single
+                WaitFor(Function() Not ucTag.Timer1.Enabled)
+                ucTag.cmbTag.SelectedValue = lngTags(intCol)
+                ucTag.btnSave.PerformClick()
+                ucTag.cmdClose.PerformClick()
+            Next
+            Assert.True(Rows("SELECT * FROM Reports_Tables_Cells_Controls_Tags WHERE ReportId=" & lngReportId & " AND TagType='N' AND TagConfigId IN (" & String.Join(",", lngTags) & ")").Rows.Count = 2, String.Join(" | ", d.Messages))
+            frm.Close()
+
+            ' DrataNo's scheduler makes yesterday's report (06:00 to 06:00) from these rows.
+            Dim strFolder As String = Path.Combine(strDBPath, "Scheduled_" & lngReportId)
+            Dim lngScheduleId As Long = InsertSQLLiteRecordQuery("INSERT INTO Reports_Schedule (ScheduleName, ScheduleType, ScheduleDateTime, ReportType, ReportIds, DataDays, FolderPath, EmailOption, LastScheduleExecDate, CreateDate)" &
+                " VALUES ('RD Daily', 'D', '06:00:00', 'DL', '" & lngReportId & "', 1, '" & strFolder & "', '0', '" & strDay & "', datetime('now','localtime'))", strConfigDBName, False)
+            RunScheduler(lngScheduleId)
+            Dim strPdf As String = Directory.GetFiles(strFolder, "RD_TAGS_*.pdf").Single
+            Dim objText As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & strPdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim strLines() As String = objText.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray
+            objText.WaitForExit()
+            Assert.Equal({"TEMPERATURE PRESSURE", "21.50 1.25", "22.75 1.50"}, strLines.Take(3))
+        End Using
+    End Sub
+
     ''' <summary>Raises a protected event method of a control (a key press, a grid double-click).</summary>
     Private Shared Sub Raise(ByVal objControl As Control, ByVal strMethod As String, ByVal objArgs As EventArgs)
         objControl.GetType.GetMethod(strMethod, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(objControl, {objArgs})
     End Sub
 
     ''' <summary>Configure dialog handler: fills the fields, saves, closes.</summary>
-    Private Shared Function SaveConfigure(ByVal d As Dialogs, ByVal strRowNo As String, ByVal strText As String) As Func(Of Form, Boolean)
+    Private Shared Function SaveConfigure(ByVal d As Dialogs, ByVal strRowNo As String, ByVal strText As String, Optional ByVal blnNew As Boolean = True) As Func(Of Form, Boolean)
         Return Function(frm As Form)
                    Dim frmConfigure As Configure = TryCast(frm, Configure)
                    If frmConfigure Is Nothing Then Return False
@@ -181,10 +258,14 @@ Public Class ReportDesignTests
                    frmConfigure.BeginInvoke(Sub()
                                                 Try
                                                     frmConfigure.txtSettingGroupCode.Text = strRowNo
-                                                    frmConfigure.txtSrNo.Text = "2"
                                                     frmConfigure.txtControlText.Text = strText
-                                                    frmConfigure.cmbControlType.SelectedValue = "TT"
-                                                    frmConfigure.txtTextLength.Text = "20"
+                                                    ' An edit keeps what the row holds: only a new row is given the rest.
+                                                    If blnNew Then
+                                                        frmConfigure.txtSrNo.Text = "2"
+                                                        frmConfigure.cmbControlType.SelectedValue = "TT"
+                                                        frmConfigure.txtTextLength.Text = "20"
+                                                        frmConfigure.chkPartOfFileName.Checked = True
+                                                    End If
                                                     frmConfigure.cmdSave.PerformClick()
                                                 Catch ex As Exception
                                                     d.Messages.Add(ex.ToString)
@@ -211,12 +292,13 @@ Public Class ReportDesignTests
             Raise(frm.grdControls, "OnCellDoubleClick", New DataGridViewCellEventArgs(3, 0))
             AssertOne(d, strSetting & " AND ControlType='TT' AND ControlText='BATCH NO' AND SettingGroupCode='1'")
 
-            ' The same Configure window opens again (a second watcher, as the first has done with it).
+            ' The same Configure window opens again filled with the row (a second watcher, as the first has done with it).
             Using d2 As New Dialogs
-                d2.Handler = SaveConfigure(d2, "3", "BATCH NUMBER")
+                d.Messages.Clear()
+                d2.Handler = SaveConfigure(d2, "3", "BATCH NUMBER", False)
                 Raise(frm.grdControls, "OnCellDoubleClick", New DataGridViewCellEventArgs(3, 0))
-                Assert.Contains("Record updated successfully", d.Messages.Concat(d2.Messages))
-                AssertOne(d2, strSetting & " AND ControlText='BATCH NUMBER' AND SettingGroupCode='3'")
+                Assert.Equal({"Record updated successfully"}, d.Messages.Concat(d2.Messages))
+                AssertOne(d2, strSetting & " AND ControlText='BATCH NUMBER' AND SettingGroupCode='3' AND ControlTextLength=20 AND Part_of_FileName='Y'")
             End Using
             frm.Close()
         End Using
@@ -225,26 +307,35 @@ Public Class ReportDesignTests
     <Fact>
     Public Sub Configure_DigitsOnlyAndTooltipHelp()
         Using d As New Dialogs
-            Dim frm As Configure = OpenFromMenu(Of Configure)(LogIn("admin", "admin"), "Configure")
-            For Each txtNumber As TextBox In {frm.txtSrNo, frm.txtSettingGroupCode, frm.txtMinValue, frm.txtMaxValue, frm.txtTextLength}
-                Dim objLetter As New KeyPressEventArgs("a"c), objDigit As New KeyPressEventArgs("7"c), objBack As New KeyPressEventArgs(ChrW(8))
-                Raise(txtNumber, "OnKeyPress", objLetter)
-                Raise(txtNumber, "OnKeyPress", objDigit)
-                Raise(txtNumber, "OnKeyPress", objBack)
-                Assert.True(objLetter.Handled, txtNumber.Name)
-                Assert.False(objDigit.Handled, txtNumber.Name)
-                Assert.False(objBack.Handled, txtNumber.Name)
-            Next
-
-            For Each objHelp In {Tuple.Create(frm.TooltipPartofFileName, "It should be part of FileName while saving report"),
-                                 Tuple.Create(frm.TooltipPartofFolderName, "It should be part of directory name while saving report"),
-                                 Tuple.Create(frm.TooltipRowNo, "Row No. of control")}
-                objHelp.Item1.PerformClick()
-                Assert.True(frm.pnlTooltips.Visible)
-                Assert.Equal(objHelp.Item2, frm.txtTooltip.Text)
-                frm.cmdTooltipClose.PerformClick()
-                Assert.False(frm.pnlTooltips.Visible)
-            Next
+            Dim lngGroupId As Long = InsertSQLLiteRecordQuery("INSERT INTO Groups (GroupName, GroupCode, GroupLevel, ParentGroupId) VALUES ('RD_HELP', 'RDH', 0, 0)", strConfigDBName, False)
+            Dim frm As ConfigurationSettings = OpenFromMenu(Of ConfigurationSettings)(LogIn("admin", "admin"), "ConfigurationSettings")
+            frm.cmbGroup.SelectedValue = lngGroupId
+            frm.cmbControl.SelectedIndex = frm.cmbControl.FindStringExact("LotId")
+            frm.cmdAdd.PerformClick()
+            ' Configure as ConfigurationSettings opens it for the row (modal): keys and help texts are tried inside.
+            Dim lstSeen As New List(Of String)
+            d.Handler = Function(frmOpen As Form)
+                            Dim frmConfigure As Configure = TryCast(frmOpen, Configure)
+                            If frmConfigure Is Nothing Then Return False
+                            For Each txtNumber As TextBox In {frmConfigure.txtSrNo, frmConfigure.txtSettingGroupCode, frmConfigure.txtMinValue, frmConfigure.txtMaxValue, frmConfigure.txtTextLength}
+                                Dim objLetter As New KeyPressEventArgs("a"c), objDigit As New KeyPressEventArgs("7"c), objBack As New KeyPressEventArgs(ChrW(8))
+                                For Each objKey In {objLetter, objDigit, objBack}
+                                    Raise(txtNumber, "OnKeyPress", objKey)
+                                Next
+                                lstSeen.Add(txtNumber.Name & " " & objLetter.Handled & objDigit.Handled & objBack.Handled)
+                            Next
+                            For Each btnHelp As Button In {frmConfigure.TooltipPartofFileName, frmConfigure.TooltipPartofFolderName, frmConfigure.TooltipRowNo}
+                                btnHelp.PerformClick()
+                                lstSeen.Add(frmConfigure.pnlTooltips.Visible & " " & frmConfigure.txtTooltip.Text)
+                                frmConfigure.cmdTooltipClose.PerformClick()
+                                lstSeen.Add(frmConfigure.pnlTooltips.Visible.ToString)
+                            Next
+                            frmConfigure.Close()
+                            Return True
+                        End Function
+            Raise(frm.grdControls, "OnCellDoubleClick", New DataGridViewCellEventArgs(3, 0))
+            Assert.Equal({"txtSrNo", "txtSettingGroupCode", "txtMinValue", "txtMaxValue", "txtTextLength"}.Select(Function(n) n & " TrueFalseFalse").Concat(
+                         {"True It should be part of FileName while saving report", "False", "True It should be part of directory name while saving report", "False", "True Row No. of control", "False"}), lstSeen)
             frm.Close()
         End Using
     End Sub
