@@ -159,7 +159,7 @@ Partial Public Class Report_Builder
                 picRightLogo.ImageLocation = Application.StartupPath & "\Logo\Logo_R.jpg"
                 ' Image.FromFile keeps the file open while the image is alive, so the logo file
                 ' cannot be replaced while the form shows it.
-                img = Image.FromFile(Application.StartupPath & "\Logo\Logo_R.jpg")
+                img = Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "Logo", "Logo_R.jpg"))
                 picRightLogo.BackgroundImage = img
                 picRightLogo.BackgroundImageLayout = ImageLayout.Stretch
                 picRightLogo.SizeMode = PictureBoxSizeMode.StretchImage
@@ -167,7 +167,7 @@ Partial Public Class Report_Builder
 
 
             If System.IO.File.Exists(Application.StartupPath & "\Logo\Logo_L.jpg") Then
-                img = Image.FromFile(Application.StartupPath & "\Logo\Logo_L.jpg")
+                img = Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "Logo", "Logo_L.jpg"))
                 picLeftLogo.BackgroundImage = img
                 picLeftLogo.BackgroundImageLayout = ImageLayout.Stretch
                 picLeftLogo.SizeMode = PictureBoxSizeMode.StretchImage
