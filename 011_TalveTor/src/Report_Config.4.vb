@@ -337,7 +337,9 @@ Partial Public Class Report_Config
     End Sub
 
     Private Sub contextProperties_Opening(sender As Object, e As CancelEventArgs) Handles contextProperties.Opening
-        ObjSubMenuItem.Visible = ControlId > 0
+        ' A chart control picks its tags in uc_Graph.
+        Dim dtControl As DataTable = GetConfigDataTable("SELECT ControlType FROM Reports_Tables_Cells_Controls WHERE ControlId=@p0", ControlId)
+        ObjSubMenuItem.Visible = ControlId > 0 AndAlso Not (dtControl.Rows.Count > 0 AndAlso Val(dtControl.Rows(0)("ControlType") & "") = Control_Type.Graph)
     End Sub
 
     ''' <summary>Opens ucTagConfig for the control under the mouse: the tag its cell shows.</summary>
