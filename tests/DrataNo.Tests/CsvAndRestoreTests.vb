@@ -39,16 +39,7 @@ Public Class CsvAndRestoreTests
         Dim lngScheduleId = Exec("INSERT INTO Reports_Schedule (ScheduleName, ReportIds, FolderPath) VALUES ('Boiler CSV', @p0, @p1)", strSources, strFolder)
 
         ' As the task scheduler starts it: mode 2 in the program's settings, the schedule id as argument.
-        File.WriteAllText(Path.Combine(BaseDir, "DrataNo.exe.config"),
-            "<?xml version=""1.0"" encoding=""utf-8""?><configuration><appSettings>" &
-            "<add key=""ConfigDBPath"" value=""" & strDBPath & """/><add key=""ConfigDBName"" value=""" & strConfigDBName & """/>" &
-            "<add key=""ConfigDBPassword"" value=""" & strDBPassword & """/><add key=""ApplicationType"" value=""2""/><add key=""CachePath"" value=""TestCache""/>" &
-            "</appSettings></configuration>")
-        Dim objInfo As New ProcessStartInfo("mono", """" & Path.Combine(BaseDir, "DrataNo.exe") & """ " & lngScheduleId) With {.UseShellExecute = False, .WorkingDirectory = BaseDir}
-        objInfo.EnvironmentVariables("MONO_IOMAP") = "all"
-        Using objProcess = Process.Start(objInfo)
-            Assert.True(objProcess.WaitForExit(120000), "DrataNo CSV scheduler run did not end")
-        End Using
+        DrataNoTests.RunScheduler(lngScheduleId, Path.Combine(BaseDir, "Tasks"), 2)
 
         Dim dtRows = GetSQLDataTable("SELECT LogDateTime, TT101, PT201, Shift FROM BoilerLog ORDER BY LogId", Conn(strDatabase), False)
         Assert.Equal(2, dtRows.Rows.Count)

@@ -125,12 +125,12 @@ Public Class DrataNoTests
         Assert.Equal("WITHOUT E-SIGNATURE PRINT / SAVE NOT ALLOWED", Messages(0))
     End Sub
 
-    ''' <summary>DrataNo as the task scheduler starts it: mode 1 in its settings, the schedule id as argument.</summary>
-    Private Sub RunScheduler(ByVal lngScheduleId As Long, ByVal strTaskStore As String)
+    ''' <summary>DrataNo as the task scheduler starts it: the mode (1 scheduler, 2 CSV scheduler) in its settings, the schedule id as argument.</summary>
+    Friend Shared Sub RunScheduler(ByVal lngScheduleId As Long, ByVal strTaskStore As String, Optional ByVal intMode As Integer = 1)
         File.WriteAllText(Path.Combine(BaseDir, "DrataNo.exe.config"),
             "<?xml version=""1.0"" encoding=""utf-8""?><configuration><appSettings>" &
             "<add key=""ConfigDBPath"" value=""" & strDBPath & """/><add key=""ConfigDBName"" value=""" & strConfigDBName & """/>" &
-            "<add key=""ConfigDBPassword"" value=""" & strDBPassword & """/><add key=""ApplicationType"" value=""1""/><add key=""CachePath"" value=""TestCache""/>" &
+            "<add key=""ConfigDBPassword"" value=""" & strDBPassword & """/><add key=""ApplicationType"" value=""" & intMode & """/><add key=""CachePath"" value=""TestCache""/>" &
             "</appSettings></configuration>")
         Dim objInfo As New ProcessStartInfo("mono", """" & Path.Combine(BaseDir, "DrataNo.exe") & """ " & lngScheduleId) With {.UseShellExecute = False, .WorkingDirectory = BaseDir}
         objInfo.EnvironmentVariables("MONO_IOMAP") = "all"
