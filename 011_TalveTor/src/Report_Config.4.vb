@@ -123,14 +123,17 @@ Partial Public Class Report_Config
         Next
     End Sub
 
-    ''' <summary>One TableLayoutPanel "tbl_TableId" with a panel "flp_CellId" per cell and a label "lbl_ControlId" per control.</summary>
+    ''' <summary>
+    ''' One TableLayoutPanel "tbl_TableId" with a panel "flp_CellId" per cell and a label "lbl_ControlId" per control;
+    ''' as wide as the section's tab page, as the section panel grows with the tables side by side.
+    ''' </summary>
     Private Function BuildTable(ByVal drTable As DataRow, ByVal flpSection As FlowLayoutPanel) As TableLayoutPanel
         Dim intRows As Integer = Math.Max(1, CInt(Val(drTable("TableRows") & "")))
         Dim intCols As Integer = Math.Max(1, CInt(Val(drTable("TableCols") & "")))
         Dim tblTable As New TableLayoutPanel With {.Name = "tbl_" & drTable("TableId").ToString, .Tag = drTable("TableType").ToString,
             .RowCount = intRows, .ColumnCount = intCols, .BackColor = Color.White, .ContextMenuStrip = contextProperties,
             .CellBorderStyle = IIf(bolDesignMode, TableLayoutPanelCellBorderStyle.Single, TableLayoutPanelCellBorderStyle.None),
-            .Width = Math.Max(200, flpSection.ClientSize.Width - 30), .Height = intRows * 30 + intRows + 1}
+            .Width = Math.Max(200, flpSection.Parent.ClientSize.Width - 30), .Height = intRows * 30 + intRows + 1}
         For intCol As Integer = 0 To intCols - 1
             tblTable.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100 / intCols))
         Next

@@ -15,6 +15,8 @@ Partial Class ucTagConfig
     Friend WithEvents cmbTag As System.Windows.Forms.ComboBox
     Friend WithEvents lblTagType As System.Windows.Forms.Label
     Friend WithEvents cmbTagType As System.Windows.Forms.ComboBox
+    Friend WithEvents lblFormat As System.Windows.Forms.Label
+    Friend WithEvents cmbFormat As System.Windows.Forms.ComboBox
     Friend WithEvents lblId As System.Windows.Forms.Label
     Friend WithEvents btnSave As System.Windows.Forms.Button
     Friend WithEvents cmdClose As System.Windows.Forms.Button
@@ -38,6 +40,8 @@ Partial Class ucTagConfig
         Me.cmbTag = New System.Windows.Forms.ComboBox()
         Me.lblTagType = New System.Windows.Forms.Label()
         Me.cmbTagType = New System.Windows.Forms.ComboBox()
+        Me.lblFormat = New System.Windows.Forms.Label()
+        Me.cmbFormat = New System.Windows.Forms.ComboBox()
         Me.lblId = New System.Windows.Forms.Label()
         Me.btnSave = New System.Windows.Forms.Button()
         Me.cmdClose = New System.Windows.Forms.Button()
@@ -95,9 +99,16 @@ Partial Class ucTagConfig
         Me.cmbTagType.Location = New System.Drawing.Point(155, 175)
         Me.cmbTagType.Name = "cmbTagType"
         Me.cmbTagType.Size = New System.Drawing.Size(285, 28)
+        Me.lblFormat.AutoSize = True
+        Me.lblFormat.Location = New System.Drawing.Point(13, 219)
+        Me.lblFormat.Name = "lblFormat"
+        Me.lblFormat.Text = "Format"
+        Me.cmbFormat.Location = New System.Drawing.Point(155, 215)
+        Me.cmbFormat.Name = "cmbFormat"
+        Me.cmbFormat.Size = New System.Drawing.Size(285, 28)
         Me.lblId.AutoSize = True
         Me.lblId.ForeColor = System.Drawing.Color.Gray
-        Me.lblId.Location = New System.Drawing.Point(13, 232)
+        Me.lblId.Location = New System.Drawing.Point(13, 272)
         Me.lblId.Name = "lblId"
         For Each btnObj As System.Windows.Forms.Button In {Me.btnSave, Me.cmdClose}
             btnObj.BackColor = System.Drawing.Color.FromArgb(42, 104, 157)
@@ -108,10 +119,10 @@ Partial Class ucTagConfig
             btnObj.Size = New System.Drawing.Size(87, 31)
             btnObj.UseVisualStyleBackColor = False
         Next
-        Me.btnSave.Location = New System.Drawing.Point(261, 225)
+        Me.btnSave.Location = New System.Drawing.Point(261, 265)
         Me.btnSave.Name = "btnSave"
         Me.btnSave.Text = "&Save"
-        Me.cmdClose.Location = New System.Drawing.Point(353, 225)
+        Me.cmdClose.Location = New System.Drawing.Point(353, 265)
         Me.cmdClose.Name = "cmdClose"
         Me.cmdClose.Text = "&Close"
         Me.BackColor = System.Drawing.Color.White
@@ -123,12 +134,14 @@ Partial Class ucTagConfig
         Me.Controls.Add(Me.cmbTag)
         Me.Controls.Add(Me.lblTagType)
         Me.Controls.Add(Me.cmbTagType)
+        Me.Controls.Add(Me.lblFormat)
+        Me.Controls.Add(Me.cmbFormat)
         Me.Controls.Add(Me.lblId)
         Me.Controls.Add(Me.btnSave)
         Me.Controls.Add(Me.cmdClose)
         Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.2!)
         Me.Name = "ucTagConfig"
-        Me.Size = New System.Drawing.Size(460, 270)
+        Me.Size = New System.Drawing.Size(460, 310)
         Me.pnlUnit.ResumeLayout(False)
         Me.pnlUnit.PerformLayout()
         Me.pnlProduct.ResumeLayout(False)

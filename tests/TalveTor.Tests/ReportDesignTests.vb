@@ -196,39 +196,48 @@ Public Class ReportDesignTests
 
     <Fact>
     Public Sub ReportDesign_CellTagsShowLoggedValuesInScheduledReport()
-        ' Yesterday's logged values of two tags of a SQL source on the stand-in.
+        ' Yesterday's logged values of three tags of a SQL source on the stand-in.
         Dim strLog As String = "RDLog_" & Guid.NewGuid.ToString("N").Substring(0, 8)
         Dim strDay As String = Today.AddDays(-1).ToString("yyyy-MM-dd")
         SqlRun("master", "CREATE DATABASE [" & strLog & "]")
-        SqlRun(strLog, "CREATE TABLE ProcessLog (LogDateTime datetime, TT101 float, PT201 float)",
-               "INSERT INTO ProcessLog VALUES ('" & strDay & " 10:00:00', 21.5, 1.25)", "INSERT INTO ProcessLog VALUES ('" & strDay & " 10:01:00', 22.75, 1.5)")
+        SqlRun(strLog, "CREATE TABLE ProcessLog (LogDateTime datetime, TT101 float, PT201 float, BatchStart datetime)",
+               "INSERT INTO ProcessLog VALUES ('" & strDay & " 10:00:00', 21.5, 1.26, '" & strDay & " 09:30:00')", "INSERT INTO ProcessLog VALUES ('" & strDay & " 10:01:00', 22.75, 1.44, '" & strDay & " 09:45:00')")
         Using d As New Dialogs
             Dim lngSource As Long = InsertSQLLiteRecordQuery("INSERT INTO Source_Config (SourceType, SourceAlias, SourceAuthentication, SourceServer, SourcePort, SourceDataBase, SourceUserName, SourcePassword, TableType, DataTable, DateTimeCol)" &
                 " VALUES ('SQL', '" & strLog & "', 'S', '127.0.0.1', '1433', '" & strLog & "', 'sa', 'StandIn#2026', 'C', 'ProcessLog', 'LogDateTime')", strConfigDBName, False)
-            Dim lngTags() As Long = {"TT101", "PT201"}.Select(Function(t) InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId, SourceType, TagName, TagPath, TagId) VALUES (" & lngSource & ", 'SQL', 'RD " & t & "', '" & t & "', '" & t & "')", strConfigDBName, False)).ToArray
+            Dim lngTags() As Long = {"TT101", "PT201", "BatchStart"}.Select(Function(t) InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId, SourceType, TagName, TagPath, TagId) VALUES (" & lngSource & ", 'SQL', 'RD " & t & "', '" & t & "', '" & t & "')", strConfigDBName, False)).ToArray
+            ' Each tag, its type and format (resolution 2 and 1, a date format) as the tag control's menu picks them.
+            Dim strTypes() As String = {"N", "N", "D"}, strFormats() As String = {"2", "1", "dd-MM-yyyy HH:mm"}
 
-            ' A data table: a heading and a tag control in each column; each tag chosen in the tag control's menu.
             Dim frm As Report_Config = OpenDesigner(LogIn("admin", "admin"))
             CreateReport(frm, "RD_TAGS")
             Dim lngReportId As Long = ReportId("RD_TAGS")
             frm.lstReports.SelectedValue = lngReportId
             frm.tbReport.SelectedTab = frm.tpDS
-            d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 2}, {"ColumnCount", 2}})
+            d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 2}, {"ColumnCount", 3}})
             frm.cmdDataTable.PerformClick()
-            For intCol As Integer = 0 To 1
-                AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(intCol, 0), Control_Type.TextLabel, {"TEMPERATURE", "PRESSURE"}(intCol), 50)
+            For intCol As Integer = 0 To 2
+                AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(intCol, 0), Control_Type.TextLabel, {"TEMPERATURE", "PRESSURE", "BATCH START"}(intCol), 33)
                 frm.ControlMouseDown(Table(frm.flpDS, "DAT").GetControlFromPosition(intCol, 1), New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0))
-                d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"ControlType", Control_Type.ReportTag}, {"DateFormat", "2"}, {"CellWidth", 50.0}})
+                d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"ControlType", Control_Type.ReportTag}, {"CellWidth", 33.0}})
                 frm.mnuAddControl.PerformClick()
                 frm.ControlMouseDown(Table(frm.flpDS, "DAT").GetControlFromPosition(intCol, 1).Controls(0), New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))
                 frm.ObjSubMenuItem.PerformClick()
                 Dim ucTag As ucTagConfig = frm.Controls.OfType(Of ucTagConfig).Single
                 WaitFor(Function() Not ucTag.Timer1.Enabled)
                 ucTag.cmbTag.SelectedValue = lngTags(intCol)
+                ucTag.cmbTagType.SelectedValue = strTypes(intCol)
+                If strTypes(intCol) = "N" Then ucTag.cmbFormat.SelectedValue = strFormats(intCol) Else ucTag.cmbFormat.Text = strFormats(intCol)
                 ucTag.btnSave.PerformClick()
                 ucTag.cmdClose.PerformClick()
             Next
             Assert.True(Rows("SELECT * FROM Reports_Tables_Cells_Controls_Tags WHERE ReportId=" & lngReportId & " AND TagType='N' AND TagConfigId IN (" & String.Join(",", lngTags) & ")").Rows.Count = 2, String.Join(" | ", d.Messages))
+            ' Reopened, the picker shows the saved tag, type and format.
+            frm.ControlMouseDown(Table(frm.flpDS, "DAT").GetControlFromPosition(1, 1).Controls(0), New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))
+            frm.ObjSubMenuItem.PerformClick()
+            Dim ucReopened As ucTagConfig = frm.Controls.OfType(Of ucTagConfig).Single
+            WaitFor(Function() Not ucReopened.Timer1.Enabled)
+            Assert.Equal({CObj(lngTags(1)), "N", "1"}, {ucReopened.cmbTag.SelectedValue, ucReopened.cmbTagType.SelectedValue, ucReopened.cmbFormat.SelectedValue})
             frm.Close()
 
             ' DrataNo's scheduler makes yesterday's report (06:00 to 06:00) from these rows.
@@ -240,7 +249,38 @@ Public Class ReportDesignTests
             Dim objText As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & strPdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Dim strLines() As String = objText.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray
             objText.WaitForExit()
-            Assert.Equal({"TEMPERATURE PRESSURE", "21.50 1.25", "22.75 1.50"}, strLines.Take(3))
+            Dim strDate As String = Today.AddDays(-1).ToString("dd-MM-yyyy")
+            Assert.Equal({"TEMPERATURE PRESSURE BATCH START", "21.50 1.3 " & strDate & " 09:30", "22.75 1.4 " & strDate & " 09:45"}, strLines.Take(3))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportDesign_HorizontalHeaderKeepsItsWidthsOnEveryLoad()
+        Using d As New Dialogs
+            Dim frm As Report_Config = OpenDesigner(LogIn("admin", "admin"))
+            CreateReport(frm, "RD_HORIZONTAL")
+            Dim lngReportId As Long = ReportId("RD_HORIZONTAL")
+            frm.lstReports.SelectedValue = lngReportId
+            frm.tbReport.SelectedTab = frm.tpRH
+            For Each enmBreak As Table_Flow_Break In {Table_Flow_Break.No, Table_Flow_Break.Yes, Table_Flow_Break.No}
+                d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 1}, {"ColumnCount", 1}, {"TableFlowBreak", enmBreak}})
+                frm.cmdTable.PerformClick()
+            Next
+            Raise(frm.flpRH, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))
+            frm.mnuHorizontal.PerformClick()
+            AssertOne(d, "SELECT * FROM Reports WHERE ReportId=" & lngReportId & " AND RHControlFlow='H'")
+
+            ' Chosen again in the list ten times, the three tables come back as wide as the first time.
+            Dim intWidths() As Integer = Nothing
+            For intLoad As Integer = 1 To 10
+                frm.lstReports.SelectedIndex = -1
+                frm.lstReports.SelectedValue = lngReportId
+                Application.DoEvents()
+                Dim intNow() As Integer = frm.flpRH.Controls.OfType(Of TableLayoutPanel).Select(Function(t) t.Width).ToArray
+                Assert.Equal(3, intNow.Length)
+                If intWidths Is Nothing Then intWidths = intNow Else Assert.Equal(intWidths, intNow)
+            Next
+            frm.Close()
         End Using
     End Sub
 
