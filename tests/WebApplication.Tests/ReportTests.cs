@@ -102,11 +102,11 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, 
         cmd.ExecuteNonQuery();
     }
 
-    /// <summary>Opens the report-builder page of group 11 as the menu links it, fills the form and submits it ("" = no report chosen).</summary>
-    private HttpResponseMessage SubmitForm(string reportId, string from, string to, HttpClient browser = null)
+    /// <summary>Opens the report-builder page of group 11 as the menu links it (or takes the page given), fills the form and submits it ("" = no report chosen).</summary>
+    private HttpResponseMessage SubmitForm(string reportId, string from, string to, HttpClient browser = null, string page = null)
     {
         browser ??= app.NewBrowser();
-        string page = browser.GetStringAsync("/Home/ReportBuilder?para=" + clsCryptography.Encrypt("GP=" + GroupId + "#PGP=0#PGNM=Boiler")).Result;
+        page ??= browser.GetStringAsync("/Home/ReportBuilder?para=" + clsCryptography.Encrypt("GP=" + GroupId + "#PGP=0#PGNM=Boiler")).Result;
         var form = Regex.Matches(page, "<input type=\"hidden\" name=\"([^\"]+)\" value=\"([^\"]*)\"").ToDictionary(m => m.Groups[1].Value, m => WebUtility.HtmlDecode(m.Groups[2].Value));
         form["__RequestVerificationToken"] = Regex.Match(page, "name=\"__RequestVerificationToken\" type=\"hidden\" value=\"([^\"]+)\"").Groups[1].Value;
         if (reportId != "") Assert.Contains("<option value=\"" + reportId + "\">", page);
@@ -181,9 +181,14 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, 
     [Fact]
     public void NoReportChosen_ShowsThePagesError_WithStatus200()
     {
-        var response = SubmitForm("", "2026-01-01T09:59", "2026-01-01T11:00");
+        using var browser = app.NewBrowser();
+        var response = SubmitForm("", "2026-01-01T09:59", "2026-01-01T11:00", browser);
         Assert.Equal(HttpStatusCode.OK, response.StatusCode);
-        Assert.Contains("<div class=\"error\">There is no row at position 0.</div>", response.Content.ReadAsStringAsync().Result);
+        string page = response.Content.ReadAsStringAsync().Result;
+        Assert.Contains("<div class=\"error\">There is no row at position 0.</div>", page);
+        // The form comes back with the group's controls, and a report chosen on it gives the PDF.
+        Assert.Contains("name=\"hdn_GroupId\" value=\"11\"", page);
+        SavePdf(SubmitForm("11", "2026-01-01T09:59", "2026-01-01T11:00", browser, page));
     }
 
     [Fact]

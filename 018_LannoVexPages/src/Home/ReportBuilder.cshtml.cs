@@ -185,6 +185,8 @@ namespace LannoVex.Pages.Home
                 return File(stream.ToArray(), "application/pdf");
             }
             TempData["ErrorMsg"] = Err != null ? Err.Message : localizer.Get("Record_Not_Found");
+            strGroupId = Request.Form["hdn_GroupId"];
+            PageName = Request.Form["hdnPageName"];
             PageLoad();
             return Page();
         }
