@@ -221,9 +221,8 @@ Partial Public Class clsCreateXLReport
                                 strLabelText = FormatNumber(strLabelText, MyControlDataRow("ControlFormat"))
                             End If
                         ElseIf IsDate(strLabelText) = True And (MyControlDataRow("TagType") = "S" Or MyControlDataRow("TagType") = "D") Then
-                            ' Text and date-time tags alike. IsDate accepts some numeric strings,
-                            ' so numeric text is left untouched. Date text is reformatted only
-                            ' when a format is set.
+                            ' IsDate accepts some numeric strings, so numeric text is left
+                            ' untouched. Date text is reformatted only when a format is set.
                             If IsNumeric(strLabelText) = False AndAlso MyControlDataRow("ControlFormat") & "" <> String.Empty Then
                                 strLabelText = FormatDateTime(strLabelText, MyControlDataRow("ControlFormat"), "DTT")
                             End If

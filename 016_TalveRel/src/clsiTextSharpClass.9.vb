@@ -226,9 +226,9 @@ Partial Public Class clsiTextSharpClass
                                     strLabelText = FormatNumber(strLabelText, MyControlDataRow.Item("ControlFormat"), TriState.UseDefault, TriState.UseDefault, TriState.False)
                                 End If
                             ElseIf IsDate(strLabelText) And (MyControlDataRow.Item("TagType") = "S" Or MyControlDataRow.Item("TagType") = "D") Then
-                                ' Text and date-time tags alike. Numeric strings are left as they
-                                ' are even when IsDate accepts them. An empty ControlFormat also
-                                ' leaves the date text unchanged.
+                                ' Numeric strings are left as they are even when IsDate accepts
+                                ' them. An empty ControlFormat also leaves the date text
+                                ' unchanged.
                                 If IsNumeric(strLabelText) = False AndAlso MyControlDataRow.Item("ControlFormat") & "" <> String.Empty Then
                                     strLabelText = FormatDateTime(strLabelText, MyControlDataRow.Item("ControlFormat"), "DTT")
                                 End If
