@@ -211,11 +211,11 @@ Partial Public Class clsCreateXLReport
                                 strLabelText = FormatNumber(strLabelText, MyControlDataRow("ControlFormat"))
                             ElseIf MyControlDataRow("ControlFormat") > 3 Then
                                 If MyControlDataRow("ControlFormat") = 4 Then
-                                    strLabelText = String.Format("{0:0.0}", (Math.Truncate(strLabelText * 10) / 10))
+                                    strLabelText = String.Format("{0:0.0}", (Math.Truncate(CDec(strLabelText) * 10) / 10))
                                 ElseIf MyControlDataRow("ControlFormat") = 5 Then
-                                    strLabelText = String.Format("{0:0.00}", (Math.Truncate(strLabelText * 100) / 100))
+                                    strLabelText = String.Format("{0:0.00}", (Math.Truncate(CDec(strLabelText) * 100) / 100))
                                 ElseIf MyControlDataRow("ControlFormat") = 6 Then
-                                    strLabelText = String.Format("{0:0.000}", (Math.Truncate(strLabelText * 1000) / 1000))
+                                    strLabelText = String.Format("{0:0.000}", (Math.Truncate(CDec(strLabelText) * 1000) / 1000))
                                 End If
                             Else
                                 strLabelText = FormatNumber(strLabelText, MyControlDataRow("ControlFormat"))

@@ -260,11 +260,11 @@ Partial Public Class clsCreateXLReport
                                 Else
                                     If MyControlTagDataTable.Rows(0)("ControlFormat") > 3 Then
                                         If MyControlTagDataTable.Rows(0)("ControlFormat") = 4 Then
-                                            strLabelText = String.Format("{0:0.0}", (Math.Truncate(strLabelText * 10) / 10))
+                                            strLabelText = String.Format("{0:0.0}", (Math.Truncate(CDec(strLabelText) * 10) / 10))
                                         ElseIf MyControlTagDataTable.Rows(0)("ControlFormat") = 5 Then
-                                            strLabelText = String.Format("{0:0.00}", (Math.Truncate(strLabelText * 100) / 100))
+                                            strLabelText = String.Format("{0:0.00}", (Math.Truncate(CDec(strLabelText) * 100) / 100))
                                         ElseIf MyControlTagDataTable.Rows(0)("ControlFormat") = 6 Then
-                                            strLabelText = String.Format("{0:0.000}", (Math.Truncate(strLabelText * 1000) / 1000))
+                                            strLabelText = String.Format("{0:0.000}", (Math.Truncate(CDec(strLabelText) * 1000) / 1000))
                                         End If
                                     Else
                                         strLabelText = FormatNumber(strLabelText, MyControlTagDataTable.Rows(0)("ControlFormat"), , , TriState.False)

@@ -199,11 +199,11 @@ Partial Public Class clsiTextSharpClass
                                                                              row.Item(strColName) = FormatNumber(row.Item(strColName), MyColName("ControlFormat"), , , TriState.False)
                                                                          ElseIf MyColName("ControlFormat") > 3 Then
                                                                              If MyColName("ControlFormat") = 4 Then
-                                                                                 row.Item(strColName) = String.Format("{0:0.0}", Math.Truncate(row.Item(strColName) * 10) / 10)
+                                                                                 row.Item(strColName) = String.Format("{0:0.0}", Math.Truncate(CDec(row.Item(strColName)) * 10) / 10)
                                                                              ElseIf MyColName("ControlFormat") = 5 Then
-                                                                                 row.Item(strColName) = String.Format("{0:0.00}", Math.Truncate(row.Item(strColName) * 100) / 100)
+                                                                                 row.Item(strColName) = String.Format("{0:0.00}", Math.Truncate(CDec(row.Item(strColName)) * 100) / 100)
                                                                              ElseIf MyColName("ControlFormat") = 6 Then
-                                                                                 row.Item(strColName) = String.Format("{0:0.000}", Math.Truncate(row.Item(strColName) * 1000) / 1000)
+                                                                                 row.Item(strColName) = String.Format("{0:0.000}", Math.Truncate(CDec(row.Item(strColName)) * 1000) / 1000)
                                                                              End If
                                                                          Else
                                                                              row.Item(strColName) = FormatNumber(row.Item(strColName), MyColName("ControlFormat"), , , TriState.False)
@@ -306,11 +306,11 @@ Partial Public Class clsiTextSharpClass
                                     strValue = FormatNumber(strValue, MyColName("ControlFormat"), , , TriState.False)
                                 ElseIf MyColName("ControlFormat") > 3 Then
                                     If MyColName("ControlFormat") = 4 Then
-                                        strValue = String.Format("{0:0.0}", Math.Truncate(strValue * 10) / 10)
+                                        strValue = String.Format("{0:0.0}", Math.Truncate(CDec(strValue) * 10) / 10)
                                     ElseIf MyColName("ControlFormat") = 5 Then
-                                        strValue = String.Format("{0:0.00}", Math.Truncate(strValue * 100) / 100)
+                                        strValue = String.Format("{0:0.00}", Math.Truncate(CDec(strValue) * 100) / 100)
                                     ElseIf MyColName("ControlFormat") = 6 Then
-                                        strValue = String.Format("{0:0.000}", Math.Truncate(strValue * 1000) / 1000)
+                                        strValue = String.Format("{0:0.000}", Math.Truncate(CDec(strValue) * 1000) / 1000)
                                     End If
                                 Else
                                     strValue = FormatNumber(strValue, MyColName("ControlFormat"), , , TriState.False)
@@ -368,11 +368,11 @@ ZContinue:
                     strValue = FormatNumber(strValue, MyDataTable_2.Rows(0).Item("ControlFormat"), , , TriState.False)
                 ElseIf MyDataTable_2.Rows(0).Item("ControlFormat") > 3 Then
                     If MyDataTable_2.Rows(0).Item("ControlFormat") = 4 Then
-                        strValue = String.Format("{0:0.0}", Math.Truncate(strValue * 10) / 10)
+                        strValue = String.Format("{0:0.0}", Math.Truncate(CDec(strValue) * 10) / 10)
                     ElseIf MyDataTable_2.Rows(0).Item("ControlFormat") = 5 Then
-                        strValue = String.Format("{0:0.00}", Math.Truncate(strValue * 100) / 100)
+                        strValue = String.Format("{0:0.00}", Math.Truncate(CDec(strValue) * 100) / 100)
                     ElseIf MyDataTable_2.Rows(0).Item("ControlFormat") = 6 Then
-                        strValue = String.Format("{0:0.000}", Math.Truncate(strValue * 1000) / 1000)
+                        strValue = String.Format("{0:0.000}", Math.Truncate(CDec(strValue) * 1000) / 1000)
                     End If
                 Else
                     strValue = FormatNumber(strValue, MyDataTable_2.Rows(0).Item("ControlFormat"), , , TriState.False)

@@ -90,11 +90,11 @@ Partial Public Class clsiTextSharpClass
                         strLabelText = FormatNumber(strLabelText, MyControlDataRow.Item("ControlFormat"), TriState.UseDefault, TriState.UseDefault, TriState.False)
                     ElseIf MyControlDataRow.Item("ControlFormat") > 3 Then
                         If MyControlDataRow.Item("ControlFormat") = 4 Then
-                            strLabelText = String.Format("{0:0.0}", Math.Truncate(strLabelText * 10) / 10)
+                            strLabelText = String.Format("{0:0.0}", Math.Truncate(CDec(strLabelText) * 10) / 10)
                         ElseIf MyControlDataRow.Item("ControlFormat") = 5 Then
-                            strLabelText = String.Format("{0:0.00}", Math.Truncate(strLabelText * 100) / 100)
+                            strLabelText = String.Format("{0:0.00}", Math.Truncate(CDec(strLabelText) * 100) / 100)
                         ElseIf MyControlDataRow.Item("ControlFormat") = 6 Then
-                            strLabelText = String.Format("{0:0.000}", Math.Truncate(strLabelText * 1000) / 1000)
+                            strLabelText = String.Format("{0:0.000}", Math.Truncate(CDec(strLabelText) * 1000) / 1000)
                         End If
                     Else
                         ' Format 0 or below goes through FormatNumber with that digit count, so 0
@@ -216,11 +216,11 @@ Partial Public Class clsiTextSharpClass
                                     strLabelText = FormatNumber(strLabelText, MyControlDataRow.Item("ControlFormat"), TriState.UseDefault, TriState.UseDefault, TriState.False)
                                 ElseIf MyControlDataRow.Item("ControlFormat") > 3 Then
                                     If MyControlDataRow.Item("ControlFormat") = 4 Then
-                                        strLabelText = String.Format("{0:0.0}", Math.Truncate(strLabelText * 10) / 10)
+                                        strLabelText = String.Format("{0:0.0}", Math.Truncate(CDec(strLabelText) * 10) / 10)
                                     ElseIf MyControlDataRow.Item("ControlFormat") = 5 Then
-                                        strLabelText = String.Format("{0:0.00}", Math.Truncate(strLabelText * 100) / 100)
+                                        strLabelText = String.Format("{0:0.00}", Math.Truncate(CDec(strLabelText) * 100) / 100)
                                     ElseIf MyControlDataRow.Item("ControlFormat") = 6 Then
-                                        strLabelText = String.Format("{0:0.000}", Math.Truncate(strLabelText * 1000) / 1000)
+                                        strLabelText = String.Format("{0:0.000}", Math.Truncate(CDec(strLabelText) * 1000) / 1000)
                                     End If
                                 Else
                                     strLabelText = FormatNumber(strLabelText, MyControlDataRow.Item("ControlFormat"), TriState.UseDefault, TriState.UseDefault, TriState.False)

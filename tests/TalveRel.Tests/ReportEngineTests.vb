@@ -25,7 +25,8 @@ Public Class ReportEngineTests
         objFixture.AddCell(lngReportId, lngTable, 0, 2, 30, Control_Type.TextLabel, "Pressure")
         objFixture.AddCell(lngReportId, lngTable, 1, 0, 40, Control_Type.LogDateTime, "", 0, "dd-MM-yyyy HH:mm")
         objFixture.AddCell(lngReportId, lngTable, 1, 1, 30, Control_Type.ReportTag, "", objFixture.lngTagTT101, "2")
-        objFixture.AddCell(lngReportId, lngTable, 1, 2, 30, Control_Type.ReportTag, "", objFixture.lngTagPT201, "2")
+        ' Pressure: 2 decimals, truncated (ControlFormat 5); a logged 1.15 stays 1.15.
+        objFixture.AddCell(lngReportId, lngTable, 1, 2, 30, Control_Type.ReportTag, "", objFixture.lngTagPT201, "5")
         Return lngReportId
     End Function
 
@@ -44,6 +45,7 @@ Public Class ReportEngineTests
         Assert.Contains("21.50", strText)
         Assert.Contains("22.75", strText)
         Assert.Contains("24.25", strText)
+        Assert.Contains("1.15", strText)
         Assert.Contains("1.75", strText)
     End Sub
 
@@ -81,7 +83,7 @@ Public Class ReportEngineTests
         Assert.Contains("Reactor R-101", strCells)
         Assert.Contains("Temperature", strCells)
         ' The workbook keeps the values as numbers: 21.50 reads back as 21.5.
-        Assert.Contains("|21.5|1.25|", strCells)
+        Assert.Contains("|21.5|1.15|", strCells)
         Assert.Contains("|22.75|1.5|", strCells)
         Assert.Contains("|24.25|1.75", strCells)
     End Sub

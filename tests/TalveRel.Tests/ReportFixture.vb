@@ -44,7 +44,7 @@ Public Class ReportFixture
         strLogDatabase = "TalveRelLog_" & Guid.NewGuid().ToString("N").Substring(0, 8)
         UpdateSQLTabelQuery("CREATE DATABASE [" & strLogDatabase & "]", SqlConn("master"), False)
         UpdateSQLTabelQuery("CREATE TABLE [dbo].[ProcessLog]([LogDateTime] [datetime] NULL, [TT101] [float] NULL, [PT201] [float] NULL)", SqlConn(strLogDatabase), False)
-        For Each strRow In {"'2026-12-14 10:00:00',21.5,1.25", "'2026-12-14 10:01:00',22.75,1.5", "'2026-12-14 10:02:00',24.25,1.75"}
+        For Each strRow In {"'2026-12-14 10:00:00',21.5,1.15", "'2026-12-14 10:01:00',22.75,1.5", "'2026-12-14 10:02:00',24.25,1.75"}
             InsertSQLRecordQuery("INSERT INTO ProcessLog (LogDateTime,TT101,PT201) VALUES (" & strRow & ")", SqlConn(strLogDatabase), False)
         Next
 

@@ -88,7 +88,7 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportI
   (105, 105, 11, NULL, '', 'TEMPERATURE', 'Arial, 9', 'Black', '', '1', 0), (106, 106, 11, NULL, '', 'PRESSURE', 'Arial, 9', 'Black', '', '1', 0),
   (107, 107, 11, NULL, '', '', 'Arial, 9', 'Black', 'dd/MM/yyyy HH:mm', '1', 23), (108, 108, 11, 11, 'N', '', 'Arial, 9', 'Black', '2', '1', 23),
   (109, 109, 11, 12, 'N', '', 'Arial, 9', 'Black', '2', '1', 23), (110, 110, 11, NULL, '', 'AVERAGE TEMPERATURE', 'Arial, 9', 'Black', '', '1', 0),
-  (111, 111, 11, 11, 'N', '', 'Arial, 9', 'Black', '2', '1', 21), (112, 112, 11, NULL, '', 'MAXIMUM TEMPERATURE', 'Arial, 9', 'Black', '', '1', 0),
+  (111, 111, 11, 11, 'N', '', 'Arial, 9', 'Black', '3', '1', 21), (112, 112, 11, NULL, '', 'MAXIMUM TEMPERATURE', 'Arial, 9', 'Black', '', '1', 0),
   (113, 113, 11, 11, 'N', '', 'Arial, 9', 'Black', '2', '1', 20), (114, 114, 11, NULL, '', 'READINGS COUNT', 'Arial, 9', 'Black', '', '1', 0),
   (115, 115, 11, 11, 'N', '', 'Arial, 9', 'Black', '0', '1', 22);
 INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportId, TagConfigId, ControlFonts, ControlColor, ControlFormat, ControlVisibility, GraphType, GraphTitle, Display_Legends, Axis_X_Title, Axis_X_Label_Angle, Axis_Y_P_Title, Axis_Y_S_Title) VALUES
@@ -143,7 +143,7 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, 
         Assert.Matches(@"READINGS\s+DATE TIME\s+TEMPERATURE\s+PRESSURE", text);
         Assert.Matches(@"01/01/2026 10:00\s+70\.50\s+1\.20", text);
         Assert.Matches(@"01/01/2026 10:03\s+78\.00\s+1\.80", text);
-        Assert.Matches(@"AVERAGE TEMPERATURE\s+74\.00", text);
+        Assert.Matches(@"AVERAGE TEMPERATURE\s+74\.000", text);
         Assert.Matches(@"MAXIMUM TEMPERATURE\s+78\.00", text);
         Assert.Matches(@"READINGS COUNT\s+4\n", text);
     }

@@ -703,22 +703,22 @@ namespace DalviTor
             }
             try
             {
-                // Formats 0 to 2 go to the shared formatter; 4, 5 and 6 truncate rather than
-                // round, so 3.789 under format 5 becomes "3.78". Format 3 and any other code leave
+                // Formats 0 to 3 go to the shared formatter; 4, 5 and 6 truncate rather than
+                // round, so 3.789 under format 5 becomes "3.78". Any other code leaves
                 // the value as it is.
-                if (Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlFormat"]) >= 0 && Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlFormat"]) < 3)
+                if (Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlFormat"]) >= 0 && Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlFormat"]) <= 3)
                     TagData_Value = Functions.FormatNumbers(TagData_Value, Tables_Cells_Controls_Tags_DR["ControlFormat"].ToString());
                 else if (Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlFormat"]) == 4)
                 {
-                    TagData_Value = string.Format("{0:0.0}", Math.Truncate(Convert.ToDouble(TagData_Value) * 10) / 10);
+                    TagData_Value = string.Format("{0:0.0}", Math.Truncate(Convert.ToDecimal(TagData_Value) * 10) / 10);
                 }
                 else if (Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlFormat"]) == 5)
                 {
-                    TagData_Value = string.Format("{0:0.00}", Math.Truncate(Convert.ToDouble(TagData_Value) * 100) / 100);
+                    TagData_Value = string.Format("{0:0.00}", Math.Truncate(Convert.ToDecimal(TagData_Value) * 100) / 100);
                 }
                 else if (Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlFormat"]) == 6)
                 {
-                    TagData_Value = string.Format("{0:0.000}", Math.Truncate(Convert.ToDouble(TagData_Value) * 1000) / 1000);
+                    TagData_Value = string.Format("{0:0.000}", Math.Truncate(Convert.ToDecimal(TagData_Value) * 1000) / 1000);
                 }
             }
             catch (Exception)
