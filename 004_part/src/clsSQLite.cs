@@ -302,10 +302,17 @@ public class clsSQLite
         {
             try
             {
-                // The command runs strQuery with no parameters attached. It still runs inside
+                // The command runs strQuery with the given parameters attached. It still runs inside
                 // trans because a connection carries only one transaction at a time.
                 var cmd = conn.CreateCommand();
                 cmd.CommandText = strQuery;
+                if (sqlParams != null && sqlParams.Length > 0)
+                {
+                    foreach (var param in sqlParams)
+                    {
+                        cmd.Parameters.AddWithValue(param.ParameterName, param.Value);
+                    }
+                }
                 cmd.ExecuteNonQuery();
 
                 // Returns 1 only after a successful commit. Any exception before that rolls back
