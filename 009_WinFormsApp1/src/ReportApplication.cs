@@ -47,7 +47,14 @@ namespace WinFormsApp1
         {
             await Initizated();
 
-            webView21.CoreWebView2.Navigate(txturl.Text);
+            try
+            {
+                webView21.CoreWebView2.Navigate(txturl.Text);
+            }
+            catch (ArgumentException)
+            {
+                MessageBox.Show("Enter URL");
+            }
 
         }
 
@@ -185,7 +192,14 @@ namespace WinFormsApp1
         public async void InitBrowser()
         {
             await Initizated();
-            webView21.CoreWebView2.Navigate(txturl.Text);
+            try
+            {
+                webView21.CoreWebView2.Navigate(txturl.Text);
+            }
+            catch (ArgumentException)
+            {
+                MessageBox.Show("Enter URL");
+            }
         }
 
         async Task Initizated()
