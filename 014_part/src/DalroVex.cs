@@ -274,7 +274,7 @@ public class DalroVex
                 // The catalog is pointed at master so the server's database list can be queried.
                 // The real name then replaces "Master" again, so this step and the one two lines
                 // below must stay in that order.
-                strReturn = strReturn.Replace((string)Source_DT.Rows[0]["SourceDataBase"], "Master");
+                strReturn = strReturn.Replace("Initial Catalog=" + (string)Source_DT.Rows[0]["SourceDataBase"] + ";", "Initial Catalog=Master;");
                 // database_id above 4 leaves out the system databases. The newest database whose
                 // name starts with the suffix is chosen, and single quotes are doubled so the
                 // suffix stays inside the LIKE literal. For example, suffix "Sales_" with Sales_A
@@ -285,8 +285,8 @@ public class DalroVex
                 // WriteErrorLogFile reuses the exception variable. The connection then falls back
                 // to the configured database name.
                 if (exception != null) Functions.WriteErrorLogFile("GetSqlconnectionString@GetSQLiteDataTable@Source_Suffix", exception.Message, ref exception, strErrorFileName);
-                if (dt != null && dt.Rows.Count > 0) strReturn = strReturn.Replace("Master", (string)dt.Rows[0]["Name"]);
-                else strReturn = strReturn.Replace("Master", (string)Source_DT.Rows[0]["SourceDataBase"]);
+                if (dt != null && dt.Rows.Count > 0) strReturn = strReturn.Replace("Initial Catalog=Master;", "Initial Catalog=" + (string)dt.Rows[0]["Name"] + ";");
+                else strReturn = strReturn.Replace("Initial Catalog=Master;", "Initial Catalog=" + (string)Source_DT.Rows[0]["SourceDataBase"] + ";");
             }
 
         }
