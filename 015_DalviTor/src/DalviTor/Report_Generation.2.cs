@@ -186,7 +186,7 @@ namespace DalviTor
                         {
                             if ((strReplace_ColorValue[0] ?? "") != string.Empty)
                                 pdfGridCell.Style.TextBrush = new PdfSolidBrush(new PdfColor(Color.FromName(strReplace_ColorValue[0].ToString())));
-                            else
+                            else if (diches_TableControl_DR != null)
                                 pdfGridCell.Style.TextBrush = new PdfSolidBrush(new PdfColor(Color.FromName(diches_TableControl_DR["ControlColor"].ToString())));
 
                             if ((strReplace_FontValue[0] ?? "") != string.Empty)
@@ -357,6 +357,8 @@ namespace DalviTor
                                 {
                                     if (Source_DS != null && Source_DS.Tables[DR["SourceId"].ToString()] != null)
                                         Source_DS.Tables[DR["SourceId"].ToString()].PrimaryKey = new DataColumn[] { Source_DS.Tables[DR["SourceId"].ToString()].Columns["LogDateTime"] };
+                                    else
+                                        continue;
 
                                     // Columns only in the merged source are added to the result,
                                     // and with preserveChanges false incoming values overwrite
