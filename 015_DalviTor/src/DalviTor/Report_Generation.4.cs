@@ -81,10 +81,11 @@ public partial class Report_Generation
                 // A negative span (end before start) makes the DateTime constructor throw, which
                 // lands in the catch and returns an empty string.
                 TimeSpan Time_Different_Span = System.Convert.ToDateTime(SecondDate) - System.Convert.ToDateTime(FirstDate);
-                // The span becomes ticks from 0001-01-01, so a 1 day 2 hour span formatted "dd HH"
-                // gives "02 02", because day-of-month is one higher than the whole days elapsed.
+                // The span becomes ticks from 0001-01-01, so "dd" is replaced by the whole days
+                // elapsed, since day-of-month would be one higher and wrap after a month.
                 DateTime Day_Time = new(Time_Different_Span.Ticks);
-                DI_Value = Day_Time.ToString(Tables_Cells_Controls_Tags_DR["ControlFormat"]?.ToString() ?? "");
+                string Span_Format = (Tables_Cells_Controls_Tags_DR["ControlFormat"]?.ToString() ?? "").Replace("dd", "'" + ((int)Time_Different_Span.TotalDays).ToString("00") + "'");
+                DI_Value = Day_Time.ToString(Span_Format);
             }
         }
         catch (Exception ex)
