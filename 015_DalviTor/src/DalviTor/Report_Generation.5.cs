@@ -552,6 +552,8 @@ namespace DalviTor
                     // RemoveEmptyEntries shifts field positions when a field is blank, which is
                     // why an empty compare value is written as the "{EMPTY}" marker.
                     _strsTemps2 = strRemoveQuotes[iIterator].Split('^', StringSplitOptions.RemoveEmptyEntries);
+                    if (_strsTemps2.Length < 9)
+                        continue;
                     // The compare value is uppercased here, so later comparisons are
                     // case-insensitive on both sides.
                     _strsTemps2[6] = _strsTemps2[6].ToString().ToUpper().Replace("{EMPTY}", string.Empty);
