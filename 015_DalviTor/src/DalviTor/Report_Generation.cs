@@ -178,9 +178,10 @@ namespace DalviTor
                             {
                                 // Column widths are taken from the prepared settings once, while
                                 // the first body row is built.
-                                if (RowLoopIndex == 0)
+                                if (RowLoopIndex == 0 && ColLoopIndex == 0)
                                     if (Table_Settings_Cell_Width != null)
-                                        pdfGrid.Columns[ColLoopIndex].Width = Table_Settings_Cell_Width[ColLoopIndex];
+                                        for (int intWidthCol = 0; intWidthCol < Convert.ToInt32(Table_DR["TableCols"]); intWidthCol++)
+                                            pdfGrid.Columns[intWidthCol].Width = Table_Settings_Cell_Width[intWidthCol];
 
                                 // Rows are filled from the settings row, intSettingClearRow, not
                                 // from the loop row. The loop row only selects the data row.
