@@ -40,7 +40,7 @@ public class Live_Chart
             // Legend_Font defaults to null, so it must be set before this call. Otherwise the
             // failure ends up in exception, leaving the title and legend position already applied.
             objChart.LegendTextSize = Legend_Font.Size;
-            objChart.LegendTextPaint = new LiveChartsCore.SkiaSharpView.Painting.SolidColorPaint(new SKColor(0));
+            objChart.LegendTextPaint = new LiveChartsCore.SkiaSharpView.Painting.SolidColorPaint(SKColors.Black);
 
         }
         catch (Exception ex)
