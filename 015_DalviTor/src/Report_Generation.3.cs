@@ -36,9 +36,9 @@ public partial class Report_Generation
             for (int i = 0; i < TagConfigIds.Length; i++)
             {
                 Ids = TagConfigIds[i].Split('|');
-                // Each entry reads as "ColumnNo|?|TableId|TagConfigId" after splitting on '|', so
-                // it needs at least four parts. The first entry whose table differs from this
-                // row's TableId ends the method, and the report is left unchanged.
+                // Each entry reads as "ColumnNo|RowNo|TableId|ControlTagId" after splitting on '|',
+                // so it needs at least four parts. An entry whose table differs from this row's
+                // TableId is skipped.
                 if (Ids != null && Ids[2] == Reports_Tables_DR["TableId"].ToString())
                 {
                     if (strTagConfigIds != string.Empty)
@@ -49,7 +49,7 @@ public partial class Report_Generation
                     strTagConfigIds += Ids[3];
                 }
                 else
-                    return;
+                    continue;
             }
             #region Filter Tags By Tag Parameters from Report_Filter_Params Table
             strColumnNosQry = "SELECT ColumnNo,RowNo,RCCT.TagConfigId,RTC.TableId FROM Reports_Tables_Cells_Controls_Tags RCCT ";
