@@ -105,6 +105,7 @@ public partial class Report_Generation
                     else if (Reports_Tables_DR["TableType"].ToString() == Peltetra_Enum.Table_Type.Split_TablePT)
                     {
                         // Data Tables Lists
+                        Procedure_DT_Lst = new();
                         Procedure_DT = Table_Data(Reports_Tables_DR);
                         if (Procedure_DT != null && Procedure_DT.Rows.Count > 0)
                         {
@@ -248,7 +249,8 @@ public partial class Report_Generation
                                             // The link value is quoted as a string literal in the
                                             // filter expression, so this table's rows are matched
                                             // by text.
-                                            Temp_DT = DT_Temp.Select(strPreviousTableId.Split(",".ToCharArray())[2].ToString().ToUpper() + "='" + strColValue + "'").CopyToDataTable();
+                                            DataRow[] Link_Rows = DT_Temp.Select(strPreviousTableId.Split(",".ToCharArray())[2].ToString().ToUpper() + "='" + strColValue + "'");
+                                            Temp_DT = Link_Rows.Length > 0 ? Link_Rows.CopyToDataTable() : DT_Temp.Clone();
                                             if (Temp_DT != null && Temp_DT.Rows.Count > 0)
                                             {
                                                 // Create Pdf Table 
