@@ -111,7 +111,7 @@ public class Synfusion_XLS_Chart
                 objChart.PrimaryCategoryAxis.Font.Size = XAxis_Font.Size;
                 if (XAxis_Font.Bold)
                     objChart.PrimaryCategoryAxis.Font.Bold = XAxis_Font.Bold;
-                objChart.PrimaryCategoryAxis.TextRotationAngle = LabelRotateAngle;
+                objChart.PrimaryCategoryAxis.TextRotationAngle = LabelRotateAngle > 90 ? LabelRotateAngle - 360 : LabelRotateAngle;
                 objChart.PrimaryCategoryAxis.BaseUnitIsAuto = XAxis_AutoSize;
                 objChart.HasLegend = Legend_Visible;
                 objChart.Legend.Position = Legend_Position;
