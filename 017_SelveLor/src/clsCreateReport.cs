@@ -961,7 +961,7 @@ namespace SelveLor
                         strTempString = string.Empty;
                         if (mydt != null && mydt.Rows.Count > 0)
                         {
-                            for (int nDbIndex = 0; nDbIndex < mydt.Rows.Count - 1; nDbIndex++)
+                            for (int nDbIndex = 0; nDbIndex < mydt.Rows.Count; nDbIndex++)
                             {
                                 if (mydt.Rows[nDbIndex]["name"].ToString() == Source_DT.Rows[0]["SourceDataBase"].ToString())
                                     continue;
@@ -1489,7 +1489,7 @@ namespace SelveLor
                     dr = Report_DS.Tables[Peltetra_Enum.Report_Table.Report_Filter_Params.ToString()].Select("name='" + Peltetra_Enum.Report_Parameters.ShiftId.ToString() + "'").FirstOrDefault();
                     if (dr != null)
                     {
-                        if ((dr["ShiftId"].ToString() ?? "") != string.Empty)
+                        if ((dr["value"].ToString() ?? "") != string.Empty)
                             strQuery = strQuery + " AND (DateAdd(n, " + Source_DT?.Rows[0]["TimeOffSet"].ToString() + "," + Source_DT.Rows[0]["DateTimeCol"].ToString() + ")  BETWEEN '" + GetDateControlValue(Peltetra_Enum.Report_Parameters.ShiftStartDateTime.ToString(), out exception) + "' AND '" + GetDateControlValue(Peltetra_Enum.Report_Parameters.ShiftEndDateTime.ToString(), out exception) + "')";
                     }
                     else
@@ -1702,7 +1702,7 @@ namespace SelveLor
                             strColumns = strColumns + Source_DT.Rows[intIndexLoop]["TagPath"];
                     }
                 }
-                for (int i = 0; i < 1; i++)
+                for (int i = 0; i < 2; i++)
                 {
                     if (!DalroVex.ContainsSpecialChars(Source_DT?.Rows[0]["DateTimeCol"].ToString()))
                         strQuery = strQuery + "SELECT Top 1 [" + Source_DT.Rows[0]["DateTimeCol"]?.ToString() + "] as LogDateTime," + strColumns;
@@ -1789,8 +1789,8 @@ namespace SelveLor
             try
             {
                 FetchFromAndToDateTime(out strFromDateTime, out strToDateTime, out exception);
-                strFromDateTime = Functions.FormatDateTime(Convert.ToDateTime(strFromDateTime).AddMinutes(Convert.ToInt32("-" + Source_DT.Rows[0]["TimeOffSet"].ToString())), "", "DTT");
-                strToDateTime = Functions.FormatDateTime(Convert.ToDateTime(strToDateTime).AddMinutes(Convert.ToInt32("-" + Source_DT.Rows[0]["TimeOffSet"].ToString())), "", "DTT");
+                strFromDateTime = Functions.FormatDateTime(Convert.ToDateTime(strFromDateTime).AddMinutes(-Convert.ToInt32(Source_DT.Rows[0]["TimeOffSet"].ToString())), "", "DTT");
+                strToDateTime = Functions.FormatDateTime(Convert.ToDateTime(strToDateTime).AddMinutes(-Convert.ToInt32(Source_DT.Rows[0]["TimeOffSet"].ToString())), "", "DTT");
                 strToDateTime = Functions.FormatDateTime(Convert.ToDateTime(strToDateTime).AddSeconds(1), "", "DTT");
                 for (int ir = 0; ir < Source_DT.Rows.Count; ir++)
                 {
@@ -1817,8 +1817,8 @@ namespace SelveLor
             {
                 Report_Filter_Params_DT = DalroVex.ToDataTable<FormFields>(entityData);
                 FetchFromAndToDateTime(out strFromDateTime, out strToDateTime, out exception);
-                strFromDateTime = Functions.FormatDateTime(Convert.ToDateTime(strFromDateTime).AddMinutes(Convert.ToInt32("-" + Source_DT.Rows[0]["TimeOffSet"].ToString())), "", "DTT");
-                strToDateTime = Functions.FormatDateTime(Convert.ToDateTime(strToDateTime).AddMinutes(Convert.ToInt32("-" + Source_DT.Rows[0]["TimeOffSet"].ToString())), "", "DTT");
+                strFromDateTime = Functions.FormatDateTime(Convert.ToDateTime(strFromDateTime).AddMinutes(-Convert.ToInt32(Source_DT.Rows[0]["TimeOffSet"].ToString())), "", "DTT");
+                strToDateTime = Functions.FormatDateTime(Convert.ToDateTime(strToDateTime).AddMinutes(-Convert.ToInt32(Source_DT.Rows[0]["TimeOffSet"].ToString())), "", "DTT");
                 nRows = Report_Filter_Params_DT.Rows.IndexOf(Report_Filter_Params_DT.Select("name='" + Peltetra_Enum.Report_Parameters.BatchId.ToString() + "'").FirstOrDefault());
                 strColumns = Source_DT.Rows[0]["SourceFilter"].ToString().Replace("{BatchId}", Report_Filter_Params_DT.Rows[nRows]["Value"].ToString().Replace("'", "''"));
 
@@ -1967,7 +1967,7 @@ namespace SelveLor
                 try
                 {
                     nIndex = Report_Filter_Params_DT.Rows.IndexOf(Report_Filter_Params_DT.Select("name='" + strWhereFilterArray[0] + "'").FirstOrDefault());
-                    strReturn = Report_Filter_Params_DT.Rows[nIndex][strWhereFilterArray[0]].ToString() ?? "";
+                    strReturn = Report_Filter_Params_DT.Rows[nIndex]["value"].ToString() ?? "";
                 }
                 catch (Exception)
                 {
@@ -2261,6 +2261,11 @@ namespace SelveLor
                     dtTemp = drTemp.CopyToDataTable();
                     DS1?.Tables[TableId].Clear();
                     DS1?.Tables[TableId].Merge(dtTemp);
+                    DS1?.AcceptChanges();
+                }
+                else if (drTemp != null)
+                {
+                    DS1?.Tables[TableId].Clear();
                     DS1?.AcceptChanges();
                 }
             }

@@ -28,7 +28,10 @@ public class ReportTests
         }
     }
 
-    /// <summary>A stand-in database with four readings of TT101 and PT101, one a minute from 2026-01-01 10:00.</summary>
+    /// <summary>
+    /// A stand-in database with four readings of TT101 and PT101, one a minute from 2026-01-01 10:00. Its Archive_ table
+    /// holds the 10:00 reading, and a second database (the name with "_B") holds the same table with the 10:05 reading.
+    /// </summary>
     private static string CreateSourceDatabase()
     {
         string name = "WebReport_" + Guid.NewGuid().ToString("N").Substring(0, 8);
@@ -36,19 +39,28 @@ public class ReportTests
         using (var master = new SqlConnection(conn + ";Initial Catalog=master"))
         {
             master.Open();
-            new SqlCommand("CREATE DATABASE [" + name + "]", master).ExecuteNonQuery();
+            new SqlCommand("CREATE DATABASE [" + name + "]; CREATE DATABASE [" + name + "_B]", master).ExecuteNonQuery();
         }
         using var db = new SqlConnection(conn + ";Initial Catalog=" + name);
         db.Open();
         new SqlCommand("CREATE TABLE Readings (LogDateTime DATETIME, TT101 FLOAT, PT101 FLOAT)", db).ExecuteNonQuery();
         new SqlCommand("INSERT INTO Readings VALUES ('2026-01-01 10:00:00', 70.5, 1.2), ('2026-01-01 10:01:00', 72.5, 1.4), " +
             "('2026-01-01 10:02:00', 75, 1.6), ('2026-01-01 10:03:00', 78, 1.8)", db).ExecuteNonQuery();
+        new SqlCommand("CREATE TABLE [" + Archive(name) + "] (LogDateTime DATETIME, TT101 FLOAT); INSERT INTO [" + Archive(name) + "] VALUES ('2026-01-01 10:00:00', 70.5)", db).ExecuteNonQuery();
+        using (var other = new SqlConnection(conn + ";Initial Catalog=" + name + "_B"))
+        {
+            other.Open();
+            new SqlCommand("CREATE TABLE [" + Archive(name) + "] (LogDateTime DATETIME, TT101 FLOAT); INSERT INTO [" + Archive(name) + "] VALUES ('2026-01-01 10:05:00', 81)", other).ExecuteNonQuery();
+        }
         return name;
     }
 
+    private static string Archive(string sourceDb) => sourceDb.Replace("WebReport_", "Archive_");
+
     /// <summary>
     /// Report 11: page header (company, report name, page number), a data table of the readings and a summary table
-    /// (average, maximum, count of TT101). Report 12: a line chart of both tags on Letter paper. Both on the form of group 11.
+    /// (average, maximum, count of TT101). Report 12: a line chart of both tags on Letter paper. Report 13: the archive
+    /// table of source 13, which polls every database holding it. All on the form of group 11.
     /// </summary>
     private static void AddReports(string configDb, string sourceDb)
     {
@@ -56,31 +68,37 @@ public class ReportTests
         conn.Open();
         string sql = @"
 INSERT INTO Configuration_Setting (GroupId, SettingGroupCode, SettingCode, SrNo, ControlType, ControlText, DisplayControl, ControlDropDownValue) VALUES
-  (11, 'A', 'ReportId', 1, 'TD', 'Report', 'Y', '11,12'),
+  (11, 'A', 'ReportId', 1, 'TD', 'Report', 'Y', '11,12,13'),
   (11, 'A', 'FromDateTime', 2, 'DTT', 'From', 'Y', 'yyyy-MM-ddTHH:mm'),
   (11, 'A', 'ToDateTime', 3, 'DTT', 'To', 'Y', 'yyyy-MM-ddTHH:mm'),
   (11, 'B', 'btnShow', 1, 'BTN', 'Show report', 'Y', '');
 INSERT INTO Source_Config (SourceId, SourceType, SourceAuthentication, SourceServer, SourcePort, SourceDataBase, SourceDataBase_Suffix, SourceUserName, SourcePassword,
   TableType, DataTable, DateTimeCol, CustomQuery, TimeOffset, PollSimilarDB, LogInterval, SourceFilter, RawData)
-  VALUES (11, 'SQL', 'S', '127.0.0.1', '1433', @db, '', @user, @password, 'C', 'Readings', 'LogDateTime', '', 0, 1, 'S', '', 'N');
-INSERT INTO Tag_Configuration (TagConfigId, SourceId, TagGroup, TagName, TagPath, TagId) VALUES (11, 11, 'B', 'TT101', 'TT101', 'TT101'), (12, 11, 'B', 'PT101', 'PT101', 'PT101');
+  VALUES (11, 'SQL', 'S', '127.0.0.1', '1433', @db, '', @user, @password, 'C', 'Readings', 'LogDateTime', '', 0, 1, 'S', '', 'N'),
+  (13, 'SQL', 'S', '127.0.0.1', '1433', @db, '', @user, @password, 'C', @archive, 'LogDateTime', '', 0, 0, 'S', '', 'N');
+INSERT INTO Tag_Configuration (TagConfigId, SourceId, TagGroup, TagName, TagPath, TagId) VALUES (11, 11, 'B', 'TT101', 'TT101', 'TT101'), (12, 11, 'B', 'PT101', 'PT101', 'PT101'),
+  (13, 13, 'B', 'TT101', 'TT101', 'TT101');
 INSERT INTO Reports (ReportId, ReportName, ReportCode, ReportType, PaperOrientation, PageMarigns, PageSize, ESignatureLevel) VALUES
-  (11, 'BOILER DAILY LOG', 'BDL', 'DL', 'P', '20,20,20,20', 'A4', 0), (12, 'BOILER TREND', 'BTR', 'DL', 'L', '20,20,20,20', 'Letter', 0);
+  (11, 'BOILER DAILY LOG', 'BDL', 'DL', 'P', '20,20,20,20', 'A4', 0), (12, 'BOILER TREND', 'BTR', 'DL', 'L', '20,20,20,20', 'Letter', 0),
+  (13, 'BOILER ARCHIVE', 'BAR', 'DL', 'P', '20,20,20,20', 'A4', 0);
 INSERT INTO Reports_Tables (TableId, ReportId, ReportSection, TableSrNo, TableType, TableRows, TableCols, TableTitle, TitleFonts, TitleColor, TitleBgColor, TitleBorder, TtitleAlignment, SpacingBefore) VALUES
   (11, 11, 'PH', 1, 'STD', 1, 3, '', '', '', '', 0, 0, 0), (12, 11, 'DS', 1, 'DAT', 2, 3, 'READINGS', 'Arial, 10', 'Black', 'LightGray', 15, 32, 5),
-  (13, 11, 'DS', 2, 'STD', 3, 2, '', '', '', '', 0, 0, 10), (14, 12, 'DS', 1, 'STD', 1, 1, '', '', '', '', 0, 0, 0);
+  (13, 11, 'DS', 2, 'STD', 3, 2, '', '', '', '', 0, 0, 10), (14, 12, 'DS', 1, 'STD', 1, 1, '', '', '', '', 0, 0, 0),
+  (15, 13, 'DS', 1, 'DAT', 2, 2, '', '', '', '', 0, 0, 0);
 INSERT INTO Reports_Tables_Cells (CellId, TableId, ReportId, RowNo, ColumnNo, RowType, CellWidth, CellHeight, CellAlignment, CellBorder, ColSpan, RowSpan, CellPadding) VALUES
   (101, 11, 11, 0, 0, 'H', 30, 20, 16, 15, 0, 0, ''), (102, 11, 11, 0, 1, 'H', 40, 20, 32, 15, 0, 0, ''), (103, 11, 11, 0, 2, 'H', 30, 20, 64, 15, 0, 0, ''),
   (104, 12, 11, 0, 0, 'H', 40, 0, 32, 15, 0, 0, ''), (105, 12, 11, 0, 1, 'H', 30, 0, 32, 15, 0, 0, ''), (106, 12, 11, 0, 2, 'H', 30, 0, 32, 15, 0, 0, ''),
   (107, 12, 11, 1, 0, 'D', 40, 0, 32, 15, 0, 0, ''), (108, 12, 11, 1, 1, 'D', 30, 0, 64, 15, 0, 0, ''), (109, 12, 11, 1, 2, 'D', 30, 0, 64, 15, 0, 0, ''),
   (110, 13, 11, 0, 0, 'H', 50, 0, 16, 15, 0, 0, ''), (111, 13, 11, 0, 1, 'H', 50, 0, 64, 15, 0, 0, ''), (112, 13, 11, 1, 0, 'H', 50, 0, 16, 15, 0, 0, ''),
   (113, 13, 11, 1, 1, 'H', 50, 0, 64, 15, 0, 0, ''), (114, 13, 11, 2, 0, 'H', 50, 0, 16, 15, 0, 0, ''), (115, 13, 11, 2, 1, 'H', 50, 0, 64, 15, 0, 0, ''),
-  (116, 14, 12, 0, 0, 'H', 100, 300, 32, 15, 0, 0, '');
+  (116, 14, 12, 0, 0, 'H', 100, 300, 32, 15, 0, 0, ''), (117, 15, 13, 0, 0, 'H', 50, 0, 32, 15, 0, 0, ''), (118, 15, 13, 0, 1, 'H', 50, 0, 32, 15, 0, 0, ''),
+  (119, 15, 13, 1, 0, 'D', 50, 0, 32, 15, 0, 0, ''), (120, 15, 13, 1, 1, 'D', 50, 0, 64, 15, 0, 0, '');
 -- control types: 40 company name, 340 report name, 300 page number, 382 tag name text, 221 log date-time, 342 tag value, 120 graph
 INSERT INTO Reports_Tables_Cells_Controls (ControlId, CellId, ReportId, ControlType) VALUES
   (101, 101, 11, 40), (102, 102, 11, 340), (103, 103, 11, 300), (104, 104, 11, 382), (105, 105, 11, 382), (106, 106, 11, 382),
   (107, 107, 11, 221), (108, 108, 11, 342), (109, 109, 11, 342), (110, 110, 11, 382), (111, 111, 11, 342), (112, 112, 11, 382),
-  (113, 113, 11, 342), (114, 114, 11, 382), (115, 115, 11, 342), (116, 116, 12, 120);
+  (113, 113, 11, 342), (114, 114, 11, 382), (115, 115, 11, 342), (116, 116, 12, 120), (117, 117, 13, 382), (118, 118, 13, 382),
+  (119, 119, 13, 221), (120, 120, 13, 342);
 -- ControlFormat of a number: decimals; ControlDataPosition: 23 row value, 21 average, 20 maximum, 22 count
 INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportId, TagConfigId, TagType, ControlText, ControlFonts, ControlColor, ControlFormat, ControlVisibility, ControlDataPosition) VALUES
   (101, 101, 11, NULL, '', '', 'Arial, 9', 'Black', '', '1', 0), (102, 102, 11, NULL, '', '', 'Arial, 12, style=Bold', 'Black', '', '1', 0),
@@ -90,13 +108,16 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportI
   (109, 109, 11, 12, 'N', '', 'Arial, 9', 'Black', '2', '1', 23), (110, 110, 11, NULL, '', 'AVERAGE TEMPERATURE', 'Arial, 9', 'Black', '', '1', 0),
   (111, 111, 11, 11, 'N', '', 'Arial, 9', 'Black', '3', '1', 21), (112, 112, 11, NULL, '', 'MAXIMUM TEMPERATURE', 'Arial, 9', 'Black', '', '1', 0),
   (113, 113, 11, 11, 'N', '', 'Arial, 9', 'Black', '2', '1', 20), (114, 114, 11, NULL, '', 'READINGS COUNT', 'Arial, 9', 'Black', '', '1', 0),
-  (115, 115, 11, 11, 'N', '', 'Arial, 9', 'Black', '0', '1', 22);
+  (115, 115, 11, 11, 'N', '', 'Arial, 9', 'Black', '0', '1', 22), (117, 117, 13, NULL, '', 'ARCHIVED AT', 'Arial, 9', 'Black', '', '1', 0),
+  (118, 118, 13, NULL, '', 'TEMPERATURE', 'Arial, 9', 'Black', '', '1', 0), (119, 119, 13, NULL, '', '', 'Arial, 9', 'Black', 'dd/MM/yyyy HH:mm', '1', 23),
+  (120, 120, 13, 13, 'N', '', 'Arial, 9', 'Black', '2', '1', 23);
 INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportId, TagConfigId, ControlFonts, ControlColor, ControlFormat, ControlVisibility, GraphType, GraphTitle, Display_Legends, Axis_X_Title, Axis_X_Label_Angle, Axis_Y_P_Title, Axis_Y_S_Title) VALUES
   (116, 116, 12, NULL, 'Arial, 9', 'Black', 'HH:mm', '1', 'L', 'BOILER TREND', '1', 'TIME', 0, 'DEG C', 'BAR');
 INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, ReportId, TagConfigId, Series_Title, Series_Axsis, Series_Color) VALUES
   (11, 116, 12, 11, 'TT101', 'P', '#FF0000'), (12, 116, 12, 12, 'PT101', 'S', '#0000FF');";
         using var cmd = new SQLiteCommand(sql, conn);
         cmd.Parameters.AddWithValue("@db", sourceDb);
+        cmd.Parameters.AddWithValue("@archive", Archive(sourceDb));
         cmd.Parameters.AddWithValue("@user", WebAppFixture.SqlUser);
         cmd.Parameters.AddWithValue("@password", WebAppFixture.SqlPassword);
         cmd.ExecuteNonQuery();
@@ -146,6 +167,14 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, 
         Assert.Matches(@"AVERAGE TEMPERATURE\s+74\.000", text);
         Assert.Matches(@"MAXIMUM TEMPERATURE\s+78\.00", text);
         Assert.Matches(@"READINGS COUNT\s+4\n", text);
+    }
+
+    [Fact]
+    public void SourcePollingSimilarDatabases_ReportsTheRowsOfEachDatabaseHoldingItsTable()
+    {
+        string text = Run("pdftotext", "-layout", SavePdf(SubmitForm("13", "2026-01-01T09:59", "2026-01-01T11:00")), "-");
+        Assert.Matches(@"01/01/2026 10:00\s+70\.50", text);
+        Assert.Matches(@"01/01/2026 10:05\s+81\.00", text);
     }
 
     [Fact]
