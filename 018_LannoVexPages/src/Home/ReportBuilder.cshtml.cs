@@ -152,15 +152,7 @@ namespace LannoVex.Pages.Home
                 }
                 else
                 {
-                    //check QueryString has Username 
-                    if (httpContextAccessor.HttpContext.Request.QueryString.ToString().Contains("Username"))
-                    {
-                        HttpContext.Session.SetString("LoginDetails", httpContextAccessor.HttpContext.Request.QueryString.ToString().Replace("?", ""));
-                    }
-                    else
-                    {
-                        HttpContext.Session.SetString("LoginDetails", "?Username=Guest".ToString().Replace("?", ""));
-                    }
+                    HttpContext.Session.SetString("LoginDetails", "?Username=Guest".ToString().Replace("?", ""));
                 }
             }
             catch (Exception ex)
