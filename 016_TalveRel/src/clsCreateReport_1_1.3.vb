@@ -55,15 +55,15 @@ Partial Public Class clsCreateReport_1_1
         Dim RepotStartTime As String
         Dim RepotEndTime As String
         If ReportFormDataTable.Rows(0).Item("ReportType") = "BH" Then
-            RepotStartTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("BatchStartTime"))))
-            RepotEndTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("BatchEndTime"))))
+            RepotStartTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("BatchStartTime"))))
+            RepotEndTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("BatchEndTime"))))
         Else
             If ReportFormDataTable.Rows(0).Item("ShiftId") & "" <> String.Empty Then
-                RepotStartTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ShiftStartTime"))))
-                RepotEndTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ShiftEndTime"))))
+                RepotStartTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ShiftStartTime"))))
+                RepotEndTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ShiftEndTime"))))
             Else
-                RepotStartTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("FromDateTime"))))
-                RepotEndTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ToDateTime"))))
+                RepotStartTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("FromDateTime"))))
+                RepotEndTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ToDateTime"))))
             End If
         End If
         RepotStartTime = TranslateDateTime(RepotStartTime)
@@ -87,15 +87,15 @@ Partial Public Class clsCreateReport_1_1
         Dim RepotStartTime As String
         Dim RepotEndTime As String
         If ReportFormDataTable.Rows(0).Item("ReportType") = "BH" Then
-            RepotStartTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("BatchStartTime"))))
-            RepotEndTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("BatchEndTime"))))
+            RepotStartTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("BatchStartTime"))))
+            RepotEndTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("BatchEndTime"))))
         Else
             If ReportFormDataTable.Rows(0).Item("ShiftId") & "" <> String.Empty Then
-                RepotStartTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ShiftStartTime"))))
-                RepotEndTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ShiftEndTime"))))
+                RepotStartTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ShiftStartTime"))))
+                RepotEndTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ShiftEndTime"))))
             Else
-                RepotStartTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("FromDateTime"))))
-                RepotEndTime = DateAdd(DateInterval.Minute, CInt("-" & MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ToDateTime"))))
+                RepotStartTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("FromDateTime"))))
+                RepotEndTime = DateAdd(DateInterval.Minute, -CInt(MyTempDataTable.Rows(0)("TimeOffSet").ToString), CDate(TranslateDateTime(ReportFormDataTable.Rows(0).Item("ToDateTime"))))
             End If
         End If
         RepotStartTime = TranslateDateTime(RepotStartTime)
