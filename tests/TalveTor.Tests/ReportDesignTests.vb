@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-' Report design (issue 6): Report_Config with uc_Reports, TableCellControlProperties, uc_Graph,
+' Report design: Report_Config with uc_Reports, TableCellControlProperties, uc_Graph,
 ' CopySection and the preview; ConfigurationSettings with Configure; Report_Screen_Setup_Bak.
 ' Each screen is opened from the main window's menu and driven through its own controls.
 Public Class ReportDesignTests
