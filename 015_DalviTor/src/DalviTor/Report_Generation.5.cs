@@ -34,7 +34,7 @@ namespace DalviTor
             String strTableName = string.Empty;
             DataRow _Controlling_Tag_DR;
             DataTable Test_DT = new DataTable();
-            Synfusion_XLS_Chart syncFusionChart;
+            Syncfusion_XLS_Chart syncFusionChart;
 
             // 2.InitializeExcel Sheet
             ExcelEngine excel = null;
@@ -59,7 +59,7 @@ namespace DalviTor
                         dttblGraph_DT = Table_Data(Table_DR);
                         if (dttblGraph_DT == null)
                             this.Functions.WriteErrorLogFile("Create_Graph", strErrorMsg + Environment.NewLine + "Graph_DT is Null", ref exception, Error_File_Name, string.Empty, "Report_Generation");
-                        syncFusionChart = new Synfusion_XLS_Chart();
+                        syncFusionChart = new Syncfusion_XLS_Chart();
                         #region Legends
                         if (Tables_Cells_Controls_Tags_DR["Display_Legends"]?.ToString() == "1")
                         {

@@ -35,7 +35,7 @@ public class LineChartData
 
 
 
-public class Synfusion_XLS_Chart
+public class Syncfusion_XLS_Chart
 {
     /// <summary>
     /// Makes a one-sheet xlsx workbook with a PNG image renderer and an empty chart. The caller
