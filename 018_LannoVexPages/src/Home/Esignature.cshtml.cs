@@ -66,8 +66,7 @@ namespace LannoVex.Pages.Home
             try
             {
                 DalroVex.GetAuthorizationDetails(ref UserName, ref Password);
-                _ = httpContextAccessor.HttpContext.Request.QueryString;
-                QueryParams = httpContextAccessor.HttpContext.Request.QueryString.ToString().ToString();
+                QueryParams = httpContextAccessor.HttpContext.Request.QueryString.ToString();
                 if (QueryParams.Contains("?"))
                 {
                     if (QueryParams.Contains("="))
@@ -132,7 +131,7 @@ namespace LannoVex.Pages.Home
                 }
                 else
                 {
-                    HttpContext.Session.SetString("LoginDetails", "?Username=Guest".ToString().Replace("?", ""));
+                    HttpContext.Session.SetString("LoginDetails", "Username=Guest");
                 }
             }
             catch (Exception e )

@@ -68,8 +68,7 @@ namespace LannoVex.Pages.Home
             {
                 DalroVex.GetAuthorizationDetails(ref UserName, ref Password);
 
-                _ = httpContextAccessor.HttpContext.Request.QueryString;
-                QueryParams = httpContextAccessor.HttpContext.Request.QueryString.ToString().ToString();
+                QueryParams = httpContextAccessor.HttpContext.Request.QueryString.ToString();
                 if (QueryParams.Contains("?"))
                 {
                     if (QueryParams.Contains("="))
@@ -152,7 +151,7 @@ namespace LannoVex.Pages.Home
                 }
                 else
                 {
-                    HttpContext.Session.SetString("LoginDetails", "?Username=Guest".ToString().Replace("?", ""));
+                    HttpContext.Session.SetString("LoginDetails", "Username=Guest");
                 }
             }
             catch (Exception ex)

@@ -36,7 +36,7 @@ namespace LannoVex.Pages.Shared
             ISession session = httpContextAccessor.HttpContext.Session;
             if (session.GetString("LoginDetails") == null)
             {
-                session.SetString("LoginDetails", "?Username=Guest".Replace("?", ""));
+                session.SetString("LoginDetails", "Username=Guest");
             }
             loginDetails = session.GetString("LoginDetails");
 
