@@ -33,7 +33,7 @@ namespace DalviTor
 
 
             #region "Variable"
-            DataRow diches_TableControl_DR = null;
+            DataRow Tables_Cells_Controls_Tags_DR = null;
             object controlValue = null;
             string strControlQuery = string.Empty;
             string strCellColor = "White", strCellPadding = "0,0,0,0";
@@ -139,43 +139,43 @@ namespace DalviTor
                         strControlQuery = Report_Tag_Query(DR);
                         // When several control rows match the query, the one with the largest
                         // UnitId is used.
-                        diches_TableControl_DR = Report_DS.Tables[5].Select(strControlQuery, "UnitId").LastOrDefault();
+                        Tables_Cells_Controls_Tags_DR = Report_DS.Tables[5].Select(strControlQuery, "UnitId").LastOrDefault();
 
                         // Without a control row the default font is used; strContentFonts is a
                         // shared field, so it always holds the last control's font after the loop.
-                        if (diches_TableControl_DR != null)
-                            strContentFonts = (diches_TableControl_DR["ControlFonts"].ToString() ?? "").Split(',');
+                        if (Tables_Cells_Controls_Tags_DR != null)
+                            strContentFonts = (Tables_Cells_Controls_Tags_DR["ControlFonts"].ToString() ?? "").Split(',');
                         else
                             strContentFonts = "Arial, 9.75, style=Bold".Split(',');
 
-                        controlValue = Controlvalue(Table_DR, dr_Report_Table_Cell, DR, diches_TableControl_DR, out exception,
+                        controlValue = Controlvalue(Table_DR, dr_Report_Table_Cell, DR, Tables_Cells_Controls_Tags_DR, out exception,
                                RecordIndex, null, "");
 
                         // Each replacement is kept only when Formula_Replacement reports a match
                         // and returns a non-empty string, so an empty result never blanks the
                         // value.
-                        if (diches_TableControl_DR != null && (diches_TableControl_DR["ReplaceFontCondition"]?.ToString() ?? "") != string.Empty)
+                        if (Tables_Cells_Controls_Tags_DR != null && (Tables_Cells_Controls_Tags_DR["ReplaceFontCondition"]?.ToString() ?? "") != string.Empty)
                         {
-                            strTemp = Formula_Replacement(controlValue?.ToString() ?? "", (diches_TableControl_DR["ReplaceFontCondition"]?.ToString() ?? "").ToString(),
-                                         DR, diches_TableControl_DR, out blReplace, out replace_chk);
+                            strTemp = Formula_Replacement(controlValue?.ToString() ?? "", (Tables_Cells_Controls_Tags_DR["ReplaceFontCondition"]?.ToString() ?? "").ToString(),
+                                         DR, Tables_Cells_Controls_Tags_DR, out blReplace, out replace_chk);
 
                             if (strTemp != string.Empty && blReplace)
                                 strReplace_FontValue[iFontIndex] = strTemp;
                         }
 
-                        if (diches_TableControl_DR != null && (diches_TableControl_DR["ReplaceColorCondition"]?.ToString() ?? "") != string.Empty)
+                        if (Tables_Cells_Controls_Tags_DR != null && (Tables_Cells_Controls_Tags_DR["ReplaceColorCondition"]?.ToString() ?? "") != string.Empty)
                         {
-                            strTemp = Formula_Replacement(controlValue?.ToString() ?? "", (diches_TableControl_DR["ReplaceColorCondition"]?.ToString() ?? "").ToString(),
-                                         DR, diches_TableControl_DR, out blReplace, out replace_chk);
+                            strTemp = Formula_Replacement(controlValue?.ToString() ?? "", (Tables_Cells_Controls_Tags_DR["ReplaceColorCondition"]?.ToString() ?? "").ToString(),
+                                         DR, Tables_Cells_Controls_Tags_DR, out blReplace, out replace_chk);
 
                             if (strTemp != string.Empty && blReplace)
                                 strReplace_ColorValue[iFontIndex] = strTemp;
                         }
 
-                        if (diches_TableControl_DR != null && (diches_TableControl_DR["ReplaceTextCondition"]?.ToString() ?? "") != string.Empty)
+                        if (Tables_Cells_Controls_Tags_DR != null && (Tables_Cells_Controls_Tags_DR["ReplaceTextCondition"]?.ToString() ?? "") != string.Empty)
                         {
-                            strTemp = Formula_Replacement(controlValue?.ToString() ?? "", (diches_TableControl_DR["ReplaceTextCondition"]?.ToString() ?? "").ToString(),
-                                         DR, diches_TableControl_DR, out blReplace, out replace_chk);
+                            strTemp = Formula_Replacement(controlValue?.ToString() ?? "", (Tables_Cells_Controls_Tags_DR["ReplaceTextCondition"]?.ToString() ?? "").ToString(),
+                                         DR, Tables_Cells_Controls_Tags_DR, out blReplace, out replace_chk);
 
                             if (strTemp != string.Empty && blReplace)
                                 strReplace_Text[iFontIndex] = strTemp;
@@ -186,8 +186,8 @@ namespace DalviTor
                         {
                             if ((strReplace_ColorValue[0] ?? "") != string.Empty)
                                 pdfGridCell.Style.TextBrush = new PdfSolidBrush(new PdfColor(Color.FromName(strReplace_ColorValue[0].ToString())));
-                            else if (diches_TableControl_DR != null)
-                                pdfGridCell.Style.TextBrush = new PdfSolidBrush(new PdfColor(Color.FromName(diches_TableControl_DR["ControlColor"].ToString())));
+                            else if (Tables_Cells_Controls_Tags_DR != null)
+                                pdfGridCell.Style.TextBrush = new PdfSolidBrush(new PdfColor(Color.FromName(Tables_Cells_Controls_Tags_DR["ControlColor"].ToString())));
 
                             if ((strReplace_FontValue[0] ?? "") != string.Empty)
                                 pdfGridCell.Style.Font = Syncfusion_Functions.GetFont((strReplace_FontValue[0]).Split(','), out exception);

@@ -527,7 +527,6 @@ namespace DalviTor
             String[] _strsTemps = null;
             String[] _strsTemps2 = null;
             String strData = string.Empty;
-            String str77 = string.Empty;
             Double check1 = 0, check2 = 0;
             ConditionMatch = false;
             FormulaErrorMessage = string.Empty;
