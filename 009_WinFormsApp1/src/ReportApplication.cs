@@ -45,7 +45,7 @@ namespace WinFormsApp1
 
         public async void InitBrowser()
         {
-            await Initizated();
+            await InitializeWebView();
 
             try
             {
@@ -58,7 +58,7 @@ namespace WinFormsApp1
 
         }
 
-        async Task Initizated()
+        async Task InitializeWebView()
         {
             await webView21.EnsureCoreWebView2Async();
         }
@@ -74,10 +74,10 @@ namespace WinFormsApp1
 
                 // For example, Tool.exe matches a process named "tool", and only the first match
                 // is killed.
-                Process am = Process.GetProcessesByName(strfilename).FirstOrDefault();
+                Process running = Process.GetProcessesByName(strfilename).FirstOrDefault();
 
-                if (am != null)
-                    am.Kill();
+                if (running != null)
+                    running.Kill();
 
                 Application.Exit();
             }
@@ -130,13 +130,13 @@ namespace WinFormsApp1
         public async void InitBrowser()
         {
             // CoreWebView2 stays null until this await completes, so navigation must follow it.
-            await Initizated();
+            await InitializeWebView();
 
             webView21.CoreWebView2.Navigate("http://localhost:5005");
 
         }
 
-        async Task Initizated()
+        async Task InitializeWebView()
         {
             await webView21.EnsureCoreWebView2Async();
         }
@@ -150,10 +150,10 @@ namespace WinFormsApp1
 
             // Names are compared case-insensitively, and only the first match is killed; if none
             // matches, nothing is killed.
-            Process am = Process.GetProcessesByName(strfilename).FirstOrDefault();
+            Process running = Process.GetProcessesByName(strfilename).FirstOrDefault();
 
-            if (am != null)
-                am.Kill();
+            if (running != null)
+                running.Kill();
         }
     }
 
@@ -191,7 +191,7 @@ namespace WinFormsApp1
 
         public async void InitBrowser()
         {
-            await Initizated();
+            await InitializeWebView();
             try
             {
                 webView21.CoreWebView2.Navigate(txturl.Text);
@@ -202,7 +202,7 @@ namespace WinFormsApp1
             }
         }
 
-        async Task Initizated()
+        async Task InitializeWebView()
         {
             await webView21.EnsureCoreWebView2Async();
         }
