@@ -103,19 +103,19 @@ namespace SelveLor
             try
             {
             clsCstmz.strCustomFuncName = "ManageAuditLog";
-            clsCstmz.strCustomFuncParameter = Report_DS.Tables[0].Rows[0]["AuditSourceId"].ToString();
+            clsCstmz.strCustomFuncParameter = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.ReportTable].Rows[0]["AuditSourceId"].ToString();
             clsCstmz.ErrorFileName = ErrorFileName;
             clsCstmz.CustomizeAudit(Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Report_Filter_Params], "View Report", ref exception);
             clsCstmz.strCustomFuncName = "UserActivity";
-            clsCstmz.strCustomFuncParameter = Report_DS.Tables[0].Rows[0]["AuditSourceId"].ToString();
+            clsCstmz.strCustomFuncParameter = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.ReportTable].Rows[0]["AuditSourceId"].ToString();
             clsCstmz.ErrorFileName = ErrorFileName;
             clsCstmz.CustomizeAudit(null, string.Empty, ref exception);
-            if (Convert.ToInt64(Report_DS.Tables[1].Rows[0]["ESignatureLevel"]) > 0L) ESignApplicable = "Y";
+            if (Convert.ToInt64(Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports].Rows[0]["ESignatureLevel"]) > 0L) ESignApplicable = "Y";
             if (Report_DS.Tables.Contains(Peltetra_Enum.Report_Table.Reports_ESignature_Log.ToString())) Reports_ESignature_Log = Report_DS?.Tables[(int)Peltetra_Enum.Report_Table.Reports_ESignature_Log].Copy(); else Reports_ESignature_Log = null;
                 if (Report_DS != null && Report_DS.Tables.Count > 0)
                 {
                     SourceDS = null;
-                    if (Report_DS.Tables[0].Rows[0]["DataCaching"].ToString() == "Y")
+                    if (Report_DS.Tables[(int)Peltetra_Enum.Report_Table.ReportTable].Rows[0]["DataCaching"].ToString() == "Y")
                     {
                         if (Convert.ToBoolean(blnScheduleRequest) == false && Directory.Exists(ClsDeclaration.strCachePath)) SourceDS = GetSourceDataFromJSONFile(out exception);
                         if (exception != null) Functions.WriteErrorLogFile("GetSourceDataFromJSONFile", exception.Message, ref exception, strErrorFileName, string.Empty, "clsCreateReport");
@@ -152,7 +152,7 @@ namespace SelveLor
                                 }
                             }
                         }
-                        if (Report_DS.Tables[0].Rows[0]["DataCaching"].ToString() == "Y")
+                        if (Report_DS.Tables[(int)Peltetra_Enum.Report_Table.ReportTable].Rows[0]["DataCaching"].ToString() == "Y")
                         {
                             if (Convert.ToBoolean(blnScheduleRequest) == false && Directory.Exists(ClsDeclaration.strCachePath)) WriteSourceDataToJSONFile(out exception);
                             if (exception != null) Functions.WriteErrorLogFile("WriteSourceDataToJSONFile", exception.Message, ref exception, strErrorFileName, string.Empty, "clsCreateReport");
@@ -630,9 +630,9 @@ namespace SelveLor
                 }
                 if (Report_DS != null && Report_DS.Tables.Count > 0 && IsAPICall == false)
                 {
-                    if (clsCryptography.Decrypt(Report_DS.Tables[0].Rows[0]["ESignature"].ToString()) == "Y")
+                    if (clsCryptography.Decrypt(Report_DS.Tables[(int)Peltetra_Enum.Report_Table.ReportTable].Rows[0]["ESignature"].ToString()) == "Y")
                     {
-                        if (Report_DS.Tables[0].Rows[0]["ValidateESiganture"].ToString() == "Y")
+                        if (Report_DS.Tables[(int)Peltetra_Enum.Report_Table.ReportTable].Rows[0]["ValidateESiganture"].ToString() == "Y")
                         {
                             ESignature_Log_DT = null;
                             strQuery = "SELECT * FROM E_Signature_Log ";
@@ -657,7 +657,7 @@ namespace SelveLor
                                 strQuery = strQuery + " AND ShiftId=" + ShiftId.ToString();
                             flds1 = report_Para.Where(x => x.name.ToUpper() == Peltetra_Enum.Report_Parameters.LogInterval.ToString().ToUpper()).FirstOrDefault();
                             if (flds1 != null && flds1.value != string.Empty)
-                                if (Report_DS.Tables[0].Rows[0]["LogIntervalFilter"].ToString() == "Y")
+                                if (Report_DS.Tables[(int)Peltetra_Enum.Report_Table.ReportTable].Rows[0]["LogIntervalFilter"].ToString() == "Y")
                                     strQuery = strQuery + " AND LogInterval='" + flds1.value.Replace("'", "''") + "'";
                             strQuery = strQuery + " AND ReportId='" + ReportId.ToString() + "'";
                             strConn = DalroVex.GetEsignSqlconnectionString(ref exception);
@@ -1030,7 +1030,7 @@ namespace SelveLor
                                 dt.Merge(dtChild, false, MissingSchemaAction.Add);
                         }
 
-                        if (Report_DS?.Tables[1].Rows[0]["ReportType"].ToString() == Peltetra_Enum.Report_Type.Batch && Source_DT.Rows[0]["TableType"].ToString().ToUpper() == "WCC" && LogInterval > 1)
+                        if (Report_DS?.Tables[(int)Peltetra_Enum.Report_Table.Reports].Rows[0]["ReportType"].ToString() == Peltetra_Enum.Report_Type.Batch && Source_DT.Rows[0]["TableType"].ToString().ToUpper() == "WCC" && LogInterval > 1)
                         {
                             dt = AppendBatchLastRecord(dt, strQuery, strCon, out exception);
                         }
@@ -1481,7 +1481,7 @@ namespace SelveLor
                 else
                     strQuery = "SELECT [" + Source_DT.Rows[0]["DateTimeCol"].ToString() + "] AS LogDateTime";
                 strQuery = strQuery + ",Tag,Value FROM " + Source_DT.Rows[0]["DataTable"].ToString() + " WHERE Tag IN (" + strTagNames.ToString() + ") ";
-                if (Report_DS?.Tables[1].Rows[0]["ReportType"].ToString() == Peltetra_Enum.Report_Type.Batch)
+                if (Report_DS?.Tables[(int)Peltetra_Enum.Report_Table.Reports].Rows[0]["ReportType"].ToString() == Peltetra_Enum.Report_Type.Batch)
                     strQuery = strQuery + " AND (" + Source_DT.Rows[0]["DateTimeCol"].ToString() + "  BETWEEN '" + GetDateControlValue(Peltetra_Enum.Report_Parameters.BatchStartDateTime.ToString(), out exception) + "' AND '" + GetDateControlValue(Peltetra_Enum.Report_Parameters.BatchEndDateTime.ToString(), out exception) + "')";
                 else
                 {
@@ -1882,7 +1882,7 @@ namespace SelveLor
             exception = null;
             try
             {
-                if (Report_DS?.Tables[1].Rows[0]["ReportType"].ToString() == Peltetra_Enum.Report_Type.Batch)
+                if (Report_DS?.Tables[(int)Peltetra_Enum.Report_Table.Reports].Rows[0]["ReportType"].ToString() == Peltetra_Enum.Report_Type.Batch)
                 {
                     strFromDateTime = GetDateControlValue(Peltetra_Enum.Report_Parameters.BatchStartDateTime.ToString(), out exception);
                     strEndDateTime = GetDateControlValue(Peltetra_Enum.Report_Parameters.BatchEndDateTime.ToString(), out exception);
@@ -2156,7 +2156,7 @@ namespace SelveLor
                     if (dtTemp != null && dtTemp.Rows.Count > 0)
                     {
                         strTableId = string.Join(",", dtTemp.AsEnumerable().Select(r => r.Field<string>("VALUEID")).ToArray());
-                        drTemp1 = Report_DS?.Tables[2].Select("ReportSection='DS' AND TableId NOT IN (" + strTableId.ToString() + ")");
+                        drTemp1 = Report_DS?.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables].Select("ReportSection='DS' AND TableId NOT IN (" + strTableId.ToString() + ")");
                         if (drTemp1 != null && drTemp1.Length > 0)
                             dtTemp = drTemp1.CopyToDataTable();
                         if (dtTemp != null && dtTemp.Rows.Count > 0)

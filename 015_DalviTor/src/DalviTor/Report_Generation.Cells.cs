@@ -51,7 +51,7 @@ namespace DalviTor
                 // The layout cell is looked up by FilterColIndex when one is given, so a filtered
                 // table can read its layout from a different stored column while still writing
                 // into grid column ColIndex.
-                dr_Report_Table_Cell = Report_DS.Tables[3].Select("TableId = " + Table_DR["TableId"] + " AND ColumnNo = " + (FilterColIndex != -1 ? FilterColIndex : ColIndex) + " AND RowNo = " + RowIndex).FirstOrDefault();
+                dr_Report_Table_Cell = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].Select("TableId = " + Table_DR["TableId"] + " AND ColumnNo = " + (FilterColIndex != -1 ? FilterColIndex : ColIndex) + " AND RowNo = " + RowIndex).FirstOrDefault();
                 // With no stored layout the cell is left empty rather than failing, and the caller
                 // gets the exception through the out parameter, with the report going on.
                 if (dr_Report_Table_Cell == null)
@@ -93,7 +93,7 @@ namespace DalviTor
                     strCellColor, TableFontSize, Border, strCellPadding,
                     out exception, "Black", 0);
 
-                dr_Control = Report_DS.Tables[4].Select("ReportId = " + ReportId + " AND CellId=" + dr_Report_Table_Cell["CellId"]);
+                dr_Control = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls].Select("ReportId = " + ReportId + " AND CellId=" + dr_Report_Table_Cell["CellId"]);
                 if (dr_Control != null && dr_Control.Length != 0)
                 {
 
@@ -139,7 +139,7 @@ namespace DalviTor
                         strControlQuery = Report_Tag_Query(DR);
                         // When several control rows match the query, the one with the largest
                         // UnitId is used.
-                        Tables_Cells_Controls_Tags_DR = Report_DS.Tables[5].Select(strControlQuery, "UnitId").LastOrDefault();
+                        Tables_Cells_Controls_Tags_DR = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls_Tags].Select(strControlQuery, "UnitId").LastOrDefault();
 
                         // Without a control row the default font is used; strContentFonts is a
                         // shared field, so it always holds the last control's font after the loop.
@@ -274,7 +274,7 @@ namespace DalviTor
             {
                 // CopyToDataTable throws when no layout rows match; the exception is logged and
                 // the passed-in table is returned unchanged.
-                Header_Data_Row_Details_DT = Report_DS.Tables[3].Select("TableId = " + Table_DR["TableId"].ToString()).CopyToDataTable().DefaultView.ToTable(true, new String[] { "TableId", "RowType", "RowNo" });
+                Header_Data_Row_Details_DT = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].Select("TableId = " + Table_DR["TableId"].ToString()).CopyToDataTable().DefaultView.ToTable(true, new String[] { "TableId", "RowType", "RowNo" });
             }
             catch (Exception ex)
             {
@@ -306,7 +306,7 @@ namespace DalviTor
 
                 // Sources are reduced to distinct SourceId values, so a source listed more than
                 // once is merged only once.
-                drRows = Report_DS.Tables[7].Select("TableId = " + Table_DR["TableId"].ToString());
+                drRows = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Source_Data].Select("TableId = " + Table_DR["TableId"].ToString());
                 if (drRows != null && drRows.Length != 0)
                     dt = drRows.CopyToDataTable().DefaultView.ToTable(true, new String[] { "SourceId" });
 

@@ -229,11 +229,11 @@ namespace DalviTor
                 {
                     // Report_DS table 0 holds the company and application header, and only its
                     // first row is read.
-                    returnValue = Report_DS.Tables[0].Rows[0]["CompanyName"].ToString() ?? "";
+                    returnValue = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.ReportTable].Rows[0]["CompanyName"].ToString() ?? "";
                 }
                 else if (ControlType == (int)Peltetra_Enum.Control_Type.ApplicationName)
                 {
-                    returnValue = Report_DS.Tables[0].Rows[0]["ApplicationName"].ToString() ?? "";
+                    returnValue = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.ReportTable].Rows[0]["ApplicationName"].ToString() ?? "";
                 }
                 else if (ControlType == (int)Peltetra_Enum.Control_Type.CompanyLogo_L)
                 {
@@ -270,11 +270,11 @@ namespace DalviTor
                 {
                     // Report_DS table 1 holds the report definition, and only its first row is
                     // used.
-                    returnValue= Report_DS.Tables[1].Rows[0]["ReportName"].ToString() ?? ""; 
+                    returnValue= Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports].Rows[0]["ReportName"].ToString() ?? ""; 
                 }
                 else if (ControlType == (int)Peltetra_Enum.Control_Type.ReportCode)
                 {
-                   returnValue = Report_DS.Tables[1].Rows[0]["ReportCode"].ToString() ?? "";
+                   returnValue = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports].Rows[0]["ReportCode"].ToString() ?? "";
                 }                
                 else if (Report_DS.Tables.Contains(nameof(Peltetra_Enum.Report_Table.CommentsLogTemp)) && ControlType == (int)Peltetra_Enum.Control_Type.L1_LogDateTime)
                 {

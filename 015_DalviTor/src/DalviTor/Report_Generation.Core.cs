@@ -143,11 +143,11 @@ namespace DalviTor
         private float Section_Height(string ReportSection)
         {
             float fltHeight = 0;
-            foreach (DataRow Table_DR in Report_DS.Tables[2].Select("ReportId=" + ReportId + " AND ReportSection='" + ReportSection + "'"))
+            foreach (DataRow Table_DR in Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables].Select("ReportId=" + ReportId + " AND ReportSection='" + ReportSection + "'"))
                 for (int i = 0; i < Convert.ToInt32(Table_DR["TableRows"]); i++)
                 {
                     float fltRow = 16;
-                    foreach (DataRow Cell_DR in Report_DS.Tables[3].Select("TableId=" + Table_DR["TableId"] + " AND RowNo=" + i))
+                    foreach (DataRow Cell_DR in Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].Select("TableId=" + Table_DR["TableId"] + " AND RowNo=" + i))
                         if (Functions.Is_Numeric(Cell_DR["CellHeight"])) fltRow = Math.Max(fltRow, Convert.ToSingle(Cell_DR["CellHeight"]));
                     fltHeight += fltRow;
                 }
@@ -157,12 +157,12 @@ namespace DalviTor
         /// <summary>"DRAFT MODE" while a report with e-signature levels is not fully signed and the draft flag is set, else the configured WaterMark.</summary>
         private string Draft_WaterMark_Text()
         {
-            DataTable AppSetup_DT = Report_DS.Tables[0];
+            DataTable AppSetup_DT = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.ReportTable];
             if (AppSetup_DT.Rows.Count == 0) return string.Empty;
             if (AppSetup_DT.Columns.Contains("Display_Draft_Watermark") && AppSetup_DT.Rows[0]["Display_Draft_Watermark"].ToString() == "Y")
             {
                 long lngLevel = 0;
-                long.TryParse(Report_DS.Tables[1].Rows[0]["ESignatureLevel"]?.ToString(), out lngLevel);
+                long.TryParse(Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports].Rows[0]["ESignatureLevel"]?.ToString(), out lngLevel);
                 DataTable Log_DT = Report_DS.Tables.Contains(Peltetra_Enum.Report_Table.Reports_ESignature_Log.ToString()) ? Report_DS.Tables[Peltetra_Enum.Report_Table.Reports_ESignature_Log.ToString()] : null;
                 bool blnSigned = lngLevel == 0 || (Log_DT != null && Log_DT.Columns.Contains("ESignLevel") && Log_DT.AsEnumerable().Any(r => Functions.Is_Numeric(r["ESignLevel"]) && Convert.ToInt64(r["ESignLevel"]) >= lngLevel));
                 if (!blnSigned) return "DRAFT MODE";

@@ -133,7 +133,7 @@ namespace DalviTor
                         if (TagConfigIds != null && TagConfigIds.Length > 0 && ColLoopIndex > 0)
                         {
                             FilterColIndex = Convert.ToInt32(TagConfigIds[ColLoopIndex - 1].Split("|")[0]);
-                            if (Report_DS.Tables[3].Select("ColumnNo=" + FilterColIndex.ToString()).Count() > 0)
+                            if (Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].Select("ColumnNo=" + FilterColIndex.ToString()).Count() > 0)
                                 gridCell = Create_PDF_Cell(pdfGrid, header, RowLoopIndex, ColLoopIndex, RowLoopIndex, Table_DR, out exception, FilterColIndex);
                         }
                         else
@@ -275,13 +275,13 @@ namespace DalviTor
                 for (int ColLoopIndex = 0; ColLoopIndex < ColCount; ColLoopIndex++)
                 {
                     FilteredData = new DataTable();
-                    FilteredData = Report_DS.Tables[5].Clone();
+                    FilteredData = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls_Tags].Clone();
                     FilterColIndex = -1;
                     if (TagConfigIds != null && TagConfigIds.Length > 0 && ColLoopIndex > 0)
                         FilterColIndex = Convert.ToInt32(TagConfigIds[ColLoopIndex - 1].Split("|")[0]);
                     // The stored cell is looked up by the same ColumnNo mapping through
                     // TagConfigIds that the header loop uses.
-                    Table_Settings_Cell_DR[ColLoopIndex] = Report_DS.Tables[3].Select("TableId=" + Table_DR["TableId"]?.ToString() + " AND ColumnNo=" + (FilterColIndex != -1 ? FilterColIndex : ColLoopIndex) + " AND RowNo=" + RowIndex).FirstOrDefault();
+                    Table_Settings_Cell_DR[ColLoopIndex] = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].Select("TableId=" + Table_DR["TableId"]?.ToString() + " AND ColumnNo=" + (FilterColIndex != -1 ? FilterColIndex : ColLoopIndex) + " AND RowNo=" + RowIndex).FirstOrDefault();
                     // A column with no stored cell is logged and left with null or zero settings,
                     // including width 0.
                     if (Table_Settings_Cell_DR[ColLoopIndex] == null)
@@ -351,7 +351,7 @@ namespace DalviTor
                     }
                     Syncfusion_Functions.BolderStyle(AligmentStyle, intBorderStyle, strBorderColor);
                     strTemp = "ReportId=" + ReportId + " AND CellId=" + DR["CellId"].ToString();
-                    Table_Settings_Control_DRS[ColLoopIndex] = Report_DS.Tables[4].Select(strTemp);
+                    Table_Settings_Control_DRS[ColLoopIndex] = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls].Select(strTemp);
                     if (Table_Settings_Control_DRS[ColLoopIndex] != null && ((DataRow[])Table_Settings_Control_DRS[ColLoopIndex]).Length > 0)
                     { 
                             Rows = (DataRow[])Table_Settings_Control_DRS[ColLoopIndex];
@@ -374,7 +374,7 @@ namespace DalviTor
                                         // Sorting by UnitId and taking the last row prefers the
                                         // unit-specific setting over the blank or '0' default when
                                         // both match.
-                                        Temp_DR = Report_DS.Tables[5].Select(strTemp, "UnitId").LastOrDefault();//Order By
+                                        Temp_DR = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls_Tags].Select(strTemp, "UnitId").LastOrDefault();//Order By
                                         if (Temp_DR != null)
                                         {
                                             if (Temp_DR["ControlVisibility"].ToString() == "0")
@@ -402,7 +402,7 @@ namespace DalviTor
                             {
                                 Cell_TagConfigId[0] = 0;
                                 strTemp = strFilter + " AND ControlId = " + Rows[0]["ControlId"]?.ToString();
-                                Temp_DR = Report_DS.Tables[5].Select(strTemp, "UnitId").LastOrDefault();
+                                Temp_DR = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls_Tags].Select(strTemp, "UnitId").LastOrDefault();
                                 if (Temp_DR != null)
                                 {
                                     FilteredData.Rows.Add(Temp_DR.ItemArray);
@@ -469,7 +469,7 @@ namespace DalviTor
                                 {
                                     Cell_TagConfigId[i] = 0;
                                     strTemp = strFilter + " AND ControlId = '" + Rows[i]["ControlId"].ToString() + "'";
-                                    Temp_DR = Report_DS.Tables[5].Select(strTemp, "UnitId").LastOrDefault();//Order By
+                                    Temp_DR = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls_Tags].Select(strTemp, "UnitId").LastOrDefault();//Order By
                                     if (Temp_DR != null)
                                     {
                                         FilteredData.Rows.Add(Temp_DR.ItemArray);

@@ -56,7 +56,7 @@ public partial class Report_Generation
         try
         {
             //Get Series Configration
-            Series_Config_DRs = Report_DS.Tables[6].Select("ControlTagId=" + Tables_Cells_Controls_Tags_DR["ControlTagId"]?.ToString());
+            Series_Config_DRs = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls_Tags_Graph].Select("ControlTagId=" + Tables_Cells_Controls_Tags_DR["ControlTagId"]?.ToString());
             if (Series_Config_DRs != null && Series_Config_DRs.Length > 0)
             {
                 //Get datatable
@@ -130,7 +130,7 @@ public partial class Report_Generation
                     {
                         // Each series row points to a tag configuration by TagConfigId. The column
                         // name is then resolved against the first data row.
-                        Dr = Report_DS.Tables[7].Select("TagConfigId=" + DR["TagConfigId"].ToString()).FirstOrDefault();
+                        Dr = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Source_Data].Select("TagConfigId=" + DR["TagConfigId"].ToString()).FirstOrDefault();
                         strTag_CoumnName =
                             Get_Tag_CoumnName(Graph_DT.Rows[0], Table_Cell_Control_DR, Dr);
 

@@ -51,7 +51,7 @@ namespace DalviTor
 
             try
             {
-                _Tables_Cells_Controls_Tags_DRS = Report_DS.Tables[6].Select("ControlTagId=" + Tables_Cells_Controls_Tags_DR["ControlTagId"]?.ToString());
+                _Tables_Cells_Controls_Tags_DRS = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls_Tags_Graph].Select("ControlTagId=" + Tables_Cells_Controls_Tags_DR["ControlTagId"]?.ToString());
                 if (_Tables_Cells_Controls_Tags_DRS != null)
                 {
                     if (_Tables_Cells_Controls_Tags_DRS.Length > 0)
@@ -118,7 +118,7 @@ namespace DalviTor
                             strTableColumns = new List<String>();
                             foreach (DataRow Tables_Cells_Controls_Tags_DR_Iterator in _Tables_Cells_Controls_Tags_DRS)
                             {
-                                _Controlling_Tag_DR = Report_DS.Tables[7].Select("TagConfigId=" + Tables_Cells_Controls_Tags_DR_Iterator["TagConfigId"].ToString()).FirstOrDefault();
+                                _Controlling_Tag_DR = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Source_Data].Select("TagConfigId=" + Tables_Cells_Controls_Tags_DR_Iterator["TagConfigId"].ToString()).FirstOrDefault();
                                 strTableName = Get_Tag_CoumnName(dttblGraph_DT.Rows[0], Table_Cell_Control_DR, _Controlling_Tag_DR);
                                 strTableColumns.Add(dttblGraph_DT.Columns[strTableName]?.ToString() ?? "");
                             }
@@ -468,7 +468,7 @@ namespace DalviTor
                         // Sorting by UnitId and taking the last row prefers a row for the specific
                         // unit over the generic rows whose UnitId is null or '0', assuming the
                         // specific id sorts after them.
-                        Report_Tag_DR = Report_DS.Tables[5].Select(strQuery, "UnitId").LastOrDefault();
+                        Report_Tag_DR = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells_Controls_Tags].Select(strQuery, "UnitId").LastOrDefault();
                         if (Report_Tag_DR != null)
                         {
                             // Only a matching tag row with ControlVisibility "0" hides the
@@ -565,9 +565,9 @@ namespace DalviTor
                             // that tag replaces it before comparison.
                             if (_strsTemps2[6].Contains("{") && _strsTemps2[6].Contains("}"))
                             {
-                                if (Report_DS.Tables[7].Select("TagConfigId=" + Convert.ToInt32(_strsTemps2[6].Replace("{", "").Replace("}", "")).ToString()).Count() > 0)
+                                if (Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Source_Data].Select("TagConfigId=" + Convert.ToInt32(_strsTemps2[6].Replace("{", "").Replace("}", "")).ToString()).Count() > 0)
                                 {
-                                    strData = Report_DS.Tables[7].Select("TagConfigId=" + Convert.ToInt32(_strsTemps2[6].Replace("{", "").Replace("}", "")).ToString()).FirstOrDefault()["TagPath"].ToString();
+                                    strData = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Source_Data].Select("TagConfigId=" + Convert.ToInt32(_strsTemps2[6].Replace("{", "").Replace("}", "")).ToString()).FirstOrDefault()["TagPath"].ToString();
                                     Control_Tag_Value(Table_Cell_Control_DR, Tables_Cells_Controls_Tags_DR, RecordIndex, Convert.ToInt32(_strsTemps2[6].Replace("{", "").Replace("}", "")), out TagData_Value, out ex, Table_Data_DR, strData);
                                     _strsTemps2[6] = (string)TagData_Value;
                                 }

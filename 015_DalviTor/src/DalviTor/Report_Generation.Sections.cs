@@ -37,7 +37,7 @@ public partial class Report_Generation
             // ReportSection is pasted into the filter between quotes, so a value containing a
             // quote would break the expression.
             strTemp = "ReportId=" + ReportId + " AND ReportSection='" + ReportSection + "'";
-            DataRow[] Table_Rows = Report_DS.Tables[2].Select(strTemp, "TableSrNo");
+            DataRow[] Table_Rows = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables].Select(strTemp, "TableSrNo");
 
             // DataTable.Select returns an empty array rather than null, so in practice only the
             // Length check below ends the method early.
@@ -141,7 +141,7 @@ public partial class Report_Generation
                         // A snapshot of the full cell configuration. Tables[3] is pruned and
                         // refilled for each segment below, so the original rows must be kept
                         // aside.
-                        DT_Temp = Report_DS.Tables[3].Copy();
+                        DT_Temp = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].Copy();
                         Temp_DT = DT_Temp.Select("TableId=" + Reports_Tables_DR["TableId"]).CopyToDataTable();
                         // Keeps only the first row of each run of equal RowType. The result is one
                         // marker per header block and one per data block, in configured order.
@@ -167,8 +167,8 @@ public partial class Report_Generation
                                 // The live cell rows for this table are replaced with only the
                                 // current segment's rows. Create_Data_Table reads Tables[3], so it
                                 // sees one segment at a time.
-                                Array.ForEach(Report_DS.Tables[3].Select("TableId=" + Reports_Tables_DR["TableId"]), r => r.Delete());
-                                Report_DS.Tables[3].AcceptChanges();
+                                Array.ForEach(Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].Select("TableId=" + Reports_Tables_DR["TableId"]), r => r.Delete());
+                                Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].AcceptChanges();
                                 // CopyToDataTable throws when nothing matches. A segment with no
                                 // cells therefore lands in the table-level catch and ends the
                                 // split table.
@@ -187,8 +187,8 @@ public partial class Report_Generation
                                     }
 
 
-                                    foreach (DataRow dr in Temp_DT.Rows) { Report_DS.Tables[3].ImportRow(dr); }
-                                    Report_DS.Tables[3].AcceptChanges();
+                                    foreach (DataRow dr in Temp_DT.Rows) { Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].ImportRow(dr); }
+                                    Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].AcceptChanges();
 
                                     // Create Pdf Table
                                     pdfTableElement = Create_Data_Table(Reports_Tables_DR, ReportSection, out exception, GrpTable_DT, -1);
@@ -364,7 +364,7 @@ public partial class Report_Generation
         {
             DataRow[] HeaderFooter_TableRows = null;
             PdfGrid pdfGrid = new();
-            if (Report_DS != null) HeaderFooter_TableRows = Report_DS.Tables[2].Select("ReportId=" + ReportId + " AND ReportSection='" + ReportSection + "'", "TableSrNo");
+            if (Report_DS != null) HeaderFooter_TableRows = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables].Select("ReportId=" + ReportId + " AND ReportSection='" + ReportSection + "'", "TableSrNo");
 
             if (HeaderFooter_TableRows != null && HeaderFooter_TableRows.Length > 0)
             {
@@ -418,7 +418,7 @@ public partial class Report_Generation
         try
         {
             DataRow[] HeaderFooter_TableRows = null;
-            if (Report_DS != null) HeaderFooter_TableRows = Report_DS.Tables[2].Select("ReportId=" + ReportId + " AND ReportSection='" + ReportSection + "'", "TableSrNo");
+            if (Report_DS != null) HeaderFooter_TableRows = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables].Select("ReportId=" + ReportId + " AND ReportSection='" + ReportSection + "'", "TableSrNo");
 
             if (HeaderFooter_TableRows != null && HeaderFooter_TableRows.Length > 0)
             {
@@ -471,7 +471,7 @@ public partial class Report_Generation
                 {
                     // Cell definitions are looked up by zero-based row and column. A duplicate
                     // definition uses only the first match.
-                    TC_DR = Report_DS.Tables[3].Select("TableId=" + Table_DR["TableId"] + " AND ColumnNo=" + j + " AND RowNo=" + i).FirstOrDefault();
+                    TC_DR = Report_DS.Tables[(int)Peltetra_Enum.Report_Table.Reports_Tables_Cells].Select("TableId=" + Table_DR["TableId"] + " AND ColumnNo=" + j + " AND RowNo=" + i).FirstOrDefault();
                     // One missing cell definition stops the build. The partly filled grid is
                     // returned with the exception set, so callers still draw it.
                     if (TC_DR == null)
