@@ -21,7 +21,7 @@ namespace Peltetra_Enum
     public enum Data_Position
     {
         StartDateTime = 5, StartValue = 4, EndValue = 8, EndDateTime = 9, DifferentiationValue_First_Last = 12, DifferentiationValue_Last_First = 14,
-        Total = 18, Minimum = 19, Maximum = 20, Avverage = 21, Count = 22, LastRow = 23
+        Total = 18, Minimum = 19, Maximum = 20, Average = 21, Count = 22, LastRow = 23
     }
     public enum Report_Table
     {

@@ -575,7 +575,7 @@ namespace DalviTor
                                                         .Max(x => Convert.ToDouble(x[Report_Tag_ColName]));
 
                             }
-                            else if (Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlDataPosition"]) == (int)Peltetra_Enum.Data_Position.Avverage)
+                            else if (Convert.ToInt32(Tables_Cells_Controls_Tags_DR["ControlDataPosition"]) == (int)Peltetra_Enum.Data_Position.Average)
                             {
                                 // The average is taken over numeric cells only. For example, 4,
                                 // "NA" and 6 average to 5, not 10 / 3.
