@@ -22,6 +22,7 @@ Public Class Report_Viewer
     Dim strMessage As String = String.Empty
     Dim strFileFolderPath As String
     Dim intStep As Integer
+    Dim blnPrintLogFailed As Boolean
     Public Sub New()
 
         ' This call is required by the Windows Form Designer.
@@ -61,15 +62,15 @@ Public Class Report_Viewer
             If Reports_ESignature_Log IsNot Nothing Then
                 If Reports_ESignature_Log.Rows.Count > 0 Then
                     ' The button stays hidden once the configured top level (1, 2 or 3) already
-                    ' has a login name. Any Exit Sub in this block also skips the rest of Load, so
-                    ' frmESignature is not created and the toolbar settings below are not applied.
-                    If ApplicationSetup_DT.Rows(0).Item("ESignatureLevel") = 1 And ((Reports_ESignature_Log.Rows(0).Item("LoginName_L1") & "") <> String.Empty) Then Exit Sub
-                    If ApplicationSetup_DT.Rows(0).Item("ESignatureLevel") = 2 And ((Reports_ESignature_Log.Rows(0).Item("LoginName_L2") & "") <> String.Empty) Then Exit Sub
-                    If ApplicationSetup_DT.Rows(0).Item("ESignatureLevel") = 3 And ((Reports_ESignature_Log.Rows(0).Item("LoginName_L3") & "") <> String.Empty) Then Exit Sub
+                    ' has a login name. Any GoTo in this block skips the rest of the e-signature
+                    ' setup, so frmESignature is not created.
+                    If ApplicationSetup_DT.Rows(0).Item("ESignatureLevel") = 1 And ((Reports_ESignature_Log.Rows(0).Item("LoginName_L1") & "") <> String.Empty) Then GoTo ApplyToolbarSettings
+                    If ApplicationSetup_DT.Rows(0).Item("ESignatureLevel") = 2 And ((Reports_ESignature_Log.Rows(0).Item("LoginName_L2") & "") <> String.Empty) Then GoTo ApplyToolbarSettings
+                    If ApplicationSetup_DT.Rows(0).Item("ESignatureLevel") = 3 And ((Reports_ESignature_Log.Rows(0).Item("LoginName_L3") & "") <> String.Empty) Then GoTo ApplyToolbarSettings
                     ' A level 2 signer cannot sign before L1 is filled, and a level 3 signer
                     ' cannot sign before L2 is filled. In either case the button stays hidden.
-                    If intESignatureUserLevel = 2 And (Reports_ESignature_Log.Rows(0).Item("LoginName_L1") & "") = String.Empty Then Exit Sub
-                    If intESignatureUserLevel = 3 And (Reports_ESignature_Log.Rows(0).Item("LoginName_L2") & "") = String.Empty Then Exit Sub
+                    If intESignatureUserLevel = 2 And (Reports_ESignature_Log.Rows(0).Item("LoginName_L1") & "") = String.Empty Then GoTo ApplyToolbarSettings
+                    If intESignatureUserLevel = 3 And (Reports_ESignature_Log.Rows(0).Item("LoginName_L2") & "") = String.Empty Then GoTo ApplyToolbarSettings
                 End If
             End If
 
@@ -96,6 +97,7 @@ Public Class Report_Viewer
 
         End If
 
+ApplyToolbarSettings:
         PdfViewerControl1.ToolbarSettings.SaveButton.IsVisible = True
         PdfViewerControl1.ToolbarSettings.PrintButton.IsVisible = True
 
@@ -360,14 +362,13 @@ Public Class Report_Viewer
     End Sub
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         Try
-            ' An exception thrown in DoWork arrives in e.Error, which is not read here. The
-            ' pdfPath and ReportOutput checks decide what happens next.
+            ' An exception thrown in DoWork arrives in e.Error. Together with the pdfPath and
+            ' ReportOutput checks it decides what happens next.
             Me.Invoke(Sub()
                           Try
-                              ' If pdfPath does not exist, this whole block is skipped and the
-                              ' wait panel is left as it is. In that case the form is closed only
-                              ' for XLS output.
-                              If System.IO.File.Exists(pdfPath) = True Then
+                              ' If DoWork failed or pdfPath does not exist, the wait panel is
+                              ' hidden, the user is told and the form is closed.
+                              If e.Error Is Nothing AndAlso System.IO.File.Exists(pdfPath) = True Then
                                   ' Only PDF output is loaded into the viewer. Other outputs just
                                   ' hide the progress label and the wait panel.
                                   If Reports_DT.Rows(0).Item("ReportOutput").ToString().ToUpper() = "PDF" Then
@@ -403,6 +404,16 @@ Public Class Report_Viewer
                                   End If
                                   lblProgress.Visible = False
                                   pnlWait.Visible = False
+                              Else
+                                  If e.Error IsNot Nothing Then WriteErrorLogFile("DoWork:-" & e.Error.Message)
+                                  lblProgress.Visible = False
+                                  pnlWait.Visible = False
+                                  If intApplicationType = 0 Then
+                                      MsgBox("UNABLE TO OPEN REPORT", vbInformation)
+                                  Else
+                                      UpdateScheduleLog("UNABLE TO OPEN REPORT", "Schedule")
+                                  End If
+                                  Me.Close()
                               End If
                           Catch ex As Exception
                               intStep = 6
@@ -476,7 +487,7 @@ Public Class Report_Viewer
 
     Private Sub PdfViewerControl1_ButtonClicked(sender As Object, e As ButtonClickedEventArgs) Handles PdfViewerControl1.ButtonClicked
         ' Print goes on to the viewer's own print action unless the check fails. PrintButton only
-        ' writes the log row, and an error there shows a message without cancelling the print.
+        ' writes the log row, and an error there shows a message and cancels the print.
         If sender.Text = "Print" Then
             If ESignatureLog_Check() = False Then
                 e.CancelDefaultAction = True
@@ -484,6 +495,7 @@ Public Class Report_Viewer
             End If
 
             PrintButton()
+            If blnPrintLogFailed Then e.CancelDefaultAction = True
         ElseIf sender.Text = "Save" Then
             ' Save always cancels the viewer's own save, so the only save path is the copy of
             ' pdfPath into the configured FilePath.
@@ -496,6 +508,7 @@ Public Class Report_Viewer
     ''' returns.
     ''' </summary>
     Private Sub PrintButton()
+        blnPrintLogFailed = False
         Try
             If ApplicationSetup_DT.Rows(0).Item("PrintLog").ToString & "" = "Y" Then
                 If ESignatureLog_Check() = False Then
@@ -594,9 +607,10 @@ Public Class Report_Viewer
 
                 strQuery = strQuery & ")"
                 GetLogSQLConnectionString()
-                InsertSQLRecordQuery(strQuery, strSQlConnectionString, True)
+                If InsertSQLRecordQuery(strQuery, strSQlConnectionString, True) = 0 Then blnPrintLogFailed = True
             End If
         Catch ex As Exception
+            blnPrintLogFailed = True
             MsgBox("UNABLE TO PRINT FILE" & vbNewLine & vbNewLine & ex.Message, vbInformation)
         End Try
 
