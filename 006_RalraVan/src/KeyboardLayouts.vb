@@ -181,12 +181,14 @@ Public Class KeyboardLayouts
                 strText = "Space"
             ElseIf strButtonNo = "Enter" Then
                 strText = "Enter"
+            ElseIf strButtonNo = "UP" OrElse strButtonNo = "DOWN" OrElse strButtonNo = "LEFT" OrElse strButtonNo = "RIGHT" Then
+                strText = strButtonNo       'Arrow keys move the cursor
             Else
                 ' A letter key clears Shift; digit and symbol keys leave it on. Case follows
                 ' Caps in both branches.
                 If blnShift = True Then             'Changing text depends of Caps and Shift
                     blnShift = False
-                    cmdShift.FlatStyle = FlatStyle.Flat
+                    cmdShift.FlatStyle = FlatStyle.Standard
                     If blnCaps = True Then
                         strText = strText.ToUpper
                     Else
@@ -214,8 +216,8 @@ Public Class KeyboardLayouts
             End If
         ElseIf strText = "Enter" Then
             CType(txtKeyBoardValue, TextBox).Text = CType(txtKeyBoardValue, TextBox).Text + Environment.NewLine
-        ElseIf strText.ToUpper = "UP" Then
-            CType(txtKeyBoardValue, TextBox).Text = CType(txtKeyBoardValue, TextBox).Text + Environment.NewLine
+        ElseIf strText = "UP" OrElse strText = "DOWN" OrElse strText = "LEFT" OrElse strText = "RIGHT" Then
+            MoveCaret(strText)
         Else
             If objActiveTextBox.GetType = GetType(NumericUpDown) Then
                 ' Only text that parses as a whole number is appended, so "." never reaches a
@@ -228,6 +230,30 @@ Public Class KeyboardLayouts
             End If
         End If
 
+    End Sub
+
+    Private Sub MoveCaret(ByVal strKey As String)
+        Dim txtValue As TextBox = CType(txtKeyBoardValue, TextBox)
+        Dim intPos As Integer = txtValue.SelectionStart
+        Dim intLine As Integer = txtValue.GetLineFromCharIndex(intPos)
+        Dim intColumn As Integer = intPos - txtValue.GetFirstCharIndexFromLine(intLine)
+        If strKey = "LEFT" Then
+            If intPos > 0 Then intPos -= 1
+        ElseIf strKey = "RIGHT" Then
+            If intPos < txtValue.TextLength Then intPos += 1
+        Else
+            Dim intTarget As Integer = intLine + If(strKey = "UP", -1, 1)
+            If intTarget >= 0 Then
+                Dim intStart As Integer = txtValue.GetFirstCharIndexFromLine(intTarget)
+                If intStart >= 0 Then
+                    Dim intEnd As Integer = txtValue.TextLength
+                    If intTarget < txtValue.Lines.Length Then intEnd = Math.Min(intEnd, intStart + txtValue.Lines(intTarget).Length)
+                    intPos = Math.Min(intStart + intColumn, intEnd)
+                End If
+            End If
+        End If
+        txtValue.SelectionStart = intPos
+        txtValue.SelectionLength = 0
     End Sub
 
     Private Sub cmdShift_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdShift.Click
