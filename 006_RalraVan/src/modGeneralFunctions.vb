@@ -724,6 +724,10 @@ Public Module modGeneralFunctions
         Catch ex As Exception
             UpdateScheduleLog("CSVToDataTable:- " & ex.Message)
         Finally
+            If Not objStreamReader Is Nothing Then
+                objStreamReader.Close()
+                objStreamReader = Nothing
+            End If
         End Try
     End Function
 
@@ -751,7 +755,7 @@ Public Module modGeneralFunctions
         Dim n As Integer = 0
 
         'add blank values for NULL fields (adjacent commas) at start of string
-        If csvText Like "," & "*" Then
+        If csvText Like delimiter & "*" Then
             ReDim Preserve myResult(n)
             myResult(n) = ""
             n = n + 1
@@ -970,13 +974,13 @@ Public Module modGeneralFunctions
                         ' filter, so the columns get the TId_ prefix before filtering.
                         If IsNumeric(strTagPath.Replace("[", "").Replace("]", "")) = True Then
 
-                            MyTempDataTable = MyColTableDataTable
+                            MyTempDataTable = MyColTableDataTable.Copy
 
                             MyTempDataTable = Rename_DataTable_ColumnName(MyTempDataTable, "T")
 
                             MyTempDataTable = MyTempDataTable.Select("TId_" & strTagPath.Replace("[", "").Replace("]", "") & " IS NOT NULL").CopyToDataTable
 
-                            MyTempDataTable = Rename_DataTable_ColumnName(MyColTableDataTable, "A")
+                            MyColTableDataTable = Rename_DataTable_ColumnName(MyTempDataTable, "A")
 
                         Else
                             'IN DATATABLE KEEP THE RECORDS ONLY WHICH HAS VALUES IN IT
