@@ -51,7 +51,7 @@ Public Module modSQL
             ' the connection and the command undisposed.
             If myGlobalConn.State = ConnectionState.Closed Then conn.Open()
             sqlCmd.ExecuteNonQuery()
-            If sqlCmd.Parameters("@Message").Value Is Nothing Then
+            If sqlCmd.Parameters("@Message").Value Is Nothing OrElse sqlCmd.Parameters("@Message").Value Is DBNull.Value Then
                 ReturnMessage = "ERROR PROCESSING RECORD"
             Else
                 ReturnMessage = sqlCmd.Parameters("@Message").Value
