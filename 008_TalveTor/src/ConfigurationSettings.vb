@@ -180,9 +180,9 @@ Public Class ConfigurationSettings
                 MessageBox.Show("Please select control")
                 Exit Sub
             End If
-            ' When no rows are loaded yet, the stored settings of the chosen group or subgroup are
-            ' read first. This lets numbering and duplicate checks see what is already saved.
-            If dtControls Is Nothing = True Or dtControls.Rows.Count = 0 Then
+            ' The stored settings of the chosen group or subgroup are read first on every add.
+            ' This lets numbering and duplicate checks see what is already saved.
+            If cmbGroup.SelectedIndex > 0 Then
                 If cmbGroup.SelectedIndex > 0 Then
 
                     If cmbSubGroup.SelectedIndex > 0 Then
@@ -232,6 +232,17 @@ Public Class ConfigurationSettings
                                                          Where controlRegex.IsMatch(row("Control").ToString())).ToArray()
 
                     NewCount = selectedDataRows(selectedDataRows.Length - 1)("Control").ToString.Replace("AddOn", "").ToString
+                    NewCount = NewCount + 1
+                Catch ex As Exception
+                    NewCount = 1
+                End Try
+            ElseIf cmbControl.Text = "Button" Then
+                Try
+                    Dim controlRegex As Regex = New Regex("^Button[0-9]+$")
+                    Dim selectedDataRows() As DataRow = (From row In dtControls.Select()
+                                                         Where controlRegex.IsMatch(row("Control").ToString())).ToArray()
+
+                    NewCount = selectedDataRows(selectedDataRows.Length - 1)("Control").ToString.Replace("Button", "").ToString
                     NewCount = NewCount + 1
                 Catch ex As Exception
                     NewCount = 1
@@ -291,6 +302,9 @@ Public Class ConfigurationSettings
                         End If
                     Else
                         If cmbControl.Text = "Button" Then
+                            If dtControls.Select("Control='" & cmbControl.Text & i.ToString & "'").Length > 0 Then
+                                Continue For
+                            End If
                             drControls(3) = cmbControl.Text & i.ToString
                         Else
                             Try
@@ -553,7 +567,7 @@ Public Class ConfigurationSettings
     Private Sub grdControls_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdControls.CellDoubleClick
         Try
             ' Column 0 is the check box, so double-clicking it does not open the editor.
-            If grdControls.Rows.Count > 0 And e.ColumnIndex <> 0 Then
+            If grdControls.Rows.Count > 0 And e.ColumnIndex <> 0 AndAlso e.RowIndex >= 0 Then
                 PopulateControls()
 
                 ConfigureScreen.lblSettingCode.Text = grdControls.Rows(e.RowIndex).Cells(3).Value.ToString()
@@ -639,15 +653,15 @@ Public Class ConfigurationSettings
                     End If
                     If jsEvents.Length > 0 Then
                         For i As Integer = 0 To jsEvents.Length - 1
-                            ' The interval combo is set for every entry, so the last entry
-                            ' decides. If that entry is not a ShowLINT_Modal call, the value goes
-                            ' back to 0, the "Not Applicable" row. For
+                            ' The interval combo goes back to 0, the "Not Applicable" row, at the
+                            ' first entry, and is set by a ShowLINT_Modal call wherever it
+                            ' appears. For
                             ' ShowLINT_Modal(this,'x','Y') the third comma part 'Y') is stripped
                             ' to Y.
                             If jsEvents(i).Contains("ShowLINT_Modal") Then
                                 Dim strValues As String() = jsEvents(i).Split(",")
                                 ConfigureScreen.cmbAutoLoginInterval.SelectedValue = strValues(2).Replace(")", "").Replace("'", "")
-                            Else
+                            ElseIf i = 0 Then
                                 ConfigureScreen.cmbAutoLoginInterval.SelectedValue = 0
                             End If
 
