@@ -177,11 +177,15 @@ Public Class LoginForm
     Private Sub tblVersion_CellPaint(sender As Object, e As System.Windows.Forms.TableLayoutCellPaintEventArgs) Handles tblVersion.CellPaint
 
         If e.Column = 0 Then
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(0, 96, 170)), e.CellBounds)
+            Using brush As New SolidBrush(Color.FromArgb(0, 96, 170))
+                e.Graphics.FillRectangle(brush, e.CellBounds)
+            End Using
             Return
         End If
 
-        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(227, 30, 37)), e.CellBounds)
+        Using brush As New SolidBrush(Color.FromArgb(227, 30, 37))
+            e.Graphics.FillRectangle(brush, e.CellBounds)
+        End Using
 
     End Sub
 
