@@ -36,11 +36,11 @@ Partial Public Class Manual_Source
             serverTable = GetSQLDataSources()
 
             For Each row As DataRow In serverTable.Rows
-                ' When InstanceName equals ServerName, the name alone is listed. Otherwise it is
+                ' When InstanceName is empty or equals ServerName, the name alone is listed. Otherwise it is
                 ' listed as ServerName\InstanceName, for example PLANT01 and SQLEXPRESS give
                 ' PLANT01\SQLEXPRESS.
-                If row("InstanceName").ToString = row("ServerName").ToString Then
-                    cmbSQLServer.Items.Add(row("InstanceName"))
+                If row("InstanceName").ToString = String.Empty OrElse row("InstanceName").ToString = row("ServerName").ToString Then
+                    cmbSQLServer.Items.Add(row("ServerName"))
                 Else
                     cmbSQLServer.Items.Add(row("ServerName") & "\" & row("InstanceName"))
                 End If
@@ -245,13 +245,13 @@ Partial Public Class Manual_Source
 
             End If
 
-            ' Only a return of 1 shows the success message. Other results and any exception leave
-            ' the user without a message, and the combo reload below still runs.
+            ' Only a return of 1 shows the success message. Other results leave the user without a
+            ' message, an exception shows its message, and the combo reload below still runs.
             If UpdateSQLLiteTabelQuery(strQuery, strConfigDBName, True) = 1 Then
                 MsgBox("RECORD UPDATED SUCESSFULLY", MsgBoxStyle.Information)
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
 
         ' Reloading the combo shows the saved values. For SQL and Proficy the previous index is
@@ -434,8 +434,8 @@ Partial Public Class Manual_Source
             For Each row As DataRow In serverTable.Rows
                 ' Same naming rule as the SQL server search. The name is listed alone when it
                 ' equals the instance name, and as Server\Instance otherwise.
-                If row("InstanceName").ToString = row("ServerName").ToString Then
-                    cmbSQLCSVServer.Items.Add(row("InstanceName"))
+                If row("InstanceName").ToString = String.Empty OrElse row("InstanceName").ToString = row("ServerName").ToString Then
+                    cmbSQLCSVServer.Items.Add(row("ServerName"))
                 Else
                     cmbSQLCSVServer.Items.Add(row("ServerName") & "\" & row("InstanceName"))
                 End If
