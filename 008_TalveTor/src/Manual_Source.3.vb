@@ -11,6 +11,7 @@ Partial Public Class Manual_Source
         End If
         'GET DATATABASE
         Dim DR() As String
+        Dim cnn As SqlClient.SqlConnection = Nothing
         DR = Nothing
         Try
             DisplayPleaseWaitControl(frmWait, True)
@@ -34,7 +35,6 @@ Partial Public Class Manual_Source
             Else
                 Connect = "Data Source=" + strServerName + ";Initial Catalog=master;Persist Security Info=True;User ID=" + txtSQLCSVUserName.Text.ToString() + ";password=" + txtSQLCSVPassword.Text.ToString() + ";Connect Timeout=30;"
             End If
-            Dim cnn As SqlClient.SqlConnection
             cnn = New SqlClient.SqlConnection(Connect)
             cnn.Open()
 
@@ -57,6 +57,7 @@ Partial Public Class Manual_Source
         Catch ex As Exception
             ' THE WAIT CONTROL IS HIDDEN ON THE ERROR PATH AS WELL, OTHERWISE IT WOULD STAY ON
             ' SCREEN BEHIND THE MESSAGE.
+            If cnn IsNot Nothing Then cnn.Dispose()
             DisplayPleaseWaitControl(frmWait, False)
             MsgBox(ex.Message, vbInformation)
             Exit Sub
@@ -89,6 +90,7 @@ Partial Public Class Manual_Source
         End If
         'GET DATATABASE
         Dim DR() As String
+        Dim cnn As SqlClient.SqlConnection = Nothing
         DR = Nothing
         Try
             DisplayPleaseWaitControl(frmWait, True)
@@ -106,7 +108,6 @@ Partial Public Class Manual_Source
             Else
                 Connect = "Data Source=" + strServerName + ";Initial Catalog=master;Persist Security Info=True;User ID=" + txtSQLUserName.Text.ToString() + ";password=" + txtSQLPassword.Text.ToString() + ";Connect Timeout=30;"
             End If
-            Dim cnn As SqlClient.SqlConnection
             cnn = New SqlClient.SqlConnection(Connect)
             cnn.Open()
 
@@ -124,6 +125,7 @@ Partial Public Class Manual_Source
             If cnn IsNot Nothing Then cnn.Dispose()
             DisplayPleaseWaitControl(frmWait, False)
         Catch ex As Exception
+            If cnn IsNot Nothing Then cnn.Dispose()
             DisplayPleaseWaitControl(frmWait, False)
             MsgBox(ex.Message, vbInformation)
             Exit Sub
