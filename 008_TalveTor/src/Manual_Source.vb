@@ -122,10 +122,14 @@ Partial Public Class Manual_Source
                 .DisplayMember = "Value"
                 .ValueMember = "Key"
                 .DataSource = New BindingSource(myDicObj, Nothing)
-                .SelectedIndex = 0
+                If myDicObj.Count > 0 Then
+                    .SelectedIndex = 0
+                End If
             End With
 
-        Catch
+        Catch ex As Exception
+            cmbObj.DataSource = Nothing
+            MessageBox.Show("Unable to load source configurations: " & ex.Message, "Source Configuration", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         If Not myDataTable Is Nothing Then
             myDataTable.Dispose()
