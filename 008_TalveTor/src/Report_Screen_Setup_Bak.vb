@@ -98,7 +98,7 @@ Public Class Report_Screen_Setup_Bak
             myDatatable = GetSQLiteDataTable("Select * from ApplicationSetup", strConfigDBName, True, Nothing)
 
             If IsNothing(myDatatable) Then
-                myDatatable.Dispose()
+                DisplayPleaseWaitControl(frmWait, False)
                 Exit Sub
             End If
 
@@ -183,7 +183,7 @@ Public Class Report_Screen_Setup_Bak
                 If dtSectionDetail.Rows(intDataCounter).Item("Section").ToString = "FDTD" Or dtSectionDetail.Rows(intDataCounter).Item("Section").ToString = "BSDED" Then
                     ' The stored text is split on "|". Part 0 goes to txtN and part 1 to txtN_1.
                     Me.tblDataLog.Controls.Find("txt" & dtSectionDetail.Rows(intDataCounter).Item("RowNo"), True)(0).Text = dtSectionDetail.Rows(intDataCounter).Item("SectionText").ToString.Split("|")(0)
-                    Me.tblDataLog.Controls.Find("txt" & dtSectionDetail.Rows(intDataCounter).Item("RowNo") & "_1", True)(0).Text = dtSectionDetail.Rows(intDataCounter).Item("SectionText").ToString.Split("|")(1)
+                    Me.tblDataLog.Controls.Find("txt" & dtSectionDetail.Rows(intDataCounter).Item("RowNo") & "_1", True)(0).Text = dtSectionDetail.Rows(intDataCounter).Item("SectionText").ToString.Split("|").ElementAtOrDefault(1)
                 Else
                     Me.tblDataLog.Controls.Find("txt" & dtSectionDetail.Rows(intDataCounter).Item("RowNo"), True)(0).Text = dtSectionDetail.Rows(intDataCounter).Item("SectionText")
                 End If
@@ -225,7 +225,7 @@ Public Class Report_Screen_Setup_Bak
 
                 End If
 
-                Me.tblDataLog.RowStyles.Item(dtSectionDetail.Rows(intDataCounter).Item("RowNo")).SizeType = SizeType.AutoSize
+                Me.tblDataLog.RowStyles.Item(dtSectionDetail.Rows(intDataCounter).Item("RowNo") + 1).SizeType = SizeType.AutoSize
             Next
             Me.tblDataLog.Visible = True
 
