@@ -337,7 +337,7 @@ Partial Class SQL_Config
         Me.txtSQLUserName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSQLUserName.Location = New System.Drawing.Point(203, 127)
         Me.txtSQLUserName.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
-        Me.txtSQLUserName.MaxLength = 5
+        Me.txtSQLUserName.MaxLength = 128
         Me.txtSQLUserName.Name = "txtSQLUserName"
         Me.txtSQLUserName.Size = New System.Drawing.Size(288, 26)
         Me.txtSQLUserName.TabIndex = 4
