@@ -148,7 +148,7 @@ Partial Public Class SQL_Config
                     ' ToString & "" turns a null stored suffix into an empty string, so an empty
                     ' box against a null column logs nothing.
                     If txtDatabase_Suffix.Text.Trim <> myDataTable.Rows(0)("SourceDataBase_Suffix").ToString & "" Then
-                        UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Database", myDataTable.Rows(0)("SourceDataBase_Suffix") & "", txtDatabase_Suffix.Text.Trim, String.Empty)
+                        UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Database Suffix", myDataTable.Rows(0)("SourceDataBase_Suffix") & "", txtDatabase_Suffix.Text.Trim, String.Empty)
                     End If
                     If cmbTableType.SelectedValue.Trim <> myDataTable.Rows(0)("TableType") Then
                         UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Table Type", myDataTable.Rows(0)("TableType") & "", cmbTableType.SelectedValue.Trim, String.Empty)
@@ -174,7 +174,7 @@ Partial Public Class SQL_Config
                         UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "TagValue Col", myDataTable.Rows(0)("TagValueCol") & "", ReplaceStr1(cmbTagValueCol.Text).Trim, String.Empty)
                     End If
                     If cmbDDataTable.Text <> "" AndAlso ReplaceStr1(cmbDDataTable.Text.Trim & "") <> myDataTable.Rows(0)("DigitalDataTable") & "" Then
-                        UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Numerica Data Table", myDataTable.Rows(0)("DigitalDataTable") & "", ReplaceStr1(cmbDDataTable.Text).Trim, String.Empty)
+                        UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Digital Data Table", myDataTable.Rows(0)("DigitalDataTable") & "", ReplaceStr1(cmbDDataTable.Text).Trim, String.Empty)
                     End If
                     If cmbTagIdValueCol.Text <> "" AndAlso ReplaceStr1(cmbTagIdValueCol.Text.Trim & "") <> myDataTable.Rows(0)("TagIdValueCol") & "" Then
                         UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Data TagId Col", myDataTable.Rows(0)("TagIdValueCol") & "", ReplaceStr1(cmbTagIdValueCol.Text).Trim, String.Empty)
@@ -189,7 +189,7 @@ Partial Public Class SQL_Config
                         UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "TagId Col", myDataTable.Rows(0)("TagIdCol") & "", cmbTagIdCol.Text.Trim, String.Empty)
                     End If
                     If cmbUnitFilterCol.Text <> "" AndAlso ReplaceStr1(cmbUnitFilterCol.Text.Trim & "") <> myDataTable.Rows(0)("UnitFilterCol") & "" Then
-                        UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "TagId Col", myDataTable.Rows(0)("UnitFilterCol") & "", ReplaceStr1(cmbUnitFilterCol.Text).Trim, String.Empty)
+                        UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Unit Filter Col", myDataTable.Rows(0)("UnitFilterCol") & "", ReplaceStr1(cmbUnitFilterCol.Text).Trim, String.Empty)
                     End If
                     ' Product filter, custom query and source filter have no empty-text guard, so
                     ' clearing them is logged.
@@ -225,7 +225,7 @@ Partial Public Class SQL_Config
                 txtSQLAlias.Focus()
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
