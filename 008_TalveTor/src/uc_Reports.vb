@@ -204,7 +204,7 @@ Public Class uc_Reports
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbInformation)
         End Try
     End Sub
     Private Function PageMargin() As String
