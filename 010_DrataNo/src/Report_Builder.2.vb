@@ -175,6 +175,7 @@ Partial Public Class Report_Builder
             End If
             EnableESignatureControls(True)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
     Private Sub ToggleControlVisibility(strControlType As String, strControlTypeCode As String, strControlCode As String)
