@@ -90,7 +90,7 @@ Partial Public Class Report_Builder
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbInformation, "REPORT BUILDER")
         Finally
             Call DisplayPleaseWaitControl(frmWait, False)
         End Try
@@ -175,6 +175,18 @@ Partial Public Class Report_Builder
         Catch ex As Exception
             MsgBox(ex.Message, vbInformation, "DISPLAY LOGO")
         End Try
+    End Sub
+
+    Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
+        MyBase.OnFormClosed(e)
+
+        Dim imgOld As Image = picRightLogo.BackgroundImage
+        picRightLogo.BackgroundImage = Nothing
+        If imgOld IsNot Nothing Then imgOld.Dispose()
+
+        imgOld = picLeftLogo.BackgroundImage
+        picLeftLogo.BackgroundImage = Nothing
+        If imgOld IsNot Nothing Then imgOld.Dispose()
     End Sub
 
 End Class
