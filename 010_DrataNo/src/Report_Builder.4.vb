@@ -462,6 +462,7 @@ Partial Public Class Report_Builder
             If cmbSU.Visible = False Then
                 ReportFormDataTable.Rows(0).Item("Sub_UnitId") = String.Empty
                 ReportFormDataTable.Rows(0).Item("Sub_Unit_Name") = txtSUN.Text
+                strString = String.Empty
             Else
                 ReportFormDataTable.Rows(0).Item("Sub_UnitId") = cmbSU.SelectedItem.Value
                 ReportFormDataTable.Rows(0).Item("Sub_Unit_Name") = cmbSU.Text
@@ -567,7 +568,7 @@ Partial Public Class Report_Builder
 
 
         If pnlSH.Visible = True Then
-            ReportFormDataTable.Rows(0).Item("ShiftId") = cmbSH.SelectedItem.Value
+            ReportFormDataTable.Rows(0).Item("ShiftId") = If(cmbSH.SelectedItem Is Nothing, String.Empty, cmbSH.SelectedItem.Value)
             ReportFormDataTable.Rows(0).Item("ShiftName") = cmbSH.Text
             ReportFormDataTable.Rows(0).Item("ShiftStartTime") = TranslateDateTime(dtpST.Text)
             ReportFormDataTable.Rows(0).Item("ShiftEndTime") = TranslateDateTime(dtpET.Text)
