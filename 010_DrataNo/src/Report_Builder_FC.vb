@@ -38,6 +38,8 @@ Partial Public Class Report_Builder
             End If
             Return strTempString
         Catch ex As Exception
+            WriteErrorLogFileXml("Batch", MySourceDataRow("SourceAlias").ToString, "BatchNo MultipleDB", String.Empty, String.Empty, String.Empty, ex.Message)
+            Return String.Empty
         End Try
     End Function
     Private Sub Report_Builder_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -241,7 +243,7 @@ Partial Public Class Report_Builder
                 IO.Directory.CreateDirectory(strfolderpath)
             End If
 
-            pdfPath = strfolderpath & Format("{0}.pdf", CurrentDate.ToString("yyyyMMdd") & "_" & CurrentDate.ToString("HHmmss")) + ".pdf"
+            pdfPath = strfolderpath & String.Format("{0}.pdf", CurrentDate.ToString("yyyyMMdd") & "_" & CurrentDate.ToString("HHmmss"))
             Dim MyDirectory As String = strfolderpath
             For Each sFile As String In System.IO.Directory.GetFiles(MyDirectory, "*.xml*", System.IO.SearchOption.TopDirectoryOnly)
                 System.IO.File.Delete(sFile)
