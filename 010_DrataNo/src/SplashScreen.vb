@@ -250,17 +250,19 @@ Public NotInheritable Class SplashScreen
                         strReturnAirControlLimits = strReturnAirControlLimits.Replace("{HHTag}", dtAllTagCountsDetails.Rows(0)("TagName")).Replace("{HH_TagConfigId}", dtAllTagCountsDetails.Rows(0)("TagConfigId"))
                         strReturnAirControlAlarm = strReturnAirControlAlarm.Replace("{HHTag}", dtAllTagCountsDetails.Rows(0)("TagName")).Replace("{HH_TagConfigId}", dtAllTagCountsDetails.Rows(0)("TagConfigId"))
                     ElseIf dtTagInfo.Rows(intColumn)("ColumnNo") = 3 Then
-                        strReturnAirControlFormat = "^ReportTag^.^{ControlId}^ ^=^ ^0^,^OFF^,^FieldValue^|^ReportTag^.^{ControlTagId}^ ^=^ ^1^,^ON^,^FieldValue^|^ReportTag^.^{ControlId}^ ^=^ ^2^,^NO COMM^,^FieldValue^"
+                        strReturnAirControlFormat = "^ReportTag^.^{ControlId}^ ^=^ ^0^,^OFF^,^FieldValue^|^ReportTag^.^{ControlId}^ ^=^ ^1^,^ON^,^FieldValue^|^ReportTag^.^{ControlId}^ ^=^ ^2^,^NO COMM^,^FieldValue^"
                         strReturnAirControlFormat = strReturnAirControlFormat.Replace("{ControlId}", dtTagInfo.Rows(intColumn)("ControlId"))
                         strQuery = "Cluster1." & dtUnitDetails.Rows(0)("UnitName") & "_ONOFF_STS"
                         dtTagConfigInfo = dtTagConfigDetails.Select("TagName='" & strQuery & "'").CopyToDataTable
                         strReturnAirControlFormat = strReturnAirControlFormat.Replace("{TagConfigId}", dtTagConfigInfo.Rows(0)("TagConfigId"))
                         strReturnAirControlLimits = "||"
-                        strReturnAirControlAlarm = "^ReportTag^.^{ControlId}^ ^=^ ^0^,^Red^,^FieldValue^|^ReportTag^.^{TagConfigId}^ ^=^ ^1^,^Green^,^FieldValue^|^ReportTag^.^{ControlId}^ ^=^ ^2^,^Black^,^FieldValue^"
+                        strReturnAirControlAlarm = "^ReportTag^.^{ControlId}^ ^=^ ^0^,^Red^,^FieldValue^|^ReportTag^.^{ControlId}^ ^=^ ^1^,^Green^,^FieldValue^|^ReportTag^.^{ControlId}^ ^=^ ^2^,^Black^,^FieldValue^"
                         strReturnAirControlAlarm = strReturnAirControlAlarm.Replace("{ControlId}", dtTagInfo.Rows(intColumn)("ControlId"))
+                    Else
+                        Continue For
                     End If
                     ' Rows with a nonzero UnitId already belong to a unit and are not copied.
-                    If dtTagInfo.Rows(intColumn)("UnitId") & "" <> 0 Then
+                    If Val(dtTagInfo.Rows(intColumn)("UnitId") & "") <> 0 Then
                         Continue For
                     End If
                     strQuery = "INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlId,ReportId,UnitId,ControlText,ControlColor,ControlFonts,
