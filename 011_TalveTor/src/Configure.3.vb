@@ -104,9 +104,9 @@ Partial Public Class Configure
     Private Sub grdJSEvents_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdJSEvents.CellDoubleClick
         Dim strItem As String()
         Try
-            ' And binds tighter than Or here. Column 2 opens the list on any row, while column 3
+            ' And binds tighter than Or here. Column 2 opens the list on any data row, while column 3
             ' opens it only on rows 2 and 4.
-            If e.ColumnIndex = 2 Or e.ColumnIndex = 3 And (e.RowIndex = 2 Or e.RowIndex = 4) Then
+            If e.RowIndex >= 0 AndAlso (e.ColumnIndex = 2 Or e.ColumnIndex = 3 And (e.RowIndex = 2 Or e.RowIndex = 4)) Then
                 pnlControlsList.Visible = True
                 pnlControlsList.BringToFront()
                 ' Disabling these keeps the rest of the form inert while the list panel is open.
