@@ -440,7 +440,7 @@ Partial Class SQL_Config
         Me.txtPort.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPort.Location = New System.Drawing.Point(555, 164)
         Me.txtPort.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
-        Me.txtPort.MaxLength = 4
+        Me.txtPort.MaxLength = 5
         Me.txtPort.Name = "txtPort"
         Me.txtPort.Size = New System.Drawing.Size(135, 26)
         Me.txtPort.TabIndex = 6

@@ -305,7 +305,7 @@ Partial Class Manual_Source
         Me.txtPort.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPort.Location = New System.Drawing.Point(180, 264)
         Me.txtPort.Margin = New System.Windows.Forms.Padding(4)
-        Me.txtPort.MaxLength = 4
+        Me.txtPort.MaxLength = 5
         Me.txtPort.Name = "txtPort"
         Me.txtPort.Size = New System.Drawing.Size(135, 26)
         Me.txtPort.TabIndex = 96
@@ -388,7 +388,7 @@ Partial Class Manual_Source
         Me.txtSQLUserName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSQLUserName.Location = New System.Drawing.Point(180, 166)
         Me.txtSQLUserName.Margin = New System.Windows.Forms.Padding(4)
-        Me.txtSQLUserName.MaxLength = 5
+        Me.txtSQLUserName.MaxLength = 128
         Me.txtSQLUserName.Name = "txtSQLUserName"
         Me.txtSQLUserName.Size = New System.Drawing.Size(288, 26)
         Me.txtSQLUserName.TabIndex = 56
@@ -1003,7 +1003,7 @@ Partial Class Manual_Source
         Me.txtSQLCSVPort.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSQLCSVPort.Location = New System.Drawing.Point(177, 274)
         Me.txtSQLCSVPort.Margin = New System.Windows.Forms.Padding(4)
-        Me.txtSQLCSVPort.MaxLength = 4
+        Me.txtSQLCSVPort.MaxLength = 5
         Me.txtSQLCSVPort.Name = "txtSQLCSVPort"
         Me.txtSQLCSVPort.Size = New System.Drawing.Size(135, 26)
         Me.txtSQLCSVPort.TabIndex = 113
@@ -1086,7 +1086,7 @@ Partial Class Manual_Source
         Me.txtSQLCSVUserName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSQLCSVUserName.Location = New System.Drawing.Point(177, 176)
         Me.txtSQLCSVUserName.Margin = New System.Windows.Forms.Padding(4)
-        Me.txtSQLCSVUserName.MaxLength = 5
+        Me.txtSQLCSVUserName.MaxLength = 128
         Me.txtSQLCSVUserName.Name = "txtSQLCSVUserName"
         Me.txtSQLCSVUserName.Size = New System.Drawing.Size(288, 26)
         Me.txtSQLCSVUserName.TabIndex = 106
