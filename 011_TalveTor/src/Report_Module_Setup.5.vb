@@ -46,8 +46,8 @@ Partial Public Class Report_Module_Setup
             If strModuleString.Substring(4, 1) <> chkAudit.Checked Then UpdateUserAuditTrail(intUserId, strLoginName, strUserName, txtAU.Text & " Module Visibility", IIf(strModuleString.Substring(4, 1) = 1, "True", "False"), chkAudit.Checked, "")
             If strModuleString.Substring(5, 1) <> chkShift.Checked Then UpdateUserAuditTrail(intUserId, strLoginName, strUserName, txtSH.Text & " Module Visibility", IIf(strModuleString.Substring(5, 1) = 1, "True", "False"), chkShift.Checked, "")
             If strModuleString.Substring(6, 1) <> chkESignature.Checked Then UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "E-Signature Module Visibility", IIf(strModuleString.Substring(6, 1) = 1, "True", "False"), chkESignature.Checked, "")
-            If strModuleString.Substring(7, 1) <> chkBackupUtility.Checked Then UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Backup And Truncate Module Visibility", IIf(strModuleString.Substring(7, 1) = 1, "True", "False"), chkBackupUtility.Checked, "")
-            If strModuleString.Substring(8, 1) <> chkReportSchedular.Checked Then UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Report Schedular Module Visibility", IIf(strModuleString.Substring(8, 1) = 1, "True", "False"), chkReportSchedular.Checked, "")
+            If strModuleString.Length > 7 AndAlso strModuleString.Substring(7, 1) <> chkBackupUtility.Checked Then UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Backup And Truncate Module Visibility", IIf(strModuleString.Substring(7, 1) = 1, "True", "False"), chkBackupUtility.Checked, "")
+            If strModuleString.Length > 8 AndAlso strModuleString.Substring(8, 1) <> chkReportSchedular.Checked Then UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Report Schedular Module Visibility", IIf(strModuleString.Substring(8, 1) = 1, "True", "False"), chkReportSchedular.Checked, "")
 
             ' The stored tag count 99999 stands for UNLIMITED in the combo box. It is mapped the
             ' same way when the key is rebuilt below.
