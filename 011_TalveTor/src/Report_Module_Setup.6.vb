@@ -171,10 +171,10 @@ Partial Public Class Report_Module_Setup
             Dim dt As DataTable = System.Data.Sql.SqlDataSourceEnumerator.Instance.GetDataSources()
 
             For Each row As DataRow In dt.Rows
-                ' When the instance name matches the server name, the name alone is listed.
-                ' Otherwise the Server\Instance form is used.
-                If row("InstanceName").ToString = row("ServerName").ToString Then
-                    cmbSQLServer.Items.Add(row("InstanceName"))
+                ' When the instance name matches the server name or is empty, the server name
+                ' alone is listed. Otherwise the Server\Instance form is used.
+                If row("InstanceName").ToString = row("ServerName").ToString OrElse row("InstanceName").ToString = String.Empty Then
+                    cmbSQLServer.Items.Add(row("ServerName"))
                 Else
                     cmbSQLServer.Items.Add(row("ServerName") & "\" & row("InstanceName"))
                 End If
