@@ -212,7 +212,7 @@ Partial Public Class Tag_Import
             MyReportControlTag = GetSQLiteDataTable(strQuery, strConfigDBName, True, Nothing)
             myReportDatatable = GetSQLiteDataTable("SELECT * FROM Reports Where ReportId=" & strSource_Report_Id, strConfigDBName, True, Nothing)
         Catch ex As Exception
-
+            WriteErrorLogFileXml("ReportControlTagsDatatable", String.Empty, ex.Message, String.Empty, String.Empty, TranslateDateTime(Now), String.Empty)
         End Try
     End Sub
 
