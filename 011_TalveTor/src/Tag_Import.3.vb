@@ -163,13 +163,13 @@ Partial Public Class Tag_Import
                         ' Keeps only the four tag columns, in this order, and keeps duplicate rows
                         ' (distinct is False).
                         MyTagConfigurationDataTable = (New DataView(MyTagConfigurationDataTable)).ToTable("Selected", False, "TagConfigId", "TagName", "TagPath", "TagId")
+                        ' The field list is read from the narrowed table, so the Tag_Path columns
+                        ' follow the order set above.
+                        Dim fields() As String = (From dc As DataColumn In MyTagConfigurationDataTable.Columns Select dc.ColumnName).ToArray
+                        ' This second write targets the same file path as the first one, using the
+                        ' sheet name "Tag_Path".
+                        objNPOI_Excel.WriteExcelWithNPOI(strDestinationFilePath & "\" & strDestiantioFileName, "Tag_Path", MyTagConfigurationDataTable, fields, BackgroundWorker1)
                     End If
-                    ' The field list is read from the narrowed table, so the Tag_Path columns
-                    ' follow the order set above.
-                    Dim fields() As String = (From dc As DataColumn In MyTagConfigurationDataTable.Columns Select dc.ColumnName).ToArray
-                    ' This second write targets the same file path as the first one, using the
-                    ' sheet name "Tag_Path".
-                    objNPOI_Excel.WriteExcelWithNPOI(strDestinationFilePath & "\" & strDestiantioFileName, "Tag_Path", MyTagConfigurationDataTable, fields, BackgroundWorker1)
                 Else
                     objNPOI_Excel.WriteExcelWithNPOI(strDestinationFilePath & "\" & strDestiantioFileName, strSheet, DT, Nothing, BackgroundWorker1)
                 End If
