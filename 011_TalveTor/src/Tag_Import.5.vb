@@ -62,9 +62,9 @@ Partial Public Class Tag_Import
             MyTempDataTable = GetSQLiteDataTable(strQuery, strConfigDBName, True, Nothing)
             strUnitIds = String.Empty
             strProductIds = String.Empty
-            If Not MyTempDataTable Is Nothing Then
-                strUnitIds = MyTempDataTable.Rows(0).Item("UnitId")
-                strProductIds = MyTempDataTable.Rows(0).Item("ProductId")
+            If Not MyTempDataTable Is Nothing AndAlso MyTempDataTable.Rows.Count > 0 Then
+                strUnitIds = MyTempDataTable.Rows(0).Item("UnitId").ToString
+                strProductIds = MyTempDataTable.Rows(0).Item("ProductId").ToString
             End If
 
             strQuery = mobProjectRelatedFunction.PopulateUnitQuery()
