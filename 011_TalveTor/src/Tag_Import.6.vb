@@ -199,7 +199,7 @@ Partial Public Class Tag_Import
                                     ' in commas to match whole ids only. For example, ",3,12,5,"
                                     ' matches '%,12,%' but not '%,1,%' or '%,2,%'.
                                     strQuery1 = "(',' +  UnitIds + ',') like '%," & MyUnitDataTable.Rows(intRowNum).Item("UnitId") & ",%'"
-                                    If strProductIds <> String.Empty Then
+                                    If strProductIds <> String.Empty AndAlso strProductIds <> "All" Then
                                         strQuery1 &= " AND ProductId IN (" & strProductIds & ")"
                                     End If
 
@@ -390,9 +390,9 @@ Partial Public Class Tag_Import
 
                                             MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1).Item("ControlId") = MyTempDataTable.Rows(intTempLoopCount).Item("ControlId")
                                             MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1).Item("UnitId") = dr.Item("UnitId")
-                                            ' A unit-less fallback tag row (UnitId 0) shows no
+                                            ' A unit-less fallback tag row (UnitId null or 0) shows no
                                             ' unit name, even though it is listed under this unit.
-                                            MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1).Item("UnitName") = IIf(dr.Item("UnitId") = 0, "", MyUnitDataTable.Rows(intRowNum).Item("UnitName"))
+                                            MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1).Item("UnitName") = IIf(IsDBNull(dr.Item("UnitId")) OrElse dr.Item("UnitId") = 0, "", MyUnitDataTable.Rows(intRowNum).Item("UnitName"))
 
 
                                             If Not MyFilteredProductDataTable Is Nothing AndAlso MyFilteredProductDataTable.Rows.Count > 0 Then
@@ -494,10 +494,11 @@ Partial Public Class Tag_Import
                                                     ' is used, with "& """ turning DBNull into "".
                                                     If intProductLoopCount > 0 Then
                                                         Try
-                                                            MyTempDataTable2 = MyReportTableHeaderDataTable.Select("TableId=" & MyReportControlTag.Rows(0).Item("TableId") & " And " & _
+                                                            MyTempDataTable2 = MyReportTableHeaderDataTable.Select("TableId=" & MyTempDataTable1.Rows(0).Item("TableId") & " And " & _
                                                                                 "ColumnNo=" & MyTempDataTable1.Rows(0).Item("ColumnNo") & " AND RowNo=" & _
                                                                                 intDataFilterRowNo & " And UnitId=" & MyUnitDataTable.Rows(intRowNum).Item("UnitId") & " And " & _
                                                                                 "ProductId=" & MyFilteredProductDataTable.Rows(intProductRow).Item("ProductId")).CopyToDataTable
+                                                            MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1).Item("ControlText") = MyTempDataTable2.Rows(0).Item("ControlText")
                                                         Catch ex As Exception
                                                             WriteErrorLogFileXml("Download_Tag_Maping_List", "4", ex.Message, "", "", TranslateDateTime(Now), "")
                                                             Try
@@ -517,8 +518,9 @@ Partial Public Class Tag_Import
                                                         ' same: a unit-less header row, then the control's
                                                         ' own text.
                                                         Try
-                                                            MyTempDataTable2 = MyReportTableHeaderDataTable.Select("TableId=" & MyReportControlTag.Rows(0).Item("TableId") & " And " & _
+                                                            MyTempDataTable2 = MyReportTableHeaderDataTable.Select("TableId=" & MyTempDataTable1.Rows(0).Item("TableId") & " And " & _
                                                                             "ColumnNo=" & MyTempDataTable1.Rows(0).Item("ColumnNo") & " AND RowNo=" & intDataFilterRowNo & " And UnitId=" & MyUnitDataTable.Rows(intRowNum).Item("UnitId")).CopyToDataTable
+                                                            MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1).Item("ControlText") = MyTempDataTable2.Rows(0).Item("ControlText")
                                                         Catch ex As Exception
                                                             WriteErrorLogFileXml("Download_Tag_Maping_List", "6", ex.Message, "", "", TranslateDateTime(Now), "")
                                                             Try
@@ -725,7 +727,7 @@ Partial Public Class Tag_Import
                                         ' and row only. If none is found, the failure is only
                                         ' logged and ControlText stays DBNull.
                                         Try
-                                            MyTempDataTable2 = MyReportTableHeaderDataTable.Select("TableId=" & MyReportControlTag.Rows(0).Item("TableId") & " And " & _
+                                            MyTempDataTable2 = MyReportTableHeaderDataTable.Select("TableId=" & MyTempDataTable1.Rows(0).Item("TableId") & " And " & _
                                                "ColumnNo=" & MyTempDataTable1.Rows(0).Item("ColumnNo") & " AND RowNo=" & _
                                                  intDataFilterRowNo).CopyToDataTable
                                             MyTagDataTable.Rows(MyTagDataTable.Rows.Count - 1).Item("ControlText") = MyTempDataTable2.Rows(0).Item("ControlText")
