@@ -25,6 +25,7 @@ Partial Public Class Tag_Import
                     MyExcelDataTable.Dispose()
                 End If
                 MsgBox("SELECTED FILE HAS NO RECORDS For IMPORTING DATA", vbInformation)
+                Exit Sub
             End If
             MyErrorDataTable = MyExcelDataTable.Clone
             MyErrorDataTable.Columns.Add("ImportError", GetType(System.String))
@@ -182,6 +183,8 @@ Partial Public Class Tag_Import
             If strValue = String.Empty Then
                 MyExcelDataTable.Rows(lngRowIndex)("ImportError") = strColName & " Column Cannot be Blank"
                 MyErrorDataTable.ImportRow(MyExcelDataTable.Rows(lngRowIndex))
+                Validate_Number_Column = False
+                Exit Function
             ElseIf strValue = String.Empty Then
                 strValue = lngDefaultValue
             End If
