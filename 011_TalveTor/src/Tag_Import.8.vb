@@ -153,7 +153,7 @@ Partial Public Class Tag_Import
 			Else
 				If MyTempDataTable IsNot Nothing Then MyTempDataTable.Dispose()
 				Try
-					If ((MyExcelDataTable.Rows(RowIndex)(5)).ToString.Trim <> String.Empty) Then
+					If Val(MyExcelDataTable.Rows(RowIndex)(4).ToString.Trim) <> 0 Then
 						MyTempDataTable = MyReportControlTag.Select("ControlId=" & MyExcelDataTable.Rows(RowIndex)(0).ToString & " AND UnitId=" & MyExcelDataTable.Rows(RowIndex)(2).ToString.Trim & " AND ProductId=" & MyExcelDataTable.Rows(RowIndex)(4).ToString.Trim).CopyToDataTable
 					Else
 						MyTempDataTable = MyReportControlTag.Select("ControlId=" & MyExcelDataTable.Rows(RowIndex)(0).ToString & " AND UnitId=" & MyExcelDataTable.Rows(RowIndex)(2).ToString.Trim).CopyToDataTable
@@ -168,7 +168,7 @@ Partial Public Class Tag_Import
 						Validate_ControlTagId = MyTempDataTable.Rows(0).Item("ControlTagId")
 					End If
 					Try
-						If ((MyExcelDataTable.Rows(RowIndex)(5)).ToString.Trim <> String.Empty) Then
+						If Val(MyExcelDataTable.Rows(RowIndex)(4).ToString.Trim) <> 0 Then
 							MyTempDataTable = MyReportControlTag.Select("ControlId=" & MyExcelDataTable.Rows(RowIndex)(0).ToString & " AND UnitId=" & MyExcelDataTable.Rows(RowIndex)(2).ToString.Trim & " AND ProductId=" & MyExcelDataTable.Rows(RowIndex)(4).ToString.Trim).CopyToDataTable
 						Else
 							MyTempDataTable = MyReportControlTag.Select("ControlId=" & MyExcelDataTable.Rows(RowIndex)(0).ToString & " AND UnitId=" & MyExcelDataTable.Rows(RowIndex)(2).ToString.Trim).CopyToDataTable
