@@ -165,10 +165,10 @@ Partial Public Class uc_Graph
         Else
             If grdGraphReportsTags.Rows.Count > 0 Then
                 Dim getDataRow As DataRow
-                ' Rows whose GraphTagId equals the one being edited are excluded, so re-saving an
-                ' existing row does not match itself. The filter is built by concatenation, so
-                ' cmbTag.SelectedValue must be numeric for the expression to parse.
-                getDataRow = dtGraphTags.Select("TagConfigId=" & cmbTag.SelectedValue & " AND GraphTagId<>" & Val(txtGraphTagId.Text) & "").FirstOrDefault
+                ' When editing, rows whose GraphTagId equals the one being edited are excluded, so
+                ' re-saving an existing row does not match itself. The filter is built by
+                ' concatenation, so cmbTag.SelectedValue must be numeric for the expression to parse.
+                getDataRow = dtGraphTags.Select("TagConfigId=" & cmbTag.SelectedValue & If(Val(txtGraphTagId.Text) = 0, "", " AND GraphTagId<>" & Val(txtGraphTagId.Text))).FirstOrDefault
                 If Not IsNothing(getDataRow) Then
                     MsgBox("TAG ALREADY EXIST IN GRAPH LIST", vbInformation)
                     cmbTag.Focus()
