@@ -82,9 +82,9 @@ Partial Public Class uc_Graph
             Exit Sub
         End If
 
-        ' The grid row index reads dtGraphTags directly, so this holds only while grid rows stay
-        ' in the table's order.
-        If MsgBox("ARE YOU SURE YOU WANT TO DELETE RECORD FOR: - " & dtGraphTags.Rows(grdGraphReportsTags.CurrentRow.Index).Item("ValueName").ToString, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+        ' The selected grid row's bound item gives its dtGraphTags row, whatever the grid's sort
+        ' order.
+        If MsgBox("ARE YOU SURE YOU WANT TO DELETE RECORD FOR: - " & CType(grdGraphReportsTags.CurrentRow.DataBoundItem, DataRowView).Row.Item("ValueName").ToString, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
 
@@ -101,7 +101,7 @@ Partial Public Class uc_Graph
         UpdateSQLLiteTabelQuery(strQuery, strConfigDBName, True)
         ' Removing the bound table row also removes it from the grid; the database delete runs
         ' first.
-        dtGraphTags.Rows.RemoveAt(grdGraphReportsTags.CurrentRow.Index)
+        dtGraphTags.Rows.Remove(CType(grdGraphReportsTags.CurrentRow.DataBoundItem, DataRowView).Row)
     End Sub
 
 End Class
