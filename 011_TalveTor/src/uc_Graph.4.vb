@@ -1,3 +1,4 @@
+Imports System.Data
 Imports TalveTor_Functions.modSQLite
 Partial Public Class uc_Graph
     Inherits System.Windows.Forms.UserControl
@@ -49,9 +50,9 @@ Partial Public Class uc_Graph
     End Sub
 
     Private Sub cmbTag_Validated(sender As Object, e As EventArgs) Handles cmbTag.Validated
-        ' Forces the first tag when the user leaves the box with nothing chosen. This needs the
-        ' list to hold at least one item, or setting the index throws.
-        If cmbTag.SelectedIndex = -1 Then cmbTag.SelectedIndex = 0
+        ' Forces the first tag when the user leaves the box with nothing chosen. An empty list
+        ' leaves the selection as it is.
+        If cmbTag.SelectedIndex = -1 AndAlso cmbTag.Items.Count > 0 Then cmbTag.SelectedIndex = 0
     End Sub
 
 
@@ -259,15 +260,15 @@ Partial Public Class uc_Graph
     ''' </summary>
     Private Sub grdGraphReportsTags_Click(sender As Object, e As EventArgs) Handles grdGraphReportsTags.Click
         If grdGraphReportsTags.Rows.Count > 0 Then
-            ' The grid's row index is used directly as an index into dtGraphTags, which only holds
-            ' while the grid shows the table unsorted.
-            txtGraphTagId.Text = dtGraphTags.Rows(grdGraphReportsTags.CurrentRow.Index).Item("GraphTagId").ToString
-            cmbTag.SelectedValue = dtGraphTags.Rows(grdGraphReportsTags.CurrentRow.Index).Item("TagConfigId").ToString
-            txtSeries_Title.Text = dtGraphTags.Rows(grdGraphReportsTags.CurrentRow.Index).Item("Series_Title").ToString
+            ' The fields are read from the data row bound to the grid's current row, so sorting
+            ' the grid does not change which row is read.
+            txtGraphTagId.Text = DirectCast(grdGraphReportsTags.CurrentRow.DataBoundItem, DataRowView).Item("GraphTagId").ToString
+            cmbTag.SelectedValue = DirectCast(grdGraphReportsTags.CurrentRow.DataBoundItem, DataRowView).Item("TagConfigId").ToString
+            txtSeries_Title.Text = DirectCast(grdGraphReportsTags.CurrentRow.DataBoundItem, DataRowView).Item("Series_Title").ToString
             ' FindStringExact returns -1 for a stored colour that is not in the list, which clears
             ' the selection instead of keeping the old one.
-            cmbSeries_Color.SelectedIndex = cmbSeries_Color.FindStringExact(dtGraphTags.Rows(grdGraphReportsTags.CurrentRow.Index).Item("Series_Color").ToString)
-            cmbSeries_Axsis.SelectedIndex = cmbSeries_Axsis.FindStringExact(dtGraphTags.Rows(grdGraphReportsTags.CurrentRow.Index).Item("Series_Axsis").ToString)
+            cmbSeries_Color.SelectedIndex = cmbSeries_Color.FindStringExact(DirectCast(grdGraphReportsTags.CurrentRow.DataBoundItem, DataRowView).Item("Series_Color").ToString)
+            cmbSeries_Axsis.SelectedIndex = cmbSeries_Axsis.FindStringExact(DirectCast(grdGraphReportsTags.CurrentRow.DataBoundItem, DataRowView).Item("Series_Axsis").ToString)
             cmdAddTags.Text = "Update Tags"
         End If
     End Sub
