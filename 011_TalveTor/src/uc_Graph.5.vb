@@ -112,10 +112,10 @@ Partial Public Class uc_Graph
 
                 End If
 
-                ' The order check runs only when at least one limit is positive. Both at "0",
+                ' The order check runs only when at least one limit is non-zero. Both at "0",
                 ' which the No option writes, passes. Upper 10 with lower 10 fails, and so does
                 ' upper 5 with lower 8.
-                If CDbl(txtAxis_Y_P_Upper_Limt.Text) > 0 Or CDbl(txtAxis_Y_P_Lower_Limt.Text) > 0 Then
+                If CDbl(txtAxis_Y_P_Upper_Limt.Text) <> 0 Or CDbl(txtAxis_Y_P_Lower_Limt.Text) <> 0 Then
 
                     If CDbl(txtAxis_Y_P_Upper_Limt.Text) <= CDbl(txtAxis_Y_P_Lower_Limt.Text) Then
 
@@ -143,7 +143,7 @@ Partial Public Class uc_Graph
 
                 End If
 
-                If CDbl(txtAxis_Y_P_2_Upper_Limt.Text) > 0 Or CDbl(txtAxis_Y_P_2_Lower_Limt.Text) > 0 Then
+                If CDbl(txtAxis_Y_P_2_Upper_Limt.Text) <> 0 Or CDbl(txtAxis_Y_P_2_Lower_Limt.Text) <> 0 Then
 
                     If CDbl(txtAxis_Y_P_2_Upper_Limt.Text) <= CDbl(txtAxis_Y_P_2_Lower_Limt.Text) Then
 
@@ -171,7 +171,7 @@ Partial Public Class uc_Graph
 
                 End If
 
-                If CDbl(txtAxis_Y_P_3_Upper_Limt.Text) > 0 Or CDbl(txtAxis_Y_P_3_Lower_Limt.Text) > 0 Then
+                If CDbl(txtAxis_Y_P_3_Upper_Limt.Text) <> 0 Or CDbl(txtAxis_Y_P_3_Lower_Limt.Text) <> 0 Then
 
                     If CDbl(txtAxis_Y_P_3_Upper_Limt.Text) <= CDbl(txtAxis_Y_P_3_Lower_Limt.Text) Then
 
@@ -216,7 +216,7 @@ Partial Public Class uc_Graph
 
                 End If
 
-                If CDbl(txtAxis_Y_S_Upper_Limt.Text) > 0 Or CDbl(txtAxis_Y_S_Lower_Limt.Text) > 0 Then
+                If CDbl(txtAxis_Y_S_Upper_Limt.Text) <> 0 Or CDbl(txtAxis_Y_S_Lower_Limt.Text) <> 0 Then
 
                     If CDbl(txtAxis_Y_S_Upper_Limt.Text) <= CDbl(txtAxis_Y_S_Lower_Limt.Text) Then
 
@@ -244,7 +244,7 @@ Partial Public Class uc_Graph
 
                 End If
 
-                If CDbl(txtAxis_Y_S_2_Upper_Limt.Text) > 0 Or CDbl(txtAxis_Y_S_2_Lower_Limt.Text) > 0 Then
+                If CDbl(txtAxis_Y_S_2_Upper_Limt.Text) <> 0 Or CDbl(txtAxis_Y_S_2_Lower_Limt.Text) <> 0 Then
 
                     If CDbl(txtAxis_Y_S_2_Upper_Limt.Text) <= CDbl(txtAxis_Y_S_2_Lower_Limt.Text) Then
 
@@ -272,7 +272,7 @@ Partial Public Class uc_Graph
 
                 End If
 
-                If CDbl(txtAxis_Y_S_3_Upper_Limt.Text) > 0 Or CDbl(txtAxis_Y_S_3_Lower_Limt.Text) > 0 Then
+                If CDbl(txtAxis_Y_S_3_Upper_Limt.Text) <> 0 Or CDbl(txtAxis_Y_S_3_Lower_Limt.Text) <> 0 Then
 
                     If CDbl(txtAxis_Y_S_3_Upper_Limt.Text) <= CDbl(txtAxis_Y_S_3_Lower_Limt.Text) Then
 
@@ -316,9 +316,10 @@ Partial Public Class uc_Graph
         ' DrawItem can fire with index -1 when the box is empty or nothing is selected, and
         ' indexing Items would throw.
         If e.Index = -1 Then Return
-        Dim myBrush As Brush = New SolidBrush(Color.FromName(sender.Items(e.Index)))
-        e.Graphics.DrawRectangle(New System.Drawing.Pen(Brushes.Black), e.Bounds.Left + 2, e.Bounds.Top + 2, 30, e.Bounds.Height - 5)
-        e.Graphics.FillRectangle(myBrush, e.Bounds.Left + 3, e.Bounds.Top + 3, 29, e.Bounds.Height - 6)
+        Using myBrush As Brush = New SolidBrush(Color.FromName(sender.Items(e.Index))), myPen As New System.Drawing.Pen(Brushes.Black)
+            e.Graphics.DrawRectangle(myPen, e.Bounds.Left + 2, e.Bounds.Top + 2, 30, e.Bounds.Height - 5)
+            e.Graphics.FillRectangle(myBrush, e.Bounds.Left + 3, e.Bounds.Top + 3, 29, e.Bounds.Height - 6)
+        End Using
         ' The text x position is the fixed value 35, not offset from e.Bounds.Left.
         e.Graphics.DrawString(sender.Items(e.Index), sender.Font, Brushes.Black, 35, e.Bounds.Top + 2)
 
