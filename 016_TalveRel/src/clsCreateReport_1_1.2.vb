@@ -100,7 +100,7 @@ Partial Public Class clsCreateReport_1_1
 
                 If (MyTempDataTable.Rows(0)(("WhereCondition" & indexLoop.ToString)) & "") = ">" Or (MyTempDataTable.Rows(0)(("WhereCondition" & indexLoop.ToString)) & "") = "<" Then
                     strTempString = strTempString & " " & MyTempDataTable.Rows(0)(("WhereCondition" & indexLoop.ToString)) & ""
-                    strTempString = strTempString & " " & ReplaceStr1(GetWhereFilterValue(MyTempDataTable.Rows(0)(("WhereFilter" & indexLoop.ToString))) & "") & ""
+                    strTempString = strTempString & " '" & ReplaceStr1(GetWhereFilterValue(MyTempDataTable.Rows(0)(("WhereFilter" & indexLoop.ToString))) & "") & "'"
                 End If
 
                 If (MyTempDataTable.Rows(0)(("WhereCondition" & indexLoop.ToString)) & "") = "in" Or (MyTempDataTable.Rows(0)(("WhereCondition" & indexLoop.ToString)) & "") = "not in" Then
@@ -138,13 +138,13 @@ Partial Public Class clsCreateReport_1_1
             End If
 
             If MyTempDataTable.Rows(indexLoop)("TagPath") = MyTempDataTable.Rows(0)("DateTimeCol") Then
-                If Not strColumns.Contains(MyTempDataTable.Rows(indexLoop)("TagPath")) Then
+                If Not strColumns.Contains("[" & MyTempDataTable.Rows(indexLoop)("TagPath") & "]") Then
                     strColumns = strColumns & " DateAdd(n, " & MyTempDataTable.Rows(indexLoop)("TimeOffSet").ToString & ",[" & MyTempDataTable.Rows(indexLoop)("TagPath") & "]) as [" & MyTempDataTable.Rows(indexLoop)("TagPath") & "]"
                 Else
                     strColumns = strColumns.TrimEnd(",")
                 End If
             Else
-                If Not strColumns.Contains(MyTempDataTable.Rows(indexLoop)("TagPath")) Then
+                If Not strColumns.Contains("[" & MyTempDataTable.Rows(indexLoop)("TagPath") & "]") Then
                     strColumns = strColumns & "[" & MyTempDataTable.Rows(indexLoop)("TagPath") & "] AS [" & MyTempDataTable.Rows(indexLoop)("TagPath") & "]"
                 Else
                     strColumns = strColumns.TrimEnd(",")
@@ -213,7 +213,7 @@ Partial Public Class clsCreateReport_1_1
         'Loop to get field columns
         For indexLoop = 0 To MyTempDataTable.Rows.Count - 1
 
-            If strTags.Contains(MyTempDataTable.Rows(indexLoop)("TagId")) = False Then
+            If (";" & strTags & ";").Contains(";" & MyTempDataTable.Rows(indexLoop)("TagId") & ";") = False Then
                 If strTags <> String.Empty Then
                     strTags = strTags & ";"
                 End If
