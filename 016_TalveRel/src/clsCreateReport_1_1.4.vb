@@ -21,9 +21,9 @@ Partial Public Class clsCreateReport_1_1
             "            Inner Join Reports_Tables_Cells_Controls RTCC On RTCC.ControlId=RTCCT.ControlId" & vbCrLf &
             "            Inner Join Reports_Tables_Cells RTC On RTC.CellId=RTCC.CellId" & vbCrLf &
             "            Where RTC.TableId=" & lngTableId & vbCrLf &
-            "            And (ReplaceColorCondition IS NOT NULL Or trim(ReplaceColorCondition) <> '')" & vbCrLf &
-            "            And (ReplaceFontCondition IS NOT NULL Or trim(ReplaceFontCondition) <> '')" & vbCrLf &
-            "            And (ReplaceTextCondition IS NOT NULL Or trim(ReplaceTextCondition) <> '')"
+            "            And ((ReplaceColorCondition IS NOT NULL Or trim(ReplaceColorCondition) <> '')" & vbCrLf &
+            "            Or (ReplaceFontCondition IS NOT NULL Or trim(ReplaceFontCondition) <> '')" & vbCrLf &
+            "            Or (ReplaceTextCondition IS NOT NULL Or trim(ReplaceTextCondition) <> ''))"
         ' Sub_UnitId takes precedence over UnitId. Tags with a null UnitId are always included.
         ' Quotes are doubled for the SQL literal.
         If ReportFormDataTable.Rows(0)("UnitId") & "" <> String.Empty And ReportFormDataTable.Rows(0)("Sub_UnitId") & "" = String.Empty Then
@@ -56,17 +56,20 @@ Partial Public Class clsCreateReport_1_1
                             strFormulaArray = strStringArray(intLoop2).Split(New String() {"^"}, StringSplitOptions.RemoveEmptyEntries)
                             ' Only the seventh '^' field is used, and the tag id is the part after
                             ' its first '~'. For example, a field of "A~101" adds 101. Empty
-                            ' fields are removed before indexing, so a missing field shifts the
-                            ' positions. The resulting index error is swallowed and ends the scan
-                            ' of that row.
+                            ' fields are removed, as ExecuteFormula reads them (a blank value is
+                            ' stored as {EMPTY}). A segment that is too short or has no '~' in
+                            ' that field is skipped.
+                            If strFormulaArray.Length < 7 Then Continue For
                             strFormulaArray = strFormulaArray(6).Split("~")
-                            If Not strFloatTagIds.Contains(strFormulaArray(1)) Then
+                            If strFormulaArray.Length < 2 Then Continue For
+                            If Not ("," & strFloatTagIds & ",").Contains("," & strFormulaArray(1) & ",") Then
                                 If strFloatTagIds <> String.Empty Then strFloatTagIds = strFloatTagIds & ","
                                 strFloatTagIds = strFloatTagIds & strFormulaArray(1)
                             End If
                         Next
                     End If
                 Catch ex As Exception
+                    WriteErrorLogFile("FormulaTagIds" & vbCrLf & ex.Message)
                 End Try
             Next
         End If
@@ -80,9 +83,9 @@ Partial Public Class clsCreateReport_1_1
             strQuery = strQuery & " And (UnitId='" & ReportFormDataTable.Rows(0)("Sub_UnitId").ToString.Replace("'", "''") & "' OR UnitId IS NULL)"
         End If
         MyTempDataTable = GetSQLiteDataTable(strQuery, strConfigDBName, True)
-        ' This returns Nothing, not an empty string, when no control text matches. Ids already
-        ' gathered from the conditions are then discarded.
-        If (MyTempDataTable Is Nothing) OrElse (MyTempDataTable.Rows.Count = 0) Then Return Nothing
+        ' When no control text matches, the ids gathered from the conditions are returned, or
+        ' Nothing, not an empty string, when there are none.
+        If (MyTempDataTable Is Nothing) OrElse (MyTempDataTable.Rows.Count = 0) Then Return If(strFloatTagIds = String.Empty, Nothing, strFloatTagIds)
         indexLoop1 = 0
         Do While (indexLoop1 <= MyTempDataTable.Rows.Count - 1)
             Try
@@ -130,7 +133,7 @@ Partial Public Class clsCreateReport_1_1
             ElseIf AggregateType = 21 Then
                 strTemp = MyDataTable.AsEnumerable().Average(Function(row) CDbl(row.Field(Of Object)(AggTagConfigId.ToString))).ToString
             ElseIf AggregateType = 22 Then
-                strTemp = MyDataTable.AsEnumerable().Count(Function(row) Not row.Field(Of Object)(AggTagConfigId.ToString)(0) Is Nothing).ToString
+                strTemp = MyDataTable.AsEnumerable().Count(Function(row) Not row.Field(Of Object)(AggTagConfigId.ToString) Is Nothing).ToString
             ElseIf AggregateType = 18 Then
                 strTemp = MyDataTable.AsEnumerable().Sum(Function(row) CDbl(row.Field(Of Object)(AggTagConfigId.ToString))).ToString
             ElseIf AggregateType = 8 Then
@@ -218,8 +221,17 @@ Partial Public Class clsCreateReport_1_1
                     End If
                 Else
                     ' Column names start with the control type before '_'. The start (90) and end
-                    ' (91) columns are found during this same left-to-right scan. An aggregate
-                    ' column placed to their left therefore reads column 0 as its window.
+                    ' (91) columns are found before the scan, so an aggregate column may lie on
+                    ' either side of them.
+                    If strTableType = "EVT" Then
+                        For loopColumns = 0 To TableDataTable_BAK.Columns.Count - 1
+                            If TableDataTable_BAK.Columns(loopColumns).ToString.Split("_")(0) = GetControlType(90) Then
+                                intStartDateTimeColumnNo = loopColumns
+                            ElseIf TableDataTable_BAK.Columns(loopColumns).ToString.Split("_")(0) = GetControlType(91) Then
+                                intEndDateTimeColumnNo = loopColumns
+                            End If
+                        Next
+                    End If
                     For loopRows = 0 To TableDataTable_BAK.Rows.Count - 1
                         For loopColumns = 0 To TableDataTable_BAK.Columns.Count - 1
                             If strTableType = "EVT" Then
@@ -232,7 +244,7 @@ Partial Public Class clsCreateReport_1_1
                             If TableDataTable_BAK.Columns(loopColumns).ToString.Split("_")(0) = GetControlType(342) Then
                                 If Not IsNothing(MyTemp2DataTable) Then MyTemp2DataTable = Nothing
                                 If Not IsNothing(MyTemp3DataTable) Then MyTemp3DataTable = Nothing
-                                MyTemp2DataTable = Reports_Tag_DataTable.Select("ColumnNo =" & loopColumns).CopyToDataTable
+                                MyTemp2DataTable = Reports_Tag_DataTable.Select("TableId=" & lngTableId & " AND ColumnNo =" & loopColumns).CopyToDataTable
                                 MyTemp3DataTable = MySourceDataSet.Tables(MyTemp2DataTable.Rows(0)("SourceId").ToString).Copy
                                 ' Only empty cells get an aggregate. Values already copied from
                                 ' the source are kept.
