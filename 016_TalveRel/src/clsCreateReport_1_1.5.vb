@@ -94,7 +94,7 @@ Partial Public Class clsCreateReport_1_1
 
                                         ' The tag row is matched by its ColumnNo against the
                                         ' column's position in this table.
-                                        MyTemp2DataTable = Reports_Tag_DataTable.Select("ColumnNo =" & ColNo).CopyToDataTable
+                                        MyTemp2DataTable = Reports_Tag_DataTable.Select("TableId=" & lngTableId.ToString & " AND ColumnNo =" & ColNo).CopyToDataTable
                                         MyTemp3DataTable = MySourceDataSet.Tables(MyTemp2DataTable.Rows(0).Item("SourceId").ToString).Copy
 
                                         ' Only empty cells are computed. Values already supplied
@@ -199,9 +199,8 @@ Partial Public Class clsCreateReport_1_1
 
             If LogDataCount > MyTempDataTable.Rows(0).Item("SplitDataLimit") Then
                 Dim SplitDataTimes As Integer
-                ' Number of chunks. Example: 1440 / 500 = 2.88, which rounds to 2.9 and then
-                ' converts to 3.
-                SplitDataTimes = Math.Round(LogDataCount / MyTempDataTable.Rows(0).Item("SplitDataLimit"), 1, MidpointRounding.AwayFromZero)
+                ' Number of chunks. Example: 1440 / 500 = 2.88, which rounds up to 3.
+                SplitDataTimes = Math.Ceiling(LogDataCount / CDbl(MyTempDataTable.Rows(0).Item("SplitDataLimit")))
                 FromDate = TranslateDateTime(ReportFormDataTable.Rows(0).Item("FromDateTime"))
 
                 If ReportFormDataTable.Rows(0).Item("LogIntervalType").ToString = "M" Then
