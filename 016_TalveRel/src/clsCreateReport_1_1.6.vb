@@ -8,6 +8,7 @@ Imports System.IO
 Imports DalviTor_2_2_Functions
 Imports DalviTor_2_2_Functions.modDeclaration
 Imports System.Net.Mail
+Imports System.Linq
 
 Partial Public Class clsCreateReport_1_1
 #Region "Variables"
@@ -109,9 +110,9 @@ Partial Public Class clsCreateReport_1_1
 
                 If Not MyTemp3DataTable Is Nothing AndAlso MyTemp3DataTable.Rows.Count > 0 Then
 
-                    Dim lastDate = MyTemp3DataTable.Rows(MyTemp3DataTable.Rows.Count - 1)("TimeStamp").ToString()
+                    Dim lastDate As Object = MyTemp3DataTable.Rows(MyTemp3DataTable.Rows.Count - 1)("TimeStamp")
 
-                    MyTemp3DataTable = MyTemp3DataTable.Select("TimeStamp='" & Convert.ToDateTime(lastDate) & "'").CopyToDataTable()
+                    MyTemp3DataTable = MyTemp3DataTable.AsEnumerable().Where(Function(r) r("TimeStamp").Equals(lastDate)).CopyToDataTable()
                     dt.Merge(MyTemp3DataTable)
 
                     dt.AcceptChanges()
