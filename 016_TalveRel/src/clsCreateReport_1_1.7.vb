@@ -94,6 +94,7 @@ Partial Public Class clsCreateReport_1_1
     Private Function GetEventSourceCustomDataTable(strSourceType As String, Optional ByRef strSourceError As String = "") As DataTable
 
         Dim dtTemp As DataTable = Nothing
+        Dim blnConnected As Boolean = False
 
         Try
 
@@ -112,6 +113,7 @@ Partial Public Class clsCreateReport_1_1
                 End If
 
                 If ihuHandel > 0 Then
+                    blnConnected = True
 
                     strTempString = "MR"
 
@@ -144,7 +146,7 @@ Partial Public Class clsCreateReport_1_1
 
                         Try
 
-                            dtTemp = MyTemp3DataTable.Select("Quality LIKE '%" & MyTempDataTable.Rows(0)("BadQualityText").ToString & "'%").CopyToDataTable
+                            dtTemp = MyTemp3DataTable.Select("Quality LIKE '%" & MyTempDataTable.Rows(0)("BadQualityText").ToString & "%'").CopyToDataTable
 
 
                             ' A BadQuality value above zero turns on re-reading. In that case each
@@ -156,35 +158,34 @@ Partial Public Class clsCreateReport_1_1
                                     ' be narrowed to one tag per bad row.
                                     MyTemp2DataTable = MyTempDataTable.Copy
                                     If Not MyTemp4DataTable Is Nothing Then MyTemp4DataTable = Nothing
-                                    MyTemp4DataTable = MyTemp3DataTable.Select("Quality LIKE '%" & MyTempDataTable.Rows(0)("BadQualityText").ToString & "'%").CopyToDataTable
+                                    MyTemp4DataTable = MyTemp3DataTable.Select("Quality LIKE '%" & MyTempDataTable.Rows(0)("BadQualityText").ToString & "%'").CopyToDataTable
                                     If Not MyTemp4DataTable Is Nothing AndAlso MyTemp4DataTable.Rows.Count > 0 Then
                                         For Each rwTableRow In MyTemp4DataTable.Rows
                                             indexLoop += 1
                                             ' MyTemp3DataTable is reused as a one-row holder. Its
                                             ' LogDateTime is the start time for the next read.
-                                            If Not MyTemp3DataTable Is Nothing Then MyTemp3DataTable.Rows.Clear()
+                                            If MyTemp3DataTable Is Nothing Then MyTemp3DataTable = MyTemp4DataTable.Clone Else MyTemp3DataTable.Rows.Clear()
                                             MyTemp3DataTable.ImportRow(rwTableRow)
                                             MyTempDataTable = MyTemp2DataTable.Select("TagConfigId=" & rwTableRow("TagConfigId")).CopyToDataTable
                                             If Not MyTempDataTable Is Nothing AndAlso MyTempDataTable.Rows.Count > 0 Then
-                                                ' Reading continues from the latest returned
-                                                ' timestamp until a row whose Quality contains GOOD
-                                                ' is found. Setting indexLoop to 0 then ends the
-                                                ' loop.
+                                                ' Reading from the bad row's timestamp takes the
+                                                ' first row after it whose Quality contains GOOD.
+                                                ' Setting indexLoop to 0 then ends the loop.
                                                 While indexLoop > 0
+                                                    Dim strReadFrom As String = TranslateDateTime(MyTemp3DataTable.Rows(0)("LogDateTime").ToString)
                                                     MyTemp3DataTable = clsPROFICY_HISTORIAN.ReadTagValue(MyTempDataTable, TranslateDateTime(MyTemp3DataTable.Rows(0)("LogDateTime").ToString), strToDateTime, intLogInterval, ihuHandel, strTempString, objBackGroundWorker, False, OutEx)
                                                     If Not OutEx Is Nothing Then
-                                                        WriteErrorLogFileXml("Source Data", "OPC_PROFICY_HISTORIAN", "Get Event Source DataTable " & MyTempDataTable.Rows(0)("TagPath").ToString, clsCryptography.Encrypt(MyTempDataTable.Rows(0)("SourceServer").ToString), clsCryptography.Encrypt(GetXMLString(MyTempDataTable)), TranslateDateTime(MyTemp3DataTable.Rows(0)("LogDateTime").ToString), OutEx.Message)
+                                                        WriteErrorLogFileXml("Source Data", "OPC_PROFICY_HISTORIAN", "Get Event Source DataTable " & MyTempDataTable.Rows(0)("TagPath").ToString, clsCryptography.Encrypt(MyTempDataTable.Rows(0)("SourceServer").ToString), clsCryptography.Encrypt(GetXMLString(MyTempDataTable)), strReadFrom, OutEx.Message)
                                                         OutEx = Nothing
                                                     Else
-                                                        WriteErrorLogFileXml("Source Data", "OPC_PROFICY_HISTORIAN", "Get Event Source DataTable " & MyTempDataTable.Rows(0)("TagPath").ToString, clsCryptography.Encrypt(MyTempDataTable.Rows(0)("SourceServer").ToString), clsCryptography.Encrypt(GetXMLString(MyTempDataTable)), TranslateDateTime(MyTemp3DataTable.Rows(0)("LogDateTime").ToString), String.Empty)
+                                                        WriteErrorLogFileXml("Source Data", "OPC_PROFICY_HISTORIAN", "Get Event Source DataTable " & MyTempDataTable.Rows(0)("TagPath").ToString, clsCryptography.Encrypt(MyTempDataTable.Rows(0)("SourceServer").ToString), clsCryptography.Encrypt(GetXMLString(MyTempDataTable)), strReadFrom, String.Empty)
                                                     End If
                                                     If Not MyTemp3DataTable Is Nothing AndAlso MyTemp3DataTable.Rows.Count > 0 Then
-                                                        If MyTemp3DataTable.Rows(0)("Quality").ToString.ToUpper.Contains("GOOD") Then
-                                                            dtTemp.ImportRow(MyTemp3DataTable.Rows(0))
-                                                            indexLoop = 0
-                                                        End If
+                                                        Dim drGood() As DataRow = MyTemp3DataTable.Select("Quality LIKE '%GOOD%'", "LogDateTime")
+                                                        If drGood.Length > 0 Then dtTemp.ImportRow(drGood(0))
+                                                        indexLoop = 0
                                                     Else
-                                                        WriteErrorLogFileXml("Source Data", "OPC_PROFICY_HISTORIAN", "Get Event Source DataTable " & MyTempDataTable.Rows(0)("TagPath").ToString, clsCryptography.Encrypt(MyTempDataTable.Rows(0)("SourceServer").ToString), clsCryptography.Encrypt(GetXMLString(MyTempDataTable)), TranslateDateTime(MyTemp3DataTable.Rows(0)("LogDateTime").ToString), "Data Not Found!")
+                                                        WriteErrorLogFileXml("Source Data", "OPC_PROFICY_HISTORIAN", "Get Event Source DataTable " & MyTempDataTable.Rows(0)("TagPath").ToString, clsCryptography.Encrypt(MyTempDataTable.Rows(0)("SourceServer").ToString), clsCryptography.Encrypt(GetXMLString(MyTempDataTable)), strReadFrom, "Data Not Found!")
                                                         ' When the historian returns no rows, the search for
                                                         ' this tag stops and no replacement row is added.
                                                         Exit While
@@ -197,13 +198,13 @@ Partial Public Class clsCreateReport_1_1
                                 End If
                             End If
 
-                        Catch
-
+                        Catch exBadQuality As Exception
+                            WriteErrorLogFileXml("Source Data", "OPC_PROFICY_HISTORIAN", "Get Event Source DataTable", clsCryptography.Encrypt(MyTempDataTable.Rows(0)("SourceServer").ToString), String.Empty, String.Empty, exBadQuality.Message)
                         End Try
 
                     End If
 
-                    dtTemp.AcceptChanges()
+                    If Not dtTemp Is Nothing Then dtTemp.AcceptChanges()
 
                     If Not MyTemp2DataTable Is Nothing Then MyTemp2DataTable = Nothing
                     If Not MyTemp3DataTable Is Nothing Then MyTemp3DataTable = Nothing
@@ -213,6 +214,7 @@ Partial Public Class clsCreateReport_1_1
                         ' MyTempDataTable may now hold a single tag's configuration row, but that
                         ' row still carries the same SourceServer.
                         clsPROFICY_HISTORIAN.DisConnectPROFICY_HISTORIANServer(MyTempDataTable.Rows(0)("SourceServer"), False, OutEx)
+                        blnConnected = False
                         If Not OutEx Is Nothing Then
                             WriteErrorLogFileXml("Source Data", "OPC_PROFICY_HISTORIAN", "DisConnecting To Server", clsCryptography.Encrypt(MyTempDataTable.Rows(0)("SourceServer").ToString), String.Empty, String.Empty, OutEx.Message)
                             OutEx = Nothing
@@ -226,6 +228,13 @@ Partial Public Class clsCreateReport_1_1
         Catch ex As Exception
             ' Errors are not thrown to the caller. They are left in OutEx, and whatever dtTemp
             ' held at that point is returned.
+            If blnConnected Then
+                Try
+                    Dim exDisconnect As Exception = Nothing
+                    clsPROFICY_HISTORIAN.DisConnectPROFICY_HISTORIANServer(MyTempDataTable.Rows(0)("SourceServer"), False, exDisconnect)
+                Catch
+                End Try
+            End If
             OutEx = ex
         End Try
 
