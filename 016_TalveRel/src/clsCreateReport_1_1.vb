@@ -257,8 +257,8 @@ Partial Public Class clsCreateReport_1_1
                 pdfDoc.Close()
             End Using
         Else
-            ' Any exception while building or saving the workbook ends the Excel path without a
-            ' log entry, and the completion entry below is still written.
+            ' Any exception while building or saving the workbook ends the Excel path with an
+            ' error log entry, and the completion entry below is not written.
             Try
                 Dim selectedReportSectionTables() As DataRow = Nothing
 
@@ -308,6 +308,8 @@ Partial Public Class clsCreateReport_1_1
                     End Try
                 End If
             Catch ex As Exception
+                WriteErrorLogFile("CreateReport Excel:-" & vbNewLine & ex.Message)
+                Exit Sub
             End Try
         End If
         WriteErrorLogFileXml("Report Processing", String.Empty, "Report Printing Completed", String.Empty, String.Empty, TranslateDateTime(Now), String.Empty)
