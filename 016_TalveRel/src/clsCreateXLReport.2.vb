@@ -113,6 +113,7 @@ Partial Public Class clsCreateXLReport
                         yDataString = ColumnToNumberArray(TableDataTable, intColIndex)
                         yData = Array.ConvertAll(yDataString, New Converter(Of String, Double)(AddressOf DoubleConverter))
                     Catch ex As Exception
+                        WriteErrorLogFile("Graph_Create_Bar_Chart(1)" & vbNewLine & ex.Message)
                         Return Nothing
                     End Try
                     ' ---End Side starting the graph
@@ -172,7 +173,7 @@ Partial Public Class clsCreateXLReport
 
             Return objImage
         Catch ex As Exception
-
+            WriteErrorLogFile("Graph_Create_Bar_Chart" & vbNewLine & ex.Message)
         End Try
 
     End Function
