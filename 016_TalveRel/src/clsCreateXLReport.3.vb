@@ -109,8 +109,8 @@ Partial Public Class clsCreateXLReport
                 End If
             End If
             ' The sort puts P before P2 and P3, and all P rows before S rows. Rows(0) is what
-            ' picks titles and limits below, so the S2/S3 checks on Rows(0) only match when there
-            ' are no P rows.
+            ' picks the primary titles and limits below, while the secondary ones are found by
+            ' searching for S2 or S3 rows.
             strQuery = strQuery & " ORDER BY Series_Axsis"
             MyTempDataTable = GetSQLiteDataTable(strQuery, strConfigDBName, True, Nothing)
 
@@ -174,10 +174,10 @@ Partial Public Class clsCreateXLReport
                 If MyControlDataRow("Axis_Y_S_Limit_Display") = "1" Then
                     'Y2 Axis
                     If MyTempDataTable.Select("Series_Axsis='S'").Count = 0 AndAlso (MyTempDataTable.Select("Series_Axsis='S2'").Count > 0 Or MyTempDataTable.Select("Series_Axsis='S3'").Count > 0) Then
-                        If MyTempDataTable.Rows(0)("Series_Axsis").ToString = "S2" Then
+                        If MyTempDataTable.Select("Series_Axsis='S2'").Count > 0 Then
                             .AxisY2.Maximum = MyControlDataRow("Axis_Y_S2_Upper_Limt").ToString
                             .AxisY2.Minimum = MyControlDataRow("Axis_Y_S2_Lower_Limt").ToString
-                        ElseIf MyTempDataTable.Rows(0)("Series_Axsis").ToString = "S3" Then
+                        ElseIf MyTempDataTable.Select("Series_Axsis='S3'").Count > 0 Then
                             .AxisY2.Maximum = MyControlDataRow("Axis_Y_S3_Upper_Limt").ToString
                             .AxisY2.Minimum = MyControlDataRow("Axis_Y_S3_Lower_Limt").ToString
                         End If
@@ -200,9 +200,9 @@ Partial Public Class clsCreateXLReport
                 End If
 
                 If MyTempDataTable.Select("Series_Axsis='S'").Count = 0 AndAlso (MyTempDataTable.Select("Series_Axsis='S2'").Count > 0 Or MyTempDataTable.Select("Series_Axsis='S3'").Count > 0) Then
-                    If MyTempDataTable.Rows(0)("Series_Axsis").ToString = "S2" Then
+                    If MyTempDataTable.Select("Series_Axsis='S2'").Count > 0 Then
                         .AxisY2.Title = MyControlDataRow("Axis_Y_S2_Title").ToString
-                    ElseIf MyTempDataTable.Rows(0)("Series_Axsis").ToString = "S3" Then
+                    ElseIf MyTempDataTable.Select("Series_Axsis='S3'").Count > 0 Then
                         .AxisY2.Title = MyControlDataRow("Axis_Y_S3_Title").ToString
                     End If
                 Else
@@ -224,9 +224,11 @@ Partial Public Class clsCreateXLReport
             For LoopIndex As Integer = 0 To MyTempDataTable.Rows.Count - 1
 
                 Try
-                    ' Series names must be unique within a chart. A duplicate Series_Title throws
-                    ' here, and that row is logged and skipped.
-                    objChart.Series.Add(New Series(MyTempDataTable.Rows(LoopIndex)("Series_Title")))
+                    ' Series names must be unique within a chart. A duplicate Series_Title gets
+                    ' the row index appended to its name.
+                    Dim strSeriesName As String = MyTempDataTable.Rows(LoopIndex)("Series_Title").ToString
+                    If objChart.Series.IndexOf(strSeriesName) >= 0 Then strSeriesName = strSeriesName & "_" & LoopIndex
+                    objChart.Series.Add(New Series(strSeriesName))
 
                     If MyControlDataRow("GraphType") = "L" Then
                         objChart.Series(LoopIndex).ChartType = DataVisualization.Charting.SeriesChartType.Line
@@ -376,6 +378,7 @@ Partial Public Class clsCreateXLReport
             myImage.ScalePercent(100)
             Return MyMemoryStream
         Catch ex As Exception
+            WriteErrorLogFile("Graph_Create_Line_Chart:-" & ex.Message)
             Return Nothing
         End Try
     End Function

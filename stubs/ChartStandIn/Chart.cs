@@ -269,6 +269,14 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public T this[string name] => this.First(x => nameOf(x) == name);
         public new T Add(T item) { base.Add(item); return item; }
         public T Add(string name) { var t = make(name); base.Add(t); return t; }
+        public int IndexOf(string name) => FindIndex(x => nameOf(x) == name);
+        public bool IsUniqueName(string name) => IndexOf(name) < 0;
+        public string NextUniqueName()
+        {
+            int n = 1;
+            while (!IsUniqueName(typeof(T).Name + n)) n++;
+            return typeof(T).Name + n;
+        }
     }
 
     public class Chart : IDisposable
