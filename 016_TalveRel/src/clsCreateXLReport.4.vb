@@ -114,6 +114,7 @@ Partial Public Class clsCreateXLReport
                                 End If
                             Else
                                 If TableDataTableRow.Table.Columns.Contains("Value") Then
+                                    strColName = "Value"
                                     If Not IsDBNull(TableDataTableRow("Value")) Then
                                         strLabelText = TableDataTableRow("Value")
                                     Else
@@ -158,10 +159,11 @@ Partial Public Class clsCreateXLReport
 
                         ' The aggregate replaces the single value found above and runs over every
                         ' row of TableDataTable, which is the source copy when the SourceId path
-                        ' was taken. It needs strColName. When the value came from the ControlId
-                        ' column or the "Value" column, strColName is empty, the lookup throws and
-                        ' the cell shows "Tag Val Error". Min, Max and Average over a column with
-                        ' no non-null values also throw, while Sum gives 0.
+                        ' was taken. It needs strColName, which is "Value" when the value came
+                        ' from the "Value" column. When it came from the ControlId column, which
+                        ' already holds each row's aggregate, strColName is empty, the lookup
+                        ' throws and the cell shows "Tag Val Error". Min, Max and Average over a
+                        ' column with no non-null values throw, while Sum gives 0.
                         If MyControlDataRow("ControlDataPosition") = ControlDataPosition.Min_Value Then
                             Try
                                 strLabelText = (Aggregate VarDR1 In TableDataTable.AsEnumerable Where VarDR1(strColName) IsNot DBNull.Value Into Min(CDbl(VarDR1(strColName)))).ToString
@@ -264,9 +266,8 @@ Partial Public Class clsCreateXLReport
                     Catch ex As Exception
                         WriteErrorLogFile("Graph_Create_Bar_Chart(0)" & vbCrLf & ex.Message)
                         strLabelText = "Tag Val Error"
-                        ' Exit Function skips the Return at the end, so this branch gives the
-                        ' caller Nothing. "Tag Val Error" is left only in the strLabelText field.
-                        Exit Function
+                        ' This branch returns at once, so the caller gets "Tag Val Error".
+                        Return strLabelText
                     End Try
 
                 End If
@@ -410,12 +411,16 @@ Partial Public Class clsCreateXLReport
             ElseIf intControlType = 90 Then
                 If ReportDisplayFormat = "P" Then
                     strLabelText = FormatDateTime(Now, MyControlDataRow("ControlFormat"), "DTT")
+                ElseIf ReportDisplayFormat = "R" And TableDataTableRow Is Nothing Then
+                    strLabelText = " "
                 Else
                     strLabelText = FormatDateTime(TableDataTableRow.Item(GetControlType(90) & "_" & MyControlDataRow("ControlId")), MyControlDataRow("ControlFormat"), "DTT")
                 End If
             ElseIf intControlType = 91 Then
                 If ReportDisplayFormat = "P" Then
                     strLabelText = FormatDateTime(Now, MyControlDataRow("ControlFormat"), "DTT")
+                ElseIf ReportDisplayFormat = "R" And TableDataTableRow Is Nothing Then
+                    strLabelText = " "
                 Else
                     strLabelText = FormatDateTime(TableDataTableRow.Item(GetControlType(91) & "_" & MyControlDataRow("ControlId")), MyControlDataRow("ControlFormat"), "DTT")
                 End If
@@ -439,13 +444,10 @@ Partial Public Class clsCreateXLReport
                     ElseIf MyControlDataRow("ControlFormat").ToString.Trim = "ss" Then
                         strLabelText = Convert.ToUInt64(DateDuration.TotalSeconds)
                     Else
-                        ' This DateTime text is what gets stored in BatchDuration or
-                        ' LogDateDuration below, but the cell shows the text built from the
-                        ' TimeSpan parts. For 1 day 2 h 3 min 4 s with "dd:hh:mm:ss" the stored
-                        ' value is "02:02:03:04" (day of month, 12-hour clock) and the cell shows
-                        ' "1:02:03:04". A negative duration throws here and ends in "Tag Val
-                        ' Error".
-                        strLabelText = New DateTime(DateDuration.Ticks).ToString(MyControlDataRow("ControlFormat"))
+                        ' The text built from the TimeSpan parts is stored in BatchDuration or
+                        ' LogDateDuration below and shown in the cell. For 1 day 2 h 3 min 4 s
+                        ' with "dd:hh:mm:ss" both are "1:02:03:04".
+                        strLabelText = MyControlDataRow("ControlFormat").ToString.Replace("dd", DateDuration.Days).Replace("hh", DateDuration.Hours.ToString("00")).Replace("mm", DateDuration.Minutes.ToString("00")).Replace("ss", DateDuration.Seconds.ToString("00"))
                     End If
                     If intControlType = 27 Then
                         ReportFormDataTable.Rows(0)("BatchDuration") = strLabelText
@@ -515,7 +517,8 @@ Partial Public Class clsCreateXLReport
                 strLabelText &= IIf(ReportDisplayFormat = "P", "Lot Id", ReportFormDataTable.Rows(0)("LotId") & "")
             End If
         Catch ex As Exception
-            ' Failures that reach here are not logged, and the caller sees only "Tag Val Error".
+            ' Failures that reach here are logged, and the caller sees only "Tag Val Error".
+            WriteErrorLogFile("Tag Val Error:-" & intControlType.ToString & vbCrLf & ex.Message)
             strLabelText = "Tag Val Error"
         End Try
         ' The returned text also stays in strLabelText after the call.
