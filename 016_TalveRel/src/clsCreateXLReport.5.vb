@@ -109,7 +109,7 @@ Partial Public Class clsCreateXLReport
                     ' including CopyToDataTable finding no rows, is recorded and turns the result
                     ' into "Summary Error". Reassigning the parameter does not change the caller's
                     ' table.
-                    TableDataTable = TableDataTable.Select(strColName & " IS NOT NULL AND ISNUMERIC(" & strColName & ")=1").CopyToDataTable()
+                    TableDataTable = TableDataTable.Select(strColName & " IS NOT NULL").CopyToDataTable()
                 Catch exNull As Exception
                     strTempString = exNull.Message.ToString()
                 End Try
@@ -150,17 +150,17 @@ Partial Public Class clsCreateXLReport
                         ElseIf SummaryType = 371 Then
                             strTempString1 = "MKT Error"
                             ' Mean kinetic temperature: each reading in °C is moved to kelvin
-                            ' (+273.15), and exp(-1000/T) is summed here. The steps below take the
+                            ' (+273.15), and exp(-10000/T) is summed here. The steps below take the
                             ' mean of that sum and invert it. Example: if every reading is 25, T
-                            ' is 298.15, the mean is exp(-3.354), -ln gives 3.354, 1000/3.354 is
+                            ' is 298.15, the mean is exp(-33.54), -ln gives 33.54, 10000/33.54 is
                             ' 298.15, and the result is 25 again.
-                            strSummaryValue = TableDataTable.AsEnumerable().Sum(Function(x) Math.Exp(-1000 / (Convert.ToDouble(x(strColName).ToString().Trim()) + 273.15))).ToString()
+                            strSummaryValue = TableDataTable.AsEnumerable().Sum(Function(x) Math.Exp(-10000 / (Convert.ToDouble(x(strColName).ToString().Trim()) + 273.15))).ToString()
                             ' The logarithm needs a positive argument. A sum of zero, as from an
                             ' empty table, gives "0" instead.
                             If CDbl(strSummaryValue) > 0 Then
                                 Try
                                     dblTempValue = -Math.Log(CDbl(strSummaryValue) / TableDataTable.Rows.Count)
-                                    dblTempValue = 1000 / dblTempValue
+                                    dblTempValue = 10000 / dblTempValue
                                     dblTempValue -= 273.15
                                     strSummaryValue = dblTempValue.ToString()
                                 Catch exMKT As Exception
@@ -255,6 +255,7 @@ Partial Public Class clsCreateXLReport
         Dim objFont As Drawing.Font = Nothing
         Try
             objFont = TryCast(objFontConverter.ConvertFromString(strFontDetails), Drawing.Font)
+            If objFont IsNot Nothing Then objFont.Dispose()
             blnResult = True
         Catch ex As Exception
             blnResult = False
