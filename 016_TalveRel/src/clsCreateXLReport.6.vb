@@ -235,14 +235,14 @@ Partial Public Class clsCreateXLReport
                             dataCheckRow = MyTempDataTable.Select("RowNo='" & (i - 2).ToString & "' AND ColumnNo='" & rowInFirstDataRow("ColumnNo").ToString & "'", "ColumnNo").FirstOrDefault
 
                             ' A cell repeats the one two rows above when control type, text,
-                            ' format and TagConfigId all agree. Every '0' character is stripped
+                            ' format and TagConfigId all agree. Leading '0' characters are stripped
                             ' from both ids first, so a blank id and 0 compare equal. Matching
                             ' cells are removed from MyCellDataTable, and so are chart cells that
                             ' do not match.
                             If (dataCheckRow IsNot Nothing AndAlso dataCheckRow.Table.Rows.Count > 0) Then
                                 ' Now Check if the values are equal or not
                                 If (dataCheckRow("ControlType") = rowInFirstDataRow("ControlType") _
-                                 And (dataCheckRow("TagConfigId") & "").ToString.Replace("0", String.Empty) = (rowInFirstDataRow("TagConfigId") & "").ToString.Replace("0", String.Empty) _
+                                 And (dataCheckRow("TagConfigId") & "").ToString.TrimStart("0"c) = (rowInFirstDataRow("TagConfigId") & "").ToString.TrimStart("0"c) _
                                  And dataCheckRow("ControlText") & "" = rowInFirstDataRow("ControlText") & "" _
                                  And dataCheckRow("ControlFormat") & "" = rowInFirstDataRow("ControlFormat") & "") Then
                                     'Remove this row from MyCellDataTable
