@@ -179,7 +179,7 @@ Partial Public Class clsCreateXLReport
 
             For intHeaderIndex As Integer = 0 To objPageHeaderRows.Length - 1
                 For intHeaderRow As Integer = 1 To CInt(objPageHeaderRows(intHeaderIndex).Item("TableRows"))
-                    Worksheet.Cell(intHeaderRow, 0).Value = objPageHeaderRows(intHeaderIndex).Item("TableId")
+                    Worksheet.Cell(intHeaderRow, 1).Value = objPageHeaderRows(intHeaderIndex).Item("TableId")
                 Next
             Next
 
@@ -493,7 +493,7 @@ Partial Public Class clsCreateXLReport
             Worksheet.Cell(intLastRowNumber, 1).Value = clsReports_Tables.Rows(TableIndex).Item("TableTitle").ToString
             Worksheet.Cell(intLastRowNumber, 1).Style.Fill.BackgroundColor = XLColor.FromName(clsReports_Tables.Rows(TableIndex).Item("TitleBgColor").ToString)
 
-            Worksheet.Range(1, 1, 1, MyCellDataTable.Rows.Count).Merge.AddToNamed("Titles").ToString()
+            Worksheet.Range(intLastRowNumber, 1, intLastRowNumber, intTableCols).Merge.AddToNamed("Titles").ToString()
 
             Call CellBorder(Worksheet.Cell(intLastRowNumber, 1), clsReports_Tables.Rows(TableIndex).Item("TitleBorder"))
 
@@ -507,11 +507,12 @@ Partial Public Class clsCreateXLReport
 
             Worksheet.Cell(intLastRowNumber, 1).Style.Font.FontName = font1.FontFamily.Name
             Worksheet.Cell(intLastRowNumber, 1).Style.Font.FontSize = font1.Size
-            Worksheet.Cell(intLastRowNumber, 1).Style.Font.FontColor = XLColor.FromName(strFormulaColor)
+            Worksheet.Cell(intLastRowNumber, 1).Style.Font.FontColor = XLColor.FromName(strTableHeaderColor)
 
-            If font1.Style = FontStyle.Bold Then
+            If (font1.Style And FontStyle.Bold) = FontStyle.Bold Then
                 Worksheet.Cell(intLastRowNumber, 1).Style.Font.Bold = True
-            ElseIf font1.Style = FontStyle.Italic Then
+            End If
+            If (font1.Style And FontStyle.Italic) = FontStyle.Italic Then
                 Worksheet.Cell(intLastRowNumber, 1).Style.Font.Italic = True
             End If
 
@@ -522,10 +523,10 @@ Partial Public Class clsCreateXLReport
         Dim TableCustomFunction As String = ""
 
         Try
-            ' This lookup spans every report's DYT rows, not just this report. With no match,
+            ' This lookup spans the DYT rows of this report only. With no match,
             ' FirstOrDefault returns Nothing and .Item throws, which falls back to an empty
             ' string.
-            TableCustomFunction = Reports_Tables_DT.Select("CustomFunction<>'' and TableType='DYT'").FirstOrDefault.Item("CustomFunction")
+            TableCustomFunction = Reports_Tables_DT.Select("ReportId=" & ReportId & " and CustomFunction<>'' and TableType='DYT'").FirstOrDefault.Item("CustomFunction")
         Catch ex As Exception
             TableCustomFunction = ""
         End Try
@@ -569,20 +570,20 @@ Partial Public Class clsCreateXLReport
                 Continue For
             End Try
 
-            If MyCellDataTable.Rows(i).Item("RowSpan") > 0 Or MyCellDataTable.Rows(i).Item("ColSpan") Then
+            If MyTempDataTable.Rows(i).Item("RowSpan") > 0 Or MyTempDataTable.Rows(i).Item("ColSpan") Then
 
-                Call RowSpanColSpan_Add_Rows(MyCellDataTable.Rows(i))
+                Call RowSpanColSpan_Add_Rows(MyTempDataTable.Rows(i))
 
             Else
 
                 If Not MyRowColSpanDataTable Is Nothing And MyRowColSpanDataTable.Rows.Count > 0 Then
 
-                    If RowSpan_SkipCell(MyCellDataTable.Rows(i), MyControlDataTable.Rows(0)) = True Then
+                    If RowSpan_SkipCell(MyTempDataTable.Rows(i), MyControlDataTable.Rows(0)) = True Then
                         If Not MyTempDataTable.Rows(i).Item("RowNo") = MyTempDataTable.Rows(i - 1).Item("RowNo") Then
                             intLastCellNumber += 1
                         End If
                         Continue For
-                    ElseIf ColSpan_SkipCell(MyCellDataTable.Rows(i), MyControlDataTable.Rows(0)) = True Then
+                    ElseIf ColSpan_SkipCell(MyTempDataTable.Rows(i), MyControlDataTable.Rows(0)) = True Then
                         Continue For
                     End If
 
