@@ -85,7 +85,7 @@ Partial Public Class clsCreateXLReport
 
                 ' CopyToDataTable throws when Select matches no rows. The fallback then looks for
                 ' the control's tag with no unit and no product. If that also fails,
-                ' MyControlTagDataTable keeps whatever it held before.
+                ' MyControlTagDataTable is left empty.
                 Try
                     MyControlTagDataTable = clsReports_Tables_Cells_Controls_Tags.Select(strQuery, String.Empty).CopyToDataTable
                 Catch ex As Exception
@@ -96,6 +96,7 @@ Partial Public Class clsCreateXLReport
                         MyControlTagDataTable =
                              clsReports_Tables_Cells_Controls_Tags.Select(strQuery, String.Empty).CopyToDataTable
                     Catch exx As Exception
+                        MyControlTagDataTable = clsReports_Tables_Cells_Controls_Tags.Clone()
 
                     End Try
 
@@ -171,11 +172,12 @@ Partial Public Class clsCreateXLReport
                                     imageStream.Position = 0
                                     Dim bmp = CType(System.Drawing.Image.FromStream(imageStream), Bitmap)
 
-                                    ' The chart goes one row lower. intLastRowNumber is ByVal, so
-                                    ' this lasts only for this call, but the fill, border and
-                                    ' height at the end then apply to the lower row.
-                                    intLastRowNumber += 1
-                                    Worksheet.AddPicture(bmp).MoveTo(Worksheet.Cell(intLastRowNumber, intTempLastCellNumber)).ScaleHeight(1.5, True).ScaleWidth(1.5, True)
+                                    ' The chart goes one row lower. intLastRowNumber is not
+                                    ' changed, so the fill, border and height at the end apply
+                                    ' to the cell's own row.
+                                    Worksheet.AddPicture(bmp).MoveTo(Worksheet.Cell(intLastRowNumber + 1, intTempLastCellNumber)).ScaleHeight(1.5, True).ScaleWidth(1.5, True)
+                                    bmp.Dispose()
+                                    imageStream.Dispose()
                                 Else
                                     Worksheet.Cell(intLastRowNumber, intTempLastCellNumber).Value = String.Empty
                                 End If
@@ -308,7 +310,7 @@ Partial Public Class clsCreateXLReport
                         ' on "{" gives "A " and "X} B", which become "A " & column X & " B". A
                         ' bracketed column name is tried first, then the plain name. If neither
                         ' exists, "{X}" stays as literal text and the error is logged.
-                        If strLabelRawValue.Contains("}") And (MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.Classic_Methanol_Table_Cell Or MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.Evio_Methanol_Table_Cell Or MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.Methanol_Table_Cell) AndAlso Not MyFormulaDataTable Is Nothing Then
+                        If strLabelRawValue.Contains("}") And (MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.Classic_Methanol_Table_Cell And MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.Evio_Methanol_Table_Cell And MyControlDataTable.Rows(intControlsRowLoop)("ControlType") <> Control_Type.Methanol_Table_Cell) AndAlso Not MyFormulaDataTable Is Nothing Then
                             strFormulaArray = strLabelRawValue.Split(New String() {"{"}, StringSplitOptions.RemoveEmptyEntries) ' Split the formula)
                             strLabelText = String.Empty
                             For Me.intReplaceLoop = 0 To strFormulaArray.Length - 1
@@ -357,11 +359,12 @@ Partial Public Class clsCreateXLReport
                             Worksheet.Range(intLastRowNumber, intTempLastCellNumber, intLastRowNumber, intLastCellNumber).Style.Font.FontName = MyFonts.FontFamily.Name
                             Worksheet.Range(intLastRowNumber, intTempLastCellNumber, intLastRowNumber, intLastCellNumber).Style.Font.FontSize = MyFonts.Size
                             Worksheet.Range(intLastRowNumber, intTempLastCellNumber, intLastRowNumber, intLastCellNumber).Style.Font.FontColor = XLColor.FromName(strFormulaColor)
-                            ' Style is compared for equality, so a font that is both bold and
-                            ' italic matches neither branch.
-                            If MyFonts.Style = System.Drawing.FontStyle.Bold Then
+                            ' Bold and italic are checked separately, so a font that is both
+                            ' bold and italic gets both.
+                            If MyFonts.Bold Then
                                 Worksheet.Range(intLastRowNumber, intTempLastCellNumber, intLastRowNumber, intLastCellNumber).Style.Font.Bold = True
-                            ElseIf MyFonts.Style = System.Drawing.FontStyle.Italic Then
+                            End If
+                            If MyFonts.Italic Then
                                 Worksheet.Range(intLastRowNumber, intTempLastCellNumber, intLastRowNumber, intLastCellNumber).Style.Font.Italic = True
                             End If
 
@@ -374,9 +377,10 @@ Partial Public Class clsCreateXLReport
                             Worksheet.Cell(intLastRowNumber, intTempLastCellNumber).Style.Font.FontName = MyFonts.FontFamily.Name
                             Worksheet.Cell(intLastRowNumber, intTempLastCellNumber).Style.Font.FontSize = MyFonts.Size
                             Worksheet.Cell(intLastRowNumber, intTempLastCellNumber).Style.Font.FontColor = XLColor.FromName(strFormulaColor)
-                            If MyFonts.Style = System.Drawing.FontStyle.Bold Then
+                            If MyFonts.Bold Then
                                 Worksheet.Cell(intLastRowNumber, intTempLastCellNumber).Style.Font.Bold = True
-                            ElseIf MyFonts.Style = System.Drawing.FontStyle.Italic Then
+                            End If
+                            If MyFonts.Italic Then
                                 Worksheet.Cell(intLastRowNumber, intTempLastCellNumber).Style.Font.Italic = True
                             End If
                         End If
