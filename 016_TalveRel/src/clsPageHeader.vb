@@ -170,9 +170,13 @@ Public Class clsPageHeader
                 For forIndex = 0 To MyLeft_Tables.Rows.Count - 1
                     MyLeftFormulaDataTable(forIndex) = objclsCreateReport.TableDataTable(MyLeft_Tables.Rows(forIndex)("TableId"), "Formula")
                     MyLeftTagDataTable(forIndex) = objclsCreateReport.TableDataTable(MyLeft_Tables.Rows(forIndex)("TableId"), MyLeft_Tables.Rows(forIndex)("TableType"))
-                    ' A side table with no cells makes Max return DBNull, whose text cannot
-                    ' convert to Integer. The outer Catch then abandons the rest of the setup.
-                    IndentationLeftRightValue = MyReports_Tables_Cells.Compute("Max(CellWidth)", "TableId=" & MyLeft_Tables.Rows(forIndex)("TableId")).ToString
+                    ' A side table with no cells makes Max return DBNull, which is read as 0,
+                    ' as is a cell table that failed to load.
+                    If MyReports_Tables_Cells IsNot Nothing Then
+                        IndentationLeftRightValue = Val(MyReports_Tables_Cells.Compute("Max(CellWidth)", "TableId=" & MyLeft_Tables.Rows(forIndex)("TableId")).ToString)
+                    Else
+                        IndentationLeftRightValue = 0
+                    End If
                     ' IndentationLeft and IndentationRight only ever grow here, to the widest
                     ' CellWidth among the side tables.
                     If IndentationLeftRightValue > IndentationLeft Then
@@ -188,14 +192,18 @@ Public Class clsPageHeader
                 For forIndex = 0 To MyRight_Tables.Rows.Count - 1
                     MyRightFormulaDataTable(forIndex) = objclsCreateReport.TableDataTable(MyRight_Tables.Rows(forIndex)("TableId"), "Formula")
                     MyRightTagDataTable(forIndex) = objclsCreateReport.TableDataTable(MyRight_Tables.Rows(forIndex)("TableId"), MyRight_Tables.Rows(forIndex)("TableType"))
-                    IndentationLeftRightValue = MyReports_Tables_Cells.Compute("Max(CellWidth)", "TableId=" & MyRight_Tables.Rows(forIndex)("TableId")).ToString
+                    If MyReports_Tables_Cells IsNot Nothing Then
+                        IndentationLeftRightValue = Val(MyReports_Tables_Cells.Compute("Max(CellWidth)", "TableId=" & MyRight_Tables.Rows(forIndex)("TableId")).ToString)
+                    Else
+                        IndentationLeftRightValue = 0
+                    End If
                     If IndentationLeftRightValue > IndentationRight Then
                         IndentationRight = IndentationLeftRightValue
                     End If
                 Next
             End If
         Catch ex As Exception
-
+            WriteErrorLogFile("PAGE HEADER SETUP:- " & ex.Message)
         End Try
         Try
             ' The application folder is tried first, then the web root. Outside a web request
@@ -333,9 +341,9 @@ Public Class clsPageHeader
         tempSummey = 0
         objItextSharp = New clsiTextSharpClass(ReportId, "PF", writer, document, ReportDisplayFormat, objBackgroundWorker, Nothing, PageNoTemplate)
         If MyFooterReports_Tables IsNot Nothing Then
-            ' Footer tables are laid out from the last one upwards. The last table's top
-            ' starts at GetBottom(30) plus its SpacingAfter, and each earlier table starts 5
-            ' points below the running tempSummey. The forIndex = 0 test comes first, so a
+            ' Footer tables are laid out from the last one upwards. The last table's bottom
+            ' starts at GetBottom(30) plus its SpacingAfter, and each earlier table's bottom
+            ' sits its SpacingAfter + 5 above the previous table's top. The forIndex = 0 test comes first, so a
             ' single footer table takes that branch, with tempHt still 0 from above.
             For forIndex = MyFooterReports_Tables.Rows.Count - 1 To 0 Step -1
                 FooterTable = objItextSharp.CreateTable(forIndex, MyFooterTagDataTable(forIndex))
@@ -346,13 +354,13 @@ Public Class clsPageHeader
                     tempHt = tempSummey + 5
                 ElseIf forIndex = MyFooterReports_Tables.Rows.Count - 1 Then
                     ' GetBottom(30) is the page bottom plus 30. With bottom 0, SpacingAfter 5
-                    ' and height 40, the top is 35 and tempSummey is 80, because SpacingAfter
+                    ' and height 40, the top is 75 and tempSummey is 80, because SpacingAfter
                     ' is counted twice.
-                    tempHt = document.PageSize.GetBottom(30) + MyFooterReports_Tables.Rows(forIndex)("SpacingAfter")
-                    tempSummey = tempHt + FooterTable.TotalHeight + MyFooterReports_Tables.Rows(forIndex)("SpacingAfter")
+                    tempHt = document.PageSize.GetBottom(30) + MyFooterReports_Tables.Rows(forIndex)("SpacingAfter") + FooterTable.TotalHeight
+                    tempSummey = tempHt + MyFooterReports_Tables.Rows(forIndex)("SpacingAfter")
                 Else
-                    tempHt = tempSummey - 5
                     tempSummey = tempHt + FooterTable.TotalHeight + MyFooterReports_Tables.Rows(forIndex)("SpacingAfter")
+                    tempHt = tempSummey + 5
 
                 End If
                 FooterTable.TotalWidth = document.PageSize.Width - document.LeftMargin - document.RightMargin
