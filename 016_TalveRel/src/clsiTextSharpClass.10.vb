@@ -53,9 +53,10 @@ Partial Public Class clsiTextSharpClass
 
         ElseIf MyCellDataRow("CellAlignment") = System.Drawing.ContentAlignment.MiddleRight Or MyCellDataRow("CellAlignment") = System.Drawing.ContentAlignment.TopRight Or MyCellDataRow("CellAlignment") = System.Drawing.ContentAlignment.BottomRight Then
 
-            ' The image column gets 20% of the text width as a share of the table. For example,
-            ' 100 * (50 * 0.2) / 261.5 = 3.8, which rounds to 4, giving widths {96, 4}.
-            dblTableWidth = CInt(100 * (dblTextStringWidth * 0.2) / dblTableWidth)
+            ' The image column gets the template width plus the image cell's default padding
+            ' (2 pt a side) as a share of the table, rounded up. For example,
+            ' 100 * (30 + 4) / 261.5 = 13.0, which rounds up to 14, giving widths {86, 14}.
+            dblTableWidth = Math.Ceiling(100 * (TEMPLATEWIDTH + 4) / dblTableWidth)
             LocalTempTable.SetWidths(New Single() {CSng(100 - dblTableWidth), CSng(dblTableWidth)})
 
         End If
