@@ -317,9 +317,9 @@ Partial Public Class clsiTextSharpClass
                     Try
                         ' Series are reached by the row index of MyTempDataTable, so the nth
                         ' row must map to the nth series. Chart series names must be unique,
-                        ' so a repeated Series_Title makes Add throw; that row is then logged
-                        ' and skipped.
-                        .Series.Add(New Series(CStr(MyTempDataTable.Rows(intTemp).Item("Series_Title"))))
+                        ' so a repeated Series_Title gets a generated series name; the legend
+                        ' text still uses the title.
+                        .Series.Add(New Series(If(.Series.IsUniqueName(CStr(MyTempDataTable.Rows(intTemp).Item("Series_Title"))), CStr(MyTempDataTable.Rows(intTemp).Item("Series_Title")), .Series.NextUniqueName())))
                         ' "L" draws thin lines and "B" draws bars. Any other value keeps the
                         ' library's default chart type.
                         If MyControlDataRow.Item("GraphType") = "L" Then
@@ -397,7 +397,12 @@ Partial Public Class clsiTextSharpClass
                 ' drawn on a main axis. Only two-letter codes (P2, P3, S2, S3) get an extra
                 ' axis.
                 For j As Integer = 1 To MyTempDataTable.Rows.Count - 1
-                    If MyTempDataTable.Rows(j).Item("Series_Axsis").ToString.Length > 1 Then
+                    ' Only remapped rows carry Plot_Axis (the table's own column, stored empty, keeps
+                    ' the name and the aliased copy comes back as Plot_Axis1), so an empty one means
+                    ' the configured code.
+                    Dim strPlotAxis As String = MyTempDataTable.Rows(j).Item("Plot_Axis").ToString
+                    If strPlotAxis = String.Empty Then strPlotAxis = MyTempDataTable.Rows(j).Item("Series_Axsis").ToString
+                    If strPlotAxis.Length > 1 Then
                         '*********************************************************************************************;
                         'To validate P2, P3,S2, S3 axis is created or not 
                         '*********************************************************************************************;
@@ -424,7 +429,8 @@ Partial Public Class clsiTextSharpClass
                         '*********************************************************************************************;
                         'To get  P2, P3,S2, S3 axis Minand max value
                         '*********************************************************************************************;
-                        If MyControlDataRow.Item("Axis_Y_P_Limit_Display") = "1" Then
+                        strDisplayYAxisMinMax = "N"
+                        If MyControlDataRow.Item("Axis_Y_" & MyTempDataTable.Rows(j).Item("Series_Axsis").ToString.Substring(0, 1) & "_Limit_Display") = "1" Then
                             strDisplayYAxisMinMax = "Y"
                             dbUpperlimit = MyControlDataRow.Item("Axis_Y_" & MyTempDataTable.Rows(j).Item("Series_Axsis").ToString & "_Upper_Limt").ToString
                             dbLowerLimit = MyControlDataRow.Item("Axis_Y_" & MyTempDataTable.Rows(j).Item("Series_Axsis").ToString & "_Lower_Limt").ToString
