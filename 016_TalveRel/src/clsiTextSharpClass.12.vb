@@ -143,9 +143,9 @@ Partial Public Class clsiTextSharpClass
             For LoopIndex As Integer = 0 To MyTempDataTable.Rows.Count - 1
                 Try
                     ' Each series is later addressed by LoopIndex, so the series count has to
-                    ' match the row index. The chart rejects a duplicate series name, and that
-                    ' error is logged below.
-                    objChart.Series.Add(New Series(MyTempDataTable.Rows(LoopIndex)("Series_Title")))
+                    ' match the row index. Each series gets a name built from LoopIndex, which
+                    ' is always unique, and the title is shown through LegendText.
+                    objChart.Series.Add(New Series("Series" & LoopIndex.ToString))
                     If MyControlDataRow("GraphType") = "L" Then
                         objChart.Series(LoopIndex).ChartType = SeriesChartType.Line
                         objChart.Series(LoopIndex).BorderWidth = 1
@@ -178,6 +178,7 @@ Partial Public Class clsiTextSharpClass
                             dtFirsDateTime = CDate(MyDataTable_1.Rows(LoopIndex)(0))
                             dtLastDateTime = CDate(MyDataTable_1.Rows(MyDataTable_1.Rows.Count - 1)(0))
                             strDateTimeFormat = GetGraphXAxsisDateFromat(dtFirsDateTime, dtLastDateTime)
+                            If MyControlDataRow("ControlFormat").ToString = "" Then objChart.ChartAreas(0).AxisX.LabelStyle.Format = strDateTimeFormat
                             objChart.Series(0).XValueType = GraphChartValueType
                         End If
                         ' End
@@ -254,9 +255,12 @@ Partial Public Class clsiTextSharpClass
             MyGraphImage.ScalePercent(100)
             Return MyGraphImage
         Catch ex As Exception
-            ' Any failure outside the series loop returns Nothing without logging, so callers must
+            ' Any failure outside the series loop is logged and returns Nothing, so callers must
             ' handle a missing image.
+            WriteErrorLogFile("Graph_Create_Line_Chart:-" & ex.Message)
             Return Nothing
+        Finally
+            If objChart IsNot Nothing Then objChart.Dispose()
         End Try
     End Function
 
