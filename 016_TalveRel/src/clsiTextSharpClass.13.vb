@@ -190,8 +190,8 @@ Partial Public Class clsiTextSharpClass
 #Region "Generate Line Chart iTextSharp"
    ''' <summary>
    ''' Variant that binds column 0 directly as X values, with X indexed rather than scaled by time.
-   ''' Axis labels are produced through the FormatNumber handler. Exceptions return Nothing without
-   ''' being logged.
+   ''' Axis labels are produced through the FormatNumber handler. Exceptions are logged and return
+   ''' Nothing.
    ''' </summary>
    Private Function Graph_Create_Line_Chart_RND(ByVal MyControlDataRow As DataRow, ByVal MyCellDataRow As DataRow, ByVal TableDataTable As DataTable) As Image
       Try
@@ -338,6 +338,7 @@ Partial Public Class clsiTextSharpClass
 
          Return MyImage1
       Catch ex As Exception
+         modReportFunctions.WriteErrorLogFile("Graph_Create_Line_Chart_RND: -" & ex.Message)
          Return Nothing
       End Try
    End Function
