@@ -26,9 +26,9 @@ Partial Public Class clsiTextSharpClass
         If e.ElementType = System.Windows.Forms.DataVisualization.Charting.ChartElementType.AxisLabels Then
             Select Case e.Format
                 Case "MyAxisXCustomFormat"
-                    ' Only for labels with this custom format. The value text must parse as HH:mm,
-                    ' otherwise ParseExact throws.
-                    e.LocalizedValue = DateTime.ParseExact(e.Value.ToString, "HH:mm", Nothing).ToString("HH:mm")
+                    ' Only for labels with this custom format. The value is a numeric date value,
+                    ' shown as HH:mm.
+                    e.LocalizedValue = DateTime.FromOADate(e.Value).ToString("HH:mm")
             End Select
         End If
         If e.ElementType = System.Windows.Forms.DataVisualization.Charting.ChartElementType.AxisLabels AndAlso dr.Item("Axis_Y_Label_Format") > 0 Then
@@ -44,8 +44,8 @@ Partial Public Class clsiTextSharpClass
             ' Suffixes apply only above 999. For example, format 6 with value 2500 gives "2.5k",
             ' and format 7 with 3,450,000 gives "3.45M".
             If dr.Item("Axis_Y_Label_Format") > 4 AndAlso e.Value > 999 Then
-                ' Exactly 1,000,000 takes this branch, so format 5 shows it as "1000k".
-                If e.Value <= CInt(1000000) Then
+                ' Exactly 1,000,000 takes the M branch, so format 5 shows it as "1M".
+                If e.Value < CInt(1000000) Then
                     e.LocalizedValue = FormatNumber(e.Value / CInt(1000), intLabelFormat, TriState.UseDefault, TriState.UseDefault, TriState.False) + "k"
                 ElseIf e.Value >= CInt(1000000) Then
                     e.LocalizedValue = FormatNumber(e.Value / CInt(1000000), intLabelFormat, TriState.UseDefault, TriState.UseDefault, TriState.False) + "M"
@@ -213,6 +213,8 @@ Partial Public Class clsiTextSharpClass
             Return img
 
         Catch ex As Exception
+            modReportFunctions.WriteErrorLogFile("Graph_Create_Bar_Chart" & vbCrLf & ex.Message)
+            Graph_Create_Bar_Chart = Nothing
         End Try
 
     End Function
