@@ -51,7 +51,13 @@ Partial Public Class clsiTextSharpClass
                     End If
                     'Logo Right (343)
                 ElseIf MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.RightLogo Then
-                    If imgLogoRight IsNot Nothing Then objPdfCell.AddElement(imgLogoRight)
+                    If imgLogoRight IsNot Nothing Then
+                        If objTable IsNot Nothing Then
+                            objTable.AddCell(imgLogoRight)
+                        Else
+                            objPdfCell.AddElement(imgLogoRight)
+                        End If
+                    End If
                 Else
                     'Company (40)
                     If MyTempDataTable.Rows(A).Item("ControlType") = Control_Type.CompanyName Then
@@ -90,6 +96,7 @@ Partial Public Class clsiTextSharpClass
 
                     If nTable IsNot Nothing Then
                         objPdfCell.AddElement(nTable)
+                        nTable = Nothing
                     Else
                         objParagraph = New iTextSharp.text.Paragraph
                         objParagraph.Add(objPhrase)
