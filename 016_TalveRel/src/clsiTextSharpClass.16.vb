@@ -270,17 +270,17 @@ Partial Public Class clsiTextSharpClass
                     ElseIf SummaryType = 371 Then
                         strTempString1 = "MKT Error"
                         ' Mean kinetic temperature from Celsius readings. Each row adds
-                        ' exp(-1000/(T+273.15)), and the mean of that sum is turned back into
-                        ' degrees. For a constant 25: -ln(mean) = 3.354, 1000/3.354 = 298.15,
-                        ' minus 273 = 25.15.
-                        strValue = TableDataTable.AsEnumerable.Sum(Function(x) Math.Exp(-1000 / (Convert.ToDouble(x.Item(strColName).ToString.Trim) + 273.15))).ToString
+                        ' exp(-10000/(T+273.15)), and the mean of that sum is turned back into
+                        ' degrees. For a constant 25: -ln(mean) = 33.54, 10000/33.54 = 298.15,
+                        ' minus 273.15 = 25.
+                        strValue = TableDataTable.AsEnumerable.Sum(Function(x) Math.Exp(-10000 / (Convert.ToDouble(x.Item(strColName).ToString.Trim) + 273.15))).ToString
                         ' The sum is zero only for an empty table, and that case returns 0 rather
                         ' than taking a log of zero.
                         If strValue > 0 Then
                             Try
                                 dblTempValue = -(Math.Log(strValue / TableDataTable.Rows.Count))
-                                dblTempValue = 1000 / dblTempValue
-                                dblTempValue = dblTempValue - 273
+                                dblTempValue = 10000 / dblTempValue
+                                dblTempValue = dblTempValue - 273.15
                                 strValue = dblTempValue.ToString
                             Catch ex As Exception
                                 strValue = 0
