@@ -66,7 +66,11 @@ Partial Public Class clsiTextSharpClass
             ' records.
             For LoopIndex1 = 1 To 30
                 For CellLoopIndex = MyCellDataTable.Rows.Count / 2 To MyCellDataTable.Rows.Count - 1
-                    MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyCellDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
+                    Try
+                        MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyCellDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
+                    Catch ex As Exception
+                        Continue For
+                    End Try
 
                     If MyCellDataTable.Rows(CellLoopIndex).Item("RowSpan") > 0 Or MyCellDataTable.Rows(CellLoopIndex).Item("ColSpan") Then
                         Call RowSpanColSpan_Add_Rows(MyCellDataTable.Rows(CellLoopIndex))
@@ -223,7 +227,7 @@ Partial Public Class clsiTextSharpClass
                     AlarmEventCellDataTable = clsReports_Tables_Cells.Select("TableId=" & dtAlarmEvent.Rows(LoopIndex2).Item("TableId").ToString, "RowNo, ColumnNo").CopyToDataTable
                     MyTempDataTable = AlarmEventCellDataTable.Select("RowNo=" & 1, "ColumnNo").CopyToDataTable
                 Catch ex As Exception
-
+                    Continue For
                 End Try
                 For CellLoopIndex = 0 To MyTempDataTable.Rows.Count - 1
                     MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
