@@ -109,9 +109,8 @@ Partial Public Class clsiTextSharpClass
                               & " WHERE ControlType = 342 And TableId=" & clsReports_Tables.Rows(TableIndex)("TableId").ToString _
                               & " And RowNo in (" & strTempString & ") And  RTC.ColumnNo Not IN (" & strTempString1 & ") And ControlType =342"
                             MyDataTable_2 = GetSQLiteDataTable(strQuery, strConfigDBName, True, Nothing)
-                            ' If no such cell exists this list stays empty, the "in ()" filter
-                            ' below throws, and the swallowing Catch leaves the cell table
-                            ' unfiltered.
+                            ' If no such cell exists this list stays empty and nothing is
+                            ' deleted for this row.
                             strTempString1 = String.Empty
                             For LoopIndex4 = 0 To MyDataTable_2.Rows.Count - 1
                                 If strTempString1 <> String.Empty Then
@@ -119,12 +118,14 @@ Partial Public Class clsiTextSharpClass
                                 End If
                                 strTempString1 = strTempString1 & MyDataTable_2.Rows(LoopIndex4)("ColumnNo")
                             Next
-                            subDataView = New DataView(MyDataTable_1)
-                            subDataView.RowFilter = "ColumnNo in (" & strTempString1 & ") And RowNo in (" & strTempString & ")"
-                            'Not copy table it ref
-                            For Each item As DataRowView In subDataView
-                                item.Delete()
-                            Next item
+                            If strTempString1 <> String.Empty Then
+                                subDataView = New DataView(MyDataTable_1)
+                                subDataView.RowFilter = "ColumnNo in (" & strTempString1 & ") And RowNo in (" & strTempString & ")"
+                                'Not copy table it ref
+                                For Each item As DataRowView In subDataView
+                                    item.Delete()
+                                Next item
+                            End If
                             ' Commits the deletions so the rows really leave MyDataTable_1 before
                             ' the next tagged row and before the CellId list is built.
                             MyDataTable_1.AcceptChanges()
@@ -337,10 +338,13 @@ Partial Public Class clsiTextSharpClass
                                     ' window.
                                     UpdateProgressBar(LoopIndex3, strEndRowNo, objBackgroundWorker)
                                     For CellLoopIndex = 0 To MyTempDataTable.Rows.Count - 1
-                                        ' No Try here: a cell without a control row throws, the
-                                        ' Catch below logs it, and the rest of the window is
-                                        ' dropped while the table is still written.
-                                        MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex)("CellId")).CopyToDataTable
+                                        ' A cell without a control row is skipped, as in the
+                                        ' other branches.
+                                        Try
+                                            MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex)("CellId")).CopyToDataTable
+                                        Catch ex As Exception
+                                            Continue For
+                                        End Try
                                         If TableDataTable Is Nothing Then
                                             ' This is logged for every cell of every row in the
                                             ' window.
