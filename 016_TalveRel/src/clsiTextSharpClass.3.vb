@@ -104,9 +104,7 @@ Partial Public Class clsiTextSharpClass
                     If strLabelText.ToUpper = "{SUPRESSROW}" Then
                         Try
                             'Code to Add remaining cells
-                            For LoopIndex2 = CellLoopIndex + 1 To MyTempDataTable.Rows.Count - 1
-                                objStdTable.AddCell(" ")
-                            Next
+                            objStdTable.CompleteRow()
                             objStdTable.Rows.RemoveAt(objStdTable.Rows.Count - 1)
                             Exit For
                         Catch
@@ -119,6 +117,7 @@ Partial Public Class clsiTextSharpClass
             Return objStdTable
 
         Catch ex As Exception
+            WriteErrorLogFile("StandardTable" + vbNewLine + ex.Message)
 
         Finally
             If Not IsNothing(MyRowColSpanDataTable) Then
@@ -206,7 +205,11 @@ Partial Public Class clsiTextSharpClass
             ' rows.
             For LoopIndex1 = 1 To 30
                 For CellLoopIndex = NoOfRows To MyCellDataTable.Rows.Count - 1
-                    MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyCellDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
+                    Try
+                        MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyCellDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
+                    Catch ex As Exception
+                        Continue For
+                    End Try
 
                     If MyCellDataTable.Rows(CellLoopIndex).Item("RowSpan") > 0 Or MyCellDataTable.Rows(CellLoopIndex).Item("ColSpan") Then
                         RowSpanColSpan_Add_Rows(MyCellDataTable.Rows(CellLoopIndex))
@@ -298,12 +301,12 @@ Partial Public Class clsiTextSharpClass
                                 End If
                             End If
 
-                            objDataTable.AddCell(StdardTableCell(MyTempDataTable.Rows(CellLoopIndex), TableDataTable(LoopIndex1), TableDataTable, LoopIndex1))
+                            objDataTable.AddCell(StdardTableCell(MyTempDataTable.Rows(CellLoopIndex), TableDataTable.Rows(LoopIndex1), TableDataTable, LoopIndex1))
 
                             ' Exit For skips the remaining template cells of this record. Its MKT
                             ' row has already been added, so it keeps only the columns processed
                             ' so far.
-                            If strLabelText.ToUpper = "{SUPRESSROW}" Then
+                            If strLabelText IsNot Nothing AndAlso strLabelText.ToUpper = "{SUPRESSROW}" Then
                                 Try
                                     'Code to Add remaining cells
                                     For LoopIndex2 = CellLoopIndex + 1 To MyTempDataTable.Rows.Count - 1
