@@ -26,6 +26,7 @@ Partial Public Class clsiTextSharpClass
 
                 Try
                     'Get all the hidden Tags associated with the current control  
+                    MyControlTagDataTable = Nothing
                     strQuery = "ControlId=" & MyControlDataTable.Rows(ControlLoopIndex)("ControlId")
 
                     ' Sub_UnitId takes priority over UnitId. Appending "" turns DBNull into an
@@ -53,25 +54,26 @@ Partial Public Class clsiTextSharpClass
                     If MyControlDataTable.Rows(ControlLoopIndex)("ControlType") = Control_Type.Summary_MKT Then
                         strLabelText = "MKT Value"
                     Else
+                        Dim objMKTRows As System.Data.DataTable = MyMKTDataTable
                         strColName = GetDataTableColumnName(MyControlTagDataTable.Rows(0), MyMKTDataTable, "S", "")
                         If strColName <> String.Empty Then
                             Try
-                                ' This replaces the shared MKT table, so later controls read the
-                                ' filtered rows. If no row matches, CopyToDataTable throws and the
+                                ' This filters a copy for the current control only. If no row
+                                ' matches, CopyToDataTable throws and the
                                 ' table is left unfiltered.
-                                MyMKTDataTable = MyMKTDataTable.Select(strColName & " Is Not NULL").CopyToDataTable
+                                objMKTRows = MyMKTDataTable.Select(strColName & " Is Not NULL").CopyToDataTable
                             Catch ex As Exception
 
                             End Try
                         End If
 
                         strColName = GetDataTableColumnName(MyControlTagDataTable.Rows(0), MyMKTDataTable, "E", "")
-                        dblTempValue = MyMKTDataTable.AsEnumerable.Sum(Function(x) Convert.ToDouble(x(strColName).ToString.Trim)).ToString
+                        dblTempValue = objMKTRows.AsEnumerable.Sum(Function(x) Convert.ToDouble(x(strColName).ToString.Trim)).ToString
                         ' A log of zero or a negative number has no real value, so a sum that is
                         ' not positive shows "0" instead.
                         If dblTempValue > 0 Then
                             'Compute Mean Kinectic Temperature by calculating inverse average log
-                            dblTempValue = -Math.Log(dblTempValue / MyMKTDataTable.Rows.Count)
+                            dblTempValue = -Math.Log(dblTempValue / objMKTRows.Rows.Count)
                             'Compute Mean Kinectic Temperature in Kelvin
                             dblTempValue = 1000 / dblTempValue
                             'Compute Mean Kinectic Temperature in Celcius
@@ -96,7 +98,11 @@ Partial Public Class clsiTextSharpClass
                 End Try
 
                 'Add Font
-                objPhrase = New Phrase(strLabelText, GetPdfFonts(MyControlTagDataTable.Rows(0)("ControlFonts"), MyControlTagDataTable.Rows(0)("ControlColor")))
+                If MyControlTagDataTable Is Nothing Then
+                    objPhrase = New Phrase(strLabelText)
+                Else
+                    objPhrase = New Phrase(strLabelText, GetPdfFonts(MyControlTagDataTable.Rows(0)("ControlFonts"), MyControlTagDataTable.Rows(0)("ControlColor")))
+                End If
 
                 'Add Paragraph Alignment
                 objParagraph = New Paragraph
