@@ -97,7 +97,7 @@ Partial Public Class clsiTextSharpClass
                 If clsReports_Tables.Rows(TableIndex).Item("SummarySectionDisplay") = "B" Or clsReports_Tables.Rows(TableIndex).Item("SummarySectionDisplay") = "BS" Then
                     'We start with getting the number of rows in DataTable created in the SummaryTableSection
                     'Now we need the Cell and Control entries which are pass this number of rows
-                    MyTempDataTable = MyCellDataTable.Select("RowNo=" & objDataTable.HeaderRows - 1, "ColumnNo").CopyToDataTable
+                    MyTempDataTable = MyCellDataTable.Select("RowNo=" & CInt(MyCellDataTable.Rows(MyCellDataTable.Rows.Count - 1).Item("RowNo") - clsReports_Tables.Rows(TableIndex).Item("SummaryTableRows")), "ColumnNo").CopyToDataTable
                 Else
                     MyTempDataTable = MyCellDataTable.Select("RowNo>" & clsReports_Tables.Rows(TableIndex).Item("SummaryTableRows"), "ColumnNo").CopyToDataTable
                 End If
@@ -129,7 +129,7 @@ Partial Public Class clsiTextSharpClass
         If ReportDisplayFormat = "R" Then
             'ReportLoop
             Try
-                If TableDataTable Is Nothing OrElse TableDataTable.Rows.Count = 0 Then
+                If TableDataTable Is Nothing Then
                     WriteErrorLogFile("No Records For: - " & Reports_Tables_DT.Rows(TableIndex).Item("TableId"))
                     'For the first loop we not work with the Table data just the cell data
                     For LoopIndex1 = 1 To 1
@@ -279,7 +279,7 @@ Partial Public Class clsiTextSharpClass
                 objDataTable.AddCell(StdardTableCell(MyTempDataTable.Rows(CellLoopIndex), Nothing, Nothing, 0))
             Else
                 'Header has data row 1 set to index 0 for the datatable 
-                objDataTable.AddCell(StdardTableCell(MyTempDataTable.Rows(CellLoopIndex), TableDataTable(LoopIndex1), TableDataTable, 0))
+                objDataTable.AddCell(StdardTableCell(MyTempDataTable.Rows(CellLoopIndex), TableDataTable(0), TableDataTable, 0))
             End If
         Next
     End Sub
