@@ -64,11 +64,11 @@ Partial Public Class clsiTextSharpClass
                             End If
                         End If
                         If MyControlDataTable.Rows(ControlLoopIndex)("ControlType") = Control_Type.DatesTable And ReportDisplayFormat = "P" Then
-                            MyControlTagDataRow = clsReports_Tables_Cells_Controls_Tags.Select(strQuery, String.Empty).First.ItemArray
+                            MyControlTagDataRow = clsReports_Tables_Cells_Controls_Tags.Select(strQuery, String.Empty).Take(1).ToArray
                         Else
                             MyControlTagDataRow = clsReports_Tables_Cells_Controls_Tags.Select(strQuery, String.Empty)
                         End If
-                        If MyControlTagDataRow.Length > 0 Then MyControlTagDataTable = MyControlTagDataRow.CopyToDataTable
+                        If MyControlTagDataRow.Length > 0 Then MyControlTagDataTable = MyControlTagDataRow.CopyToDataTable Else Throw New InvalidOperationException("No control tag")
                     End If
                 Catch ex As Exception
                     ' A failed lookup ends the whole cell here, so later controls of this cell are
@@ -102,9 +102,9 @@ Partial Public Class clsiTextSharpClass
                         strTempString = strTempString & " AND ProductId='" & ReportFormDataTable.Rows(0)("ProductId") & "'"
                     End If
                     If MyDataTable_5 IsNot Nothing Then MyDataTable_5 = Nothing
-                    ' CopyToDataTable throws when Select returns no rows. The catch below then
-                    ' assumes a single visible control.
-                    MyDataTable_5 = clsReports_Tables_Cells_Controls_Tags.Select(strQuery & strTempString).CopyToDataTable
+                    ' CopyToDataTable throws when Select returns no rows, so it is called here
+                    ' only when rows exist and the generic tags are tried otherwise.
+                    If clsReports_Tables_Cells_Controls_Tags.Select(strQuery & strTempString).Length > 0 Then MyDataTable_5 = clsReports_Tables_Cells_Controls_Tags.Select(strQuery & strTempString).CopyToDataTable
                     If MyDataTable_5 IsNot Nothing AndAlso MyDataTable_5.Rows.Count > 0 Then
                         intVisibleControl = (From r In MyDataTable_5 Select r.Field(Of Int64)("ControlId")).Distinct().Count
                     End If
@@ -332,6 +332,7 @@ Partial Public Class clsiTextSharpClass
             ' With one visible control the content is already in objPdfCell, so the inner table is
             ' left out.
             If MyControlDataTable.Rows.Count > 1 AndAlso intVisibleControl > 1 Then
+                TempPdfTable.CompleteRow()
                 objPdfCell.AddElement(TempPdfTable)
             End If
             objPdfCell = CellAlignment(objPdfCell, MyCellDataRow("CellAlignment"))
