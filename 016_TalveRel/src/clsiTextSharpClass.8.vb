@@ -157,6 +157,8 @@ Partial Public Class clsiTextSharpClass
                                 End If
                             End If
                         Catch ex As Exception
+                            WriteErrorLogFile("ExecuteFormula OPCGOOD TagValue:-" & strValue & vbCrLf & ex.Message)
+                            Continue For
                         End Try
                     End If
                 End If
