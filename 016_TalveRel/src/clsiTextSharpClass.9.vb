@@ -58,9 +58,9 @@ Partial Public Class clsiTextSharpClass
             ElseIf intControlType = 402 Then
                 strLabelText &= IIf(ReportDisplayFormat = "P", "Unit_Desc", ReportFormDataTable.Rows(0).Item("Unit_Desc") & "")
             ElseIf intControlType = 368 Then
-                strLabelText &= IIf(ReportDisplayFormat = "P", "Unit_Name", ReportFormDataTable.Rows(0).Item("Sub_Unit_Name") & "")
+                strLabelText &= IIf(ReportDisplayFormat = "P", "Sub_Unit_Name", ReportFormDataTable.Rows(0).Item("Sub_Unit_Name") & "")
             ElseIf intControlType = 369 Then
-                strLabelText &= IIf(ReportDisplayFormat = "P", "Unit_Code", ReportFormDataTable.Rows(0).Item("Sub_Unit_Code") & "")
+                strLabelText &= IIf(ReportDisplayFormat = "P", "Sub_Unit_Code", ReportFormDataTable.Rows(0).Item("Sub_Unit_Code") & "")
             ElseIf intControlType = 370 Then
                 strLabelText &= IIf(ReportDisplayFormat = "P", "Sub_Unit_Desc", ReportFormDataTable.Rows(0).Item("Sub_Unit_Desc") & "")
 
@@ -155,6 +155,7 @@ Partial Public Class clsiTextSharpClass
                                 End If
 
                             ElseIf TableDataTableRow.Table.Columns.Contains("Value") Then
+                                strColName = "Value"
                                 If Not IsDBNull(TableDataTableRow.Item("Value")) Then
                                     strLabelText = TableDataTableRow.Item("Value")
                                 Else
@@ -274,7 +275,7 @@ Partial Public Class clsiTextSharpClass
                     Catch ex As Exception
                         WriteErrorLogFile("Graph_Create_Bar_Chart(0)" + vbCrLf + ex.Message)
                         strLabelText = "Tag Val Error"
-                        Exit Function
+                        Return strLabelText
                     End Try
                 End If
 
