@@ -389,9 +389,9 @@ Partial Public Class clsiTextSharpClass
                 ' the title row when a title exists.
                 objTable.HeaderRows = 1
 
-                ' The column count comes from every cell loaded for the report, not only this
-                ' table's cells, and both the width array and the cell loop depend on it.
-                MyTempDataTable = clsReports_Tables_Cells.DefaultView.ToTable(True, "ColumnNo")
+                ' The column count comes from this table's cells, and both the width array and
+                ' the cell loop depend on it.
+                MyTempDataTable = MyCellDataTable.DefaultView.ToTable(True, "ColumnNo")
                 ReDim dblTableWidth(MyTempDataTable.Rows.Count - 1 + PivotCount)
                 dblTotalWidth = 0
 
@@ -437,10 +437,13 @@ Partial Public Class clsiTextSharpClass
                             For LoopIndex2 = 0 To PivotCount
                                 ' Every table row reads the same data rows, lngRecordLoop through
                                 ' lngRecordLoop + PivotCount, so all rows of a block show the same
-                                ' dates. On the last block fewer rows may remain; the index past
-                                ' the end throws, the Catch ends this cell, and the remaining date
-                                ' columns of that row get no cell.
-                                objTable.AddCell(StdardTableCell(MyDataTable_1.Rows(0), TableDataTable.Rows(lngRecordLoop + LoopIndex2), Nothing, 0))
+                                ' dates. On the last block fewer rows may remain, and the date
+                                ' columns past the end get an empty cell.
+                                If lngRecordLoop + LoopIndex2 < TableDataTable.Rows.Count Then
+                                    objTable.AddCell(StdardTableCell(MyDataTable_1.Rows(0), TableDataTable.Rows(lngRecordLoop + LoopIndex2), Nothing, 0))
+                                Else
+                                    objTable.AddCell(String.Empty)
+                                End If
                             Next
                         Else
                             ' Only the last column is bound to data rows, and the other columns
