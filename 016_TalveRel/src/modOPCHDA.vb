@@ -3,6 +3,7 @@ Imports OpcCom
 Imports Opc.Hda
 Imports System.Windows.Forms
 Imports System.Data
+Imports System.Collections.Generic
 Imports DalviTor_2_2_Functions.modGeneralFunctions
 
 
@@ -114,6 +115,7 @@ Public Module modOPCHDA
 
             'if contains error tag then return nothing
             If Not IsNothing(strErrorTag(0)) Then
+                ReleaseAllItems()
                 Return Nothing
             End If
 
@@ -151,6 +153,10 @@ Public Module modOPCHDA
                 Dim iCount As Integer = 0
                 Dim intCount As Integer = 0
                 For Each valvalues As Opc.Hda.ItemValueCollection In results
+
+                    If iCount = 0 Then
+                        ReDim strTimeData(valvalues.Count)
+                    End If
 
                     'Access values
                     For Each value As Opc.Hda.ItemValue In valvalues
@@ -190,9 +196,24 @@ Public Module modOPCHDA
 
         Catch ex As Exception
             strErrorMessage = ex.Message & vbNewLine & vbNewLine & " SYSTEM BUSY PLEASE TRY AFTER 5 MINS"
+            ReleaseAllItems()
         End Try
 
     End Function
+
+    Private Sub ReleaseAllItems()
+        Try
+            Dim lst As New List(Of Opc.ItemIdentifier)
+            For Each itm As Opc.ItemIdentifier In HDA_WinCCOPCServer.Items
+                lst.Add(itm)
+            Next
+            If lst.Count > 0 Then
+                HDA_WinCCOPCServer.ReleaseItems(lst.ToArray())
+            End If
+        Catch ex As Exception
+
+        End Try
+    End Sub
 
     Public Sub DisconnectServer()
         ' Any error is ignored, including when no server was ever created.
