@@ -66,7 +66,7 @@ Public Module modReportFunctions
                 Directory.CreateDirectory(FolderPath)
             End If
 
-            modDeclaration.pdfPath = FolderPath & Format("{0}.pdf", dtDate.ToString("yyyyMMdd") & "_" & dtDate.ToString("HHmmss")) & ".pdf"
+            modDeclaration.pdfPath = FolderPath & String.Format("{0}.pdf", dtDate.ToString("yyyyMMdd") & "_" & dtDate.ToString("HHmmss"))
 
             For Each sFileName As String In Directory.GetFiles(FolderPath, "*.*", System.IO.SearchOption.TopDirectoryOnly)
                 If Reports_DT.Rows(0)("ReportType") = "BH" Then
@@ -227,7 +227,7 @@ Public Module modReportFunctions
             pdfFont = FontFactory.GetFont(objFont.FontFamily.Name, objFont.Size, objFont.Style, New BaseColor(FontColor.R, FontColor.G, FontColor.B))
 
         Catch ex As Exception
-
+            pdfFont = FontFactory.GetFont("Arial", 9.75F)
         End Try
 
         Return pdfFont
@@ -252,6 +252,7 @@ Public Module modReportFunctions
             End If
 
             objbrush = New System.Drawing.SolidBrush(System.Drawing.Color.Black)
+            objbrush.Dispose()
 
             GetFonts = objFont
 
@@ -270,7 +271,7 @@ Public Module modReportFunctions
 
         Try
             objFont = TryCast(cvt.ConvertFromString(strFontDetails), System.Drawing.Font)
-
+            If objFont IsNot Nothing Then objFont.Dispose()
             CheckFonts = True
         Catch ex As Exception
             CheckFonts = False
@@ -357,6 +358,8 @@ Public Module modReportFunctions
             If Not MyDataTable_2 Is Nothing Then MyDataTable_2.Dispose()
 
         Catch ex As Exception
+            WriteErrorLogFile("CreateTable" & vbCrLf & ex.Message)
+            Throw
         End Try
 
         Return objPdfTable
@@ -442,6 +445,7 @@ Public Module modReportFunctions
 
                     If Not objHorizontalTable Is Nothing Then
                         objPdfCell.AddElement(objHorizontalTable)
+                        objHorizontalTable = Nothing
                     Else
 
                         objParagraph = New Paragraph
@@ -847,7 +851,7 @@ Public Module modReportFunctions
         Dim strTempTime As String
 
         If IsDBNull(strValue) Then
-            FormatDateTime = "NUll"
+            Return "NUll"
         End If
 
         FormatDateTime = TranslateDateTime(strValue)
@@ -858,7 +862,7 @@ Public Module modReportFunctions
         If strSplit.Length > 3 Then
             strType = "DTT"
         Else
-            If InStr(strSplit(0), "DD") Or InStr(strSplit(0), "dd") Then
+            If InStr(strSplit(0), "DD") Or InStr(strSplit(0), "dd") Or InStr(strSplit(0), "M") Or InStr(strSplit(0), "y") Or InStr(strSplit(0), "Y") Then
                 strType = "DT"
             Else
                 strType = "TT"
@@ -956,7 +960,8 @@ Public Module modReportFunctions
             Dim query = From row In dataTable Let autoComplete = row.Field(Of Date)(columnIndex) Select autoComplete
             Return query.ToArray
         Catch ex As Exception
-
+            WriteErrorLogFile("ColumnToDateTimeArray" & vbCrLf & ex.Message)
+            Throw
         End Try
 
     End Function
@@ -1103,6 +1108,10 @@ Public Module modReportFunctions
         ' Loop for entire math string
         For i As Integer = 0 To mathText.Length - 1
             Dim s As String = mathText.Substring(i, 1)
+            If mathText.Substring(i).StartsWith("sqrt") Then
+                s = "sqrt"
+                i += 3
+            End If
             If s.Equals("(") Then
                 'Ignore
             ElseIf s.Equals("+") Then
@@ -1137,7 +1146,12 @@ Public Module modReportFunctions
                 End While
             Else
                 If IsNumeric(s) Then
-                    values.Push(Double.Parse(s))
+                    Dim j As Integer = i
+                    While j + 1 < mathText.Length AndAlso (Char.IsDigit(mathText(j + 1)) OrElse mathText(j + 1) = "."c)
+                        j += 1
+                    End While
+                    values.Push(Double.Parse(mathText.Substring(i, j - i + 1), CultureInfo.InvariantCulture))
+                    i = j
                 End If
             End If
         Next
