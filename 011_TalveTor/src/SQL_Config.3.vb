@@ -84,8 +84,8 @@ Partial Public Class SQL_Config
         Try
             cmbSQLServer.Items.Clear()
             For Each drServer As DataRow In GetSQLDataSources().Rows
-                If drServer("InstanceName").ToString = drServer("ServerName").ToString Then
-                    cmbSQLServer.Items.Add(drServer("InstanceName"))
+                If drServer("InstanceName").ToString = String.Empty OrElse drServer("InstanceName").ToString = drServer("ServerName").ToString Then
+                    cmbSQLServer.Items.Add(drServer("ServerName"))
                 Else
                     cmbSQLServer.Items.Add(drServer("ServerName") & "\" & drServer("InstanceName"))
                 End If
