@@ -38,8 +38,7 @@ Partial Public Class Tag_Import
 				End If
 
 				If MyTempDataTable IsNot Nothing Then MyTempDataTable.Dispose()
-				MyExcelDataTable.Rows(i)(8) = Validate_Number_Column(MyExcelDataTable.Rows(i)(8).ToString.Trim, "Tag Resolution", i, 0)
-				If MyExcelDataTable.Rows(i)(8).ToString = "-1" Then
+				If Not Validate_Number_Column(MyExcelDataTable.Rows(i)(8).ToString.Trim, "Tag Resolution", i, 0) Then
 					Continue For
 				End If
 
