@@ -184,10 +184,8 @@ Partial Public Class uc_Graph
                 rowindex = dtGraphTags.Rows.Count - 1
                 dtGraphTags.Rows(rowindex)("GraphTagId") = 0
             Else
-                ' Editing uses the grid's current row index as the table row index, so grid rows
-                ' must stay in the same order as dtGraphTags rows (no sorting or filtering of the
-                ' grid).
-                rowindex = grdGraphReportsTags.CurrentRow.Index
+                ' Editing writes to the dtGraphTags row bound to the grid's current row, whatever the sort.
+                rowindex = dtGraphTags.Rows.IndexOf(CType(grdGraphReportsTags.CurrentRow.DataBoundItem, DataRowView).Row)
             End If
             dtGraphTags.Rows(rowindex)("TagConfigId") = cmbTag.SelectedValue
             dtGraphTags.Rows(rowindex)("ValueName") = cmbTag.Text
