@@ -53,9 +53,9 @@ Partial Public Class clsCreateXLReport
             ElseIf intControlType = 402 Then
                 strLabelText &= IIf(ReportDisplayFormat = "P", "Unit_Desc", ReportFormDataTable.Rows(0)("Unit_Desc") & "")
             ElseIf intControlType = 368 Then
-                strLabelText &= IIf(ReportDisplayFormat = "P", "Unit_Name", ReportFormDataTable.Rows(0)("Sub_Unit_Name") & "")
+                strLabelText &= IIf(ReportDisplayFormat = "P", "Sub_Unit_Name", ReportFormDataTable.Rows(0)("Sub_Unit_Name") & "")
             ElseIf intControlType = 369 Then
-                strLabelText &= IIf(ReportDisplayFormat = "P", "Unit_Code", ReportFormDataTable.Rows(0)("Sub_Unit_Code") & "")
+                strLabelText &= IIf(ReportDisplayFormat = "P", "Sub_Unit_Code", ReportFormDataTable.Rows(0)("Sub_Unit_Code") & "")
             ElseIf intControlType = 370 Then
                 strLabelText &= IIf(ReportDisplayFormat = "P", "Sub_Unit_Desc", ReportFormDataTable.Rows(0)("Sub_Unit_Desc") & "")
             ElseIf intControlType = 301 Then
