@@ -637,7 +637,11 @@ Partial Public Class clsCreateXLReport
                     For LoopIndex2 As Integer = 0 To (MyTempDataTable.Rows.Count - 1)
 
                         'Control DataTable
-                        MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(LoopIndex2).Item("CellId")).CopyToDataTable
+                        Try
+                            MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(LoopIndex2).Item("CellId")).CopyToDataTable
+                        Catch ex As Exception
+                            Continue For
+                        End Try
 
                         Call modReportFunctions.UpdateProgressBar(LoopIndex2, MyTempDataTable.Rows.Count, objBackgroundWorker)
                         ' Each cell receives the record at LoopIndex1, plus the whole table and

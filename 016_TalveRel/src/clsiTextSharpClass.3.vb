@@ -238,7 +238,11 @@ Partial Public Class clsiTextSharpClass
                     WriteErrorLogFile("No Records for- " & Reports_Tables_DT.Rows(TableIndex).Item("TableId"))
                     For LoopIndex1 = 1 To 1
                         For CellLoopIndex = NoOfRows To MyCellDataTable.Rows.Count - 1
-                            MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyCellDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
+                            Try
+                                MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyCellDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
+                            Catch ex As Exception
+                                Continue For
+                            End Try
 
                             If MyCellDataTable.Rows(CellLoopIndex).Item("RowSpan") > 0 Or MyCellDataTable.Rows(CellLoopIndex).Item("ColSpan") Then
                                 RowSpanColSpan_Add_Rows(MyCellDataTable.Rows(CellLoopIndex))
@@ -287,7 +291,11 @@ Partial Public Class clsiTextSharpClass
                         LastColumn = MyTempDataTable.Rows.Count - 1
 
                         For CellLoopIndex = 0 To CInt(LastColumn)
-                            MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
+                            Try
+                                MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
+                            Catch ex As Exception
+                                Continue For
+                            End Try
 
                             If MyTempDataTable.Rows(CellLoopIndex).Item("RowSpan") > 0 Or MyTempDataTable.Rows(CellLoopIndex).Item("ColSpan") Then
                                 RowSpanColSpan_Add_Rows(MyTempDataTable.Rows(CellLoopIndex))

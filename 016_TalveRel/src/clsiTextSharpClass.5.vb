@@ -104,7 +104,11 @@ Partial Public Class clsiTextSharpClass
 
                 'Update the first row of the datatable with the row span and col span information
                 For CellLoopIndex = 0 To MyTempDataTable.Rows.Count - 1
-                    MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
+                    Try
+                        MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable
+                    Catch ex As Exception
+                        Continue For
+                    End Try
                     If MyTempDataTable.Rows(CellLoopIndex).Item("RowSpan") > 0 Or MyTempDataTable.Rows(CellLoopIndex).Item("ColSpan") Then
                         RowSpanColSpan_Add_Rows(MyTempDataTable.Rows(CellLoopIndex))
                     ElseIf Not MyRowColSpanDataTable Is Nothing And MyRowColSpanDataTable.Rows.Count > 0 Then
@@ -145,7 +149,11 @@ Partial Public Class clsiTextSharpClass
                             'Update the first row of the datatable with the row span and col span information
                             'RowSpanColSpan
                             For CellLoopIndex = 0 To MyTempDataTable.Rows.Count - 1
-                                MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable()
+                                Try
+                                    MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable()
+                                Catch ex As Exception
+                                    Continue For
+                                End Try
 
                                 If MyTempDataTable.Rows(CellLoopIndex).Item("RowSpan") > 0 Or MyTempDataTable.Rows(CellLoopIndex).Item("ColSpan") Then
                                     RowSpanColSpan_Add_Rows(MyTempDataTable.Rows(CellLoopIndex))
@@ -188,7 +196,11 @@ Partial Public Class clsiTextSharpClass
                             'Update the first row of the datatable with the row span and col span information
                             'RowSpanColSpan
                             For CellLoopIndex = 0 To MyTempDataTable.Rows.Count - 1
-                                MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable()
+                                Try
+                                    MyControlDataTable = clsReports_Tables_Cells_Controls.Select("CellId=" & MyTempDataTable.Rows(CellLoopIndex).Item("CellId")).CopyToDataTable()
+                                Catch ex As Exception
+                                    Continue For
+                                End Try
 
                                 If MyTempDataTable.Rows(CellLoopIndex).Item("RowSpan") > 0 Or MyTempDataTable.Rows(CellLoopIndex).Item("ColSpan") Then
                                     RowSpanColSpan_Add_Rows(MyTempDataTable.Rows(CellLoopIndex))
