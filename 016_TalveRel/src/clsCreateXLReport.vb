@@ -651,7 +651,7 @@ Partial Public Class clsCreateXLReport
                         ' After a cell sets strLabelText to {SUPRESSROW} (any case), the last used
                         ' sheet row is deleted and the record's remaining cells are skipped. If
                         ' the delete throws, the rest of the cells are still written.
-                        If strLabelText.ToUpper = "{SUPRESSROW}" Then
+                        If strLabelText IsNot Nothing AndAlso strLabelText.ToUpper = "{SUPRESSROW}" Then
                             Try
                                 Worksheet.Rows(GetLastRowOfSheet(Worksheet)).Delete()
                                 Exit For

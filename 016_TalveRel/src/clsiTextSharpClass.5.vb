@@ -220,7 +220,7 @@ Partial Public Class clsiTextSharpClass
                                 ' blank cells so the row completes, then that completed row is
                                 ' removed. For example, with 5 layout cells and the flag at index
                                 ' 1, 3 blanks are added. Any error during removal is ignored.
-                                If strLabelText.ToUpper = "{SUPRESSROW}" Then
+                                If strLabelText IsNot Nothing AndAlso strLabelText.ToUpper = "{SUPRESSROW}" Then
                                     Try
                                         For LoopIndex2 = CellLoopIndex + 1 To MyTempDataTable.Rows.Count - 1
                                             objDataTable.AddCell(" ")
