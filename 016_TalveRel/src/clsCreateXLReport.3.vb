@@ -304,7 +304,10 @@ Partial Public Class clsCreateXLReport
                 End If
 
                 For LoopIndex As Integer = 1 To MyTempDataTable.Rows.Count - 1
-                    If MyTempDataTable.Rows(LoopIndex)("Series_Axsis").ToString.Length > 1 Then
+                    ' Only remapped rows carry Plot_Axis, so an empty one means the configured code.
+                    Dim strPlotAxis As String = MyTempDataTable.Rows(LoopIndex)("Plot_Axis").ToString
+                    If strPlotAxis = String.Empty Then strPlotAxis = MyTempDataTable.Rows(LoopIndex)("Series_Axsis").ToString
+                    If strPlotAxis.Length > 1 Then
                         If strLabel <> String.Empty Then
                             If strLabel.Contains(MyTempDataTable.Rows(LoopIndex)("Series_Axsis").ToString) Then
                                 Continue For
@@ -320,10 +323,11 @@ Partial Public Class clsCreateXLReport
                             strLabel = strLabel & "," & MyTempDataTable.Rows(LoopIndex)("Series_Axsis").ToString
 
                         End If
-                        ' Whether limits show on every extra axis depends on the primary axis
-                        ' flag. The limit columns are looked up by the extra axis name, for
-                        ' example Axis_Y_P3_Upper_Limt.
-                        If MyControlDataRow("Axis_Y_P_Limit_Display") = "1" Then
+                        ' Whether limits show on an extra axis depends on the flag of its primary
+                        ' or secondary side. The limit columns are looked up by the extra axis
+                        ' name, for example Axis_Y_P3_Upper_Limt.
+                        strLimitDisplay = "N"
+                        If MyControlDataRow("Axis_Y_" & MyTempDataTable.Rows(LoopIndex)("Series_Axsis").ToString.Substring(0, 1) & "_Limit_Display") = "1" Then
                             strLimitDisplay = "Y"
                             dblUpperLimit = MyControlDataRow("Axis_Y_" & MyTempDataTable.Rows(LoopIndex)("Series_Axsis").ToString & "_Upper_Limt").ToString
                             dblLowerLimit = MyControlDataRow("Axis_Y_" & MyTempDataTable.Rows(LoopIndex)("Series_Axsis").ToString & "_Lower_Limt").ToString
