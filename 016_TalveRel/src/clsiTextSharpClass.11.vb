@@ -158,8 +158,8 @@ Partial Public Class clsiTextSharpClass
                 If strTempString1 <> String.Empty Then strQuery = strQuery & " AND GraphTagId IN (" & strTempString1 & ")"
             End If
             ' Sorting on the axis code puts P before P2, P3 and S. Row 0 therefore holds the
-            ' lowest code, and the axis limit and title choices below read Rows(0) on that
-            ' basis.
+            ' lowest code, and the primary axis limit and title choices below read Rows(0) on
+            ' that basis, while the secondary ones search for S2 or S3 rows.
             strQuery = strQuery & " ORDER BY Series_Axsis"
 
             MyTempDataTable = modSQLite.GetSQLiteDataTable(strQuery, strConfigDBName, True, Nothing)
@@ -245,10 +245,10 @@ Partial Public Class clsiTextSharpClass
                 If MyControlDataRow.Item("Axis_Y_S_Limit_Display") = "1" Then
                     ' Same choice for the right axis among S, S2 and S3.
                     If MyTempDataTable.Select("Series_Axsis='S'").Count = 0 AndAlso (MyTempDataTable.Select("Series_Axsis='S2'").Count > 0 Or MyTempDataTable.Select("Series_Axsis='S3'").Count > 0) Then
-                        If MyTempDataTable.Rows(0).Item("Series_Axsis").ToString = "S2" Then
+                        If MyTempDataTable.Select("Series_Axsis='S2'").Count > 0 Then
                             .AxisY2.Maximum = MyControlDataRow.Item("Axis_Y_S2_Upper_Limt").ToString
                             .AxisY2.Minimum = MyControlDataRow.Item("Axis_Y_S2_Lower_Limt").ToString
-                        ElseIf MyTempDataTable.Rows(0).Item("Series_Axsis").ToString = "S3" Then
+                        ElseIf MyTempDataTable.Select("Series_Axsis='S3'").Count > 0 Then
                             .AxisY2.Maximum = MyControlDataRow.Item("Axis_Y_S3_Upper_Limt").ToString
                             .AxisY2.Minimum = MyControlDataRow.Item("Axis_Y_S3_Lower_Limt").ToString
                         End If
@@ -277,9 +277,9 @@ Partial Public Class clsiTextSharpClass
                 ' Y Right Axis Title
                 '****************************************************************************************
                 If MyTempDataTable.Select("Series_Axsis='S'").Count = 0 AndAlso (MyTempDataTable.Select("Series_Axsis='S2'").Count > 0 Or MyTempDataTable.Select("Series_Axsis='S3'").Count > 0) Then
-                    If MyTempDataTable.Rows(0).Item("Series_Axsis").ToString = "S2" Then
+                    If MyTempDataTable.Select("Series_Axsis='S2'").Count > 0 Then
                         .AxisY2.Title = MyControlDataRow.Item("Axis_Y_S2_Title").ToString
-                    ElseIf MyTempDataTable.Rows(0).Item("Series_Axsis").ToString = "S3" Then
+                    ElseIf MyTempDataTable.Select("Series_Axsis='S3'").Count > 0 Then
                         .AxisY2.Title = MyControlDataRow.Item("Axis_Y_S3_Title").ToString
                     End If
                 Else
