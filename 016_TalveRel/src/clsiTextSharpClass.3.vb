@@ -334,12 +334,12 @@ Partial Public Class clsiTextSharpClass
                                     MyMKTDataTable.Rows(MyMKTDataTable.Rows.Count - 1).Item("LogDateTime") = TableDataTable.Rows(LoopIndex1).Item("LogDateTime")
                                 Else
                                     Try
-                                        ' Adding 273 converts the Celsius reading to Kelvin before
-                                        ' taking exp(-1000 / T). Example: 25 gives 298, then
-                                        ' -3.3557, and exp of that is about 0.0349. Non-numeric
+                                        ' Adding 273.15 converts the Celsius reading to Kelvin before
+                                        ' taking exp(-10000 / T). Example: 25 gives 298.15, then
+                                        ' -33.54, and exp of that is about 2.7E-15. Non-numeric
                                         ' text reads as 0 through Val.
-                                        dblTempValue = Val(TableDataTable.Rows(LoopIndex1)(CellLoopIndex)) + 273
-                                        dblTempValue = -1000 / dblTempValue
+                                        dblTempValue = Val(TableDataTable.Rows(LoopIndex1)(CellLoopIndex)) + 273.15
+                                        dblTempValue = -10000 / dblTempValue
                                         MyMKTDataTable.Rows(MyMKTDataTable.Rows.Count - 1).Item(CellLoopIndex) = Math.Exp(dblTempValue)
 
                                     Catch ex As Exception

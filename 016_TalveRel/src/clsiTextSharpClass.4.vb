@@ -75,9 +75,9 @@ Partial Public Class clsiTextSharpClass
                             'Compute Mean Kinectic Temperature by calculating inverse average log
                             dblTempValue = -Math.Log(dblTempValue / objMKTRows.Rows.Count)
                             'Compute Mean Kinectic Temperature in Kelvin
-                            dblTempValue = 1000 / dblTempValue
+                            dblTempValue = 10000 / dblTempValue
                             'Compute Mean Kinectic Temperature in Celcius
-                            dblTempValue = dblTempValue - 273
+                            dblTempValue = dblTempValue - 273.15
 
                             strLabelText = dblTempValue.ToString
                         Else
