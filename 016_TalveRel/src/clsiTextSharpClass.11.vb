@@ -496,7 +496,8 @@ Partial Public Class clsiTextSharpClass
             Return img
 
         Catch ex As Exception
-            ' Errors are swallowed without logging, so callers must handle a Nothing image.
+            ' Errors are logged, and callers must handle a Nothing image.
+            WriteErrorLogFile("Graph_Create_Line_Chart:-" & ex.Message)
             Return Nothing
         End Try
 
