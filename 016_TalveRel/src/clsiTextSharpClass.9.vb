@@ -472,10 +472,9 @@ Partial Public Class clsiTextSharpClass
                     ElseIf MyControlDataRow.Item("ControlFormat").ToString.Trim = "ss" Then
                         strLabelText = Convert.ToUInt64(DateDuration.TotalSeconds)
                     Else
-                        ' This text is what gets stored in ReportFormDataTable. It formats the
-                        ' span as a DateTime counted from year 1, so "dd" here is the day of the
-                        ' month and not the elapsed days.
-                        strLabelText = New DateTime(DateDuration.Ticks).ToString(MyControlDataRow.Item("ControlFormat"))
+                        ' This text, built from the TimeSpan parts as the shown text is, is what
+                        ' gets stored in ReportFormDataTable.
+                        strLabelText = MyControlDataRow.Item("ControlFormat").ToString.Replace("dd", DateDuration.Days).Replace("hh", DateDuration.Hours.ToString("00")).Replace("mm", DateDuration.Minutes.ToString("00")).Replace("ss", DateDuration.Seconds.ToString("00"))
                     End If
                     If intControlType = 27 Then
                         ' The computed duration is kept on the report row so later reads of
@@ -487,8 +486,8 @@ Partial Public Class clsiTextSharpClass
                     End If
                     ReportFormDataTable.AcceptChanges()
                     If MyControlDataRow.Item("ControlFormat").ToString.Trim <> "hh" And MyControlDataRow.Item("ControlFormat").ToString.Trim <> "mm" And MyControlDataRow.Item("ControlFormat").ToString.Trim <> "ss" Then
-                        ' The shown text is rebuilt by swapping the tokens for the real parts, so
-                        ' it can differ from the stored text. Days are not padded; hours, minutes
+                        ' The shown text is rebuilt by swapping the tokens for the real parts, as
+                        ' the stored text is. Days are not padded; hours, minutes
                         ' and seconds get two digits. For 1 day 2 h 3 min 4 s with "dd:hh:mm:ss"
                         ' the result is "1:02:03:04".
                         strLabelText = MyControlDataRow.Item("ControlFormat").ToString.Replace("dd", DateDuration.Days).Replace("hh", DateDuration.Hours.ToString("00")).Replace("mm", DateDuration.Minutes.ToString("00")).Replace("ss", DateDuration.Seconds.ToString("00"))
