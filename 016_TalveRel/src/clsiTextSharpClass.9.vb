@@ -436,6 +436,8 @@ Partial Public Class clsiTextSharpClass
                     strLabelText = FormatDateTime(Now, MyControlDataRow.Item("ControlFormat"), "DTT")
                 ElseIf Not IsDBNull(ReportFormDataTable.Rows(0).Item("EventStartTime")) AndAlso ReportFormDataTable.Rows(0).Item("EventStartTime").ToString() <> String.Empty Then
                     strLabelText = FormatDateTime(ReportFormDataTable.Rows(0).Item("EventStartTime"), MyControlDataRow.Item("ControlFormat"), "DTT")
+                ElseIf ReportDisplayFormat = "R" And TableDataTableRow Is Nothing Then
+                    strLabelText = " "
                 Else
                     strLabelText = FormatDateTime(TableDataTableRow.Item(GetControlType(90) + "_" & MyControlDataRow.Item("ControlId")), MyControlDataRow.Item("ControlFormat"), "DTT")
                 End If
@@ -444,6 +446,8 @@ Partial Public Class clsiTextSharpClass
                     strLabelText = FormatDateTime(Now, MyControlDataRow.Item("ControlFormat"), "DTT")
                 ElseIf Not IsDBNull(ReportFormDataTable.Rows(0).Item("EventEndTime")) AndAlso ReportFormDataTable.Rows(0).Item("EventEndTime").ToString() <> String.Empty Then
                     strLabelText = FormatDateTime(ReportFormDataTable.Rows(0).Item("EventEndTime"), MyControlDataRow.Item("ControlFormat"), "DTT")
+                ElseIf ReportDisplayFormat = "R" And TableDataTableRow Is Nothing Then
+                    strLabelText = " "
                 Else
                     strLabelText = FormatDateTime(TableDataTableRow.Item(GetControlType(91) + "_" & MyControlDataRow.Item("ControlId")), MyControlDataRow.Item("ControlFormat"), "DTT")
                 End If
