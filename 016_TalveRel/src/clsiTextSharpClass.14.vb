@@ -153,6 +153,7 @@ Partial Public Class clsiTextSharpClass
                         yData = Array.ConvertAll(yDataString, New Converter(Of String, Double)(AddressOf modReportFunctions.DoubleConverter))
 
                     Catch ex As Exception
+                        WriteErrorLogFile("Graph_Create_Bar_Chart(1)" & vbNewLine & ex.Message)
                         Graph_Create_Bar_Chart = Nothing
                         Exit Function
                     End Try
