@@ -195,7 +195,7 @@ Partial Public Class Report_Builder
                 End If
                 If dr(strConditionFor & "WhereCondition" & i.ToString) & "" = ">" Or dr(strConditionFor & "WhereCondition" & i.ToString) & "" = "<" Then
                     strTempString += " " & dr(strConditionFor & "WhereCondition" & i.ToString) & ""
-                    strTempString += " " & ReplaceStr1(GetWhereFilterValue(dr(strConditionFor & "WhereFilter" & i.ToString & "")) & "") & ""
+                    strTempString += " '" & ReplaceStr1(GetWhereFilterValue(dr(strConditionFor & "WhereFilter" & i.ToString & "")) & "") & "'"
                 End If
                 If dr(strConditionFor & "WhereCondition" & i.ToString) & "" = "in" Or dr(strConditionFor & "WhereCondition" & i.ToString) & "" = "not in" Then
                     strTempString += " " & dr(strConditionFor & "WhereCondition" & i.ToString) & ""

@@ -768,7 +768,7 @@ FunctionExit:
             End If
             If MyTableTagTable.Rows(0)("WhereCondition" & indexLoop.ToString) & "" = ">" Or MyTableTagTable.Rows(0)("WhereCondition" & indexLoop.ToString) & "" = "<" Then
                 strTempString &= " " & MyTableTagTable.Rows(0)("WhereCondition" & indexLoop.ToString) & ""
-                strTempString &= " " & ReplaceStr1(GetWhereFilterValue(CStr(MyTableTagTable.Rows(0)("WhereFilter" & indexLoop.ToString))) & "") & ""
+                strTempString &= " '" & ReplaceStr1(GetWhereFilterValue(CStr(MyTableTagTable.Rows(0)("WhereFilter" & indexLoop.ToString))) & "") & "'"
             End If
             If MyTableTagTable.Rows(0)("WhereCondition" & indexLoop.ToString) & "" = "in" Or MyTableTagTable.Rows(0)("WhereCondition" & indexLoop.ToString) & "" = "not in" Then
                 strTempString &= " " & MyTableTagTable.Rows(0)("WhereCondition" & indexLoop.ToString) & ""

@@ -1934,7 +1934,7 @@ namespace SelveLor
                     if ((Source_DT.Rows[0]["WhereCondition" + i.ToString()]?.ToString() ?? "") == ">" | (Source_DT.Rows[0]["WhereCondition" + i.ToString()]?.ToString() ?? "") == "<")
                     {
                         s = s + " " + Source_DT.Rows[0]["WhereCondition" + i.ToString()]?.ToString();
-                        s = s + " " + Functions.ReplaceStr1(GetWhereFilterValue(Source_DT.Rows[0]["WhereFilter" + i.ToString()].ToString()) ?? "");
+                        s = s + " '" + Functions.ReplaceStr1(GetWhereFilterValue(Source_DT.Rows[0]["WhereFilter" + i.ToString()].ToString()) ?? "") + "'";
                     }
                     if ((Source_DT.Rows[0]["WhereCondition" + i.ToString()]?.ToString() ?? "") == "in" | (Source_DT.Rows[0]["WhereCondition" + i.ToString()]?.ToString() ?? "") == "not in")
                     {
