@@ -1397,7 +1397,7 @@ namespace SelveLor
                         strColumns = strColumns + ",";
                     if (Source_DT.Rows[intIndexLoop]["TagPath"].ToString() == Source_DT.Rows[intIndexLoop]["DateTimeCol"].ToString())
                     {
-                        if (!strColumns.Contains(Source_DT.Rows[intIndexLoop]["TagPath"].ToString()))
+                        if (!strColumns.Contains("[" + Source_DT.Rows[intIndexLoop]["TagPath"].ToString() + "]"))
                             strColumns = strColumns + " DateAdd(n, " + Source_DT.Rows[intIndexLoop]["TimeOffSet"].ToString() + ",[" + Source_DT.Rows[intIndexLoop]["TagPath"].ToString() + "]) as [" + Source_DT.Rows[intIndexLoop]["TagPath"].ToString() + "]";
                         else
                             strColumns = strColumns.TrimEnd(',');
@@ -1405,7 +1405,7 @@ namespace SelveLor
 
                     else
                     {
-                        if (!strColumns.Contains(Source_DT.Rows[intIndexLoop]["TagPath"].ToString()))
+                        if (!strColumns.Contains("[" + Source_DT.Rows[intIndexLoop]["TagPath"].ToString() + "]"))
                             strColumns = strColumns + "[" + Source_DT.Rows[intIndexLoop]["TagPath"].ToString() + "] AS [" + Source_DT.Rows[intIndexLoop]["TagPath"].ToString() + "]";
                         else
                             strColumns = strColumns.TrimEnd(',');
@@ -1453,7 +1453,7 @@ namespace SelveLor
                 {
                     if (Source_DT.Rows[intIndexLoop]["TagPath"].ToString() != Source_DT.Rows[intIndexLoop]["DateTimeCol"].ToString())
                     {
-                        if (!strColumns.Contains(Source_DT.Rows[intIndexLoop]["TagPath"].ToString()))
+                        if (!strColumns.Contains("[" + Source_DT.Rows[intIndexLoop]["TagPath"].ToString() + "]"))
                         {
                             if (strColumns != string.Empty)
                                 strColumns = strColumns + ",";
@@ -1760,7 +1760,7 @@ namespace SelveLor
 
                 for (intIndexLoop = 0; intIndexLoop < Source_DT?.Rows.Count; intIndexLoop++)
                 {
-                    if (!strColumns.Contains(Source_DT.Rows[intIndexLoop]["TagId"].ToString()))
+                    if (!(";" + strColumns + ";").Contains(";" + Source_DT.Rows[intIndexLoop]["TagId"].ToString() + ";"))
                     {
                         if (strColumns != string.Empty)
                             strColumns = strColumns + ";";
