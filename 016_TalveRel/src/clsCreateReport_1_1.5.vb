@@ -75,9 +75,15 @@ Partial Public Class clsCreateReport_1_1
                         End If
                     Else
                         If strTableType = "EVT" Then
-                            ' The DateTime and EndDateTime column indexes are found during the
-                            ' same left-to-right scan. They must come before any aggregate column,
-                            ' or the aggregate uses index 0 for the missing one.
+                            ' The DateTime and EndDateTime column indexes are found before the
+                            ' scan, so an aggregate column may lie on either side of them.
+                            For ColNo = 0 To TableDataTable.Columns.Count - 1
+                                If TableDataTable.Columns(ColNo).ToString.Split("_")(0) = GetControlType(EnumControlType.DateTime) Then
+                                    DateTimeColumnIndex = ColNo
+                                ElseIf TableDataTable.Columns(ColNo).ToString.Split("_")(0) = GetControlType(EnumControlType.EndDateTime) Then
+                                    EndDateTimeColumnIndex = ColNo
+                                End If
+                            Next
                             For RowNo = 0 To TableDataTable.Rows.Count - 1
                                 For ColNo = 0 To TableDataTable.Columns.Count - 1
                                     If strTableType = "EVT" Then
