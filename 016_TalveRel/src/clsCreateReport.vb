@@ -618,9 +618,9 @@ FunctionExit:
             Inner Join Reports_Tables_Cells_Controls RTCC On RTCC.ControlId=RTCCT.ControlId
             Inner Join Reports_Tables_Cells RTC On RTC.CellId=RTCC.CellId
             Where RTC.TableId=" & lngTableId & "
-            And (ReplaceColorCondition IS NOT NULL Or trim(ReplaceColorCondition) <> '')
-            And (ReplaceFontCondition IS NOT NULL Or trim(ReplaceFontCondition) <> '')
-            And (ReplaceTextCondition IS NOT NULL Or trim(ReplaceTextCondition) <> '')"
+            And ((ReplaceColorCondition IS NOT NULL Or trim(ReplaceColorCondition) <> '')
+            Or (ReplaceFontCondition IS NOT NULL Or trim(ReplaceFontCondition) <> '')
+            Or (ReplaceTextCondition IS NOT NULL Or trim(ReplaceTextCondition) <> ''))"
         If Not ReportFormDataTable.Rows(0)("UnitId") & "" = String.Empty And ReportFormDataTable.Rows(0)("Sub_UnitId") & "" = String.Empty Then
             strQuery &= " AND (UnitId='" & ReportFormDataTable.Rows(0)("UnitId").ToString.Replace("'", "''") & "' Or UnitId is null)"
         ElseIf Not ReportFormDataTable.Rows(0)("Sub_UnitId") & "" = String.Empty Then
@@ -656,7 +656,7 @@ FunctionExit:
                             strFormulaArray = CStr(strStringArray(loop1)).Split(New String() {"^"}, StringSplitOptions.RemoveEmptyEntries)
                             strFormulaArray = CStr(strFormulaArray(6)).Split("~"c)
 
-                            If strFloatTagIds.Contains(strFormulaArray(1)) = False Then
+                            If ("," & strFloatTagIds & ",").Contains("," & strFormulaArray(1) & ",") = False Then
                                 If Not strFloatTagIds = String.Empty Then strFloatTagIds &= ","
                                 strFloatTagIds &= strFormulaArray(1)
                             End If
@@ -665,8 +665,8 @@ FunctionExit:
                     End If
 
                 End If
-            Catch
-
+            Catch ex As Exception
+                WriteErrorLogFile("FormulaTagIds" & vbCrLf & ex.Message)
             End Try
         Next
 ControlTextTags:
