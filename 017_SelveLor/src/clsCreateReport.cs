@@ -1835,7 +1835,6 @@ namespace SelveLor
         {
             DataTable dtTemp = null;
             exception = null;
-            string strTime = string.Empty;
             try
             {
                 if (dt != null && dt.Rows.Count > 0)
@@ -1860,8 +1859,8 @@ namespace SelveLor
                     if (exception != null) Functions.WriteErrorLogFile("GetReportData@SQL_DataTable@AppendBatchLastRecord", exception.Message, ref exception, strErrorFileName, string.Empty, "clsCreateReport");
                     if (MyTemp3DataTable != null && MyTemp3DataTable.Rows.Count > 0)
                     {
-                        strTime = MyTemp3DataTable.Rows[MyTemp3DataTable.Rows.Count - 1]["TimeStamp"].ToString();
-                        MyTemp3DataTable = MyTemp3DataTable.Select("TimeStamp='" + Convert.ToDateTime(strTime).ToString() + "'").CopyToDataTable();
+                        object lastTimeStamp = MyTemp3DataTable.Rows[MyTemp3DataTable.Rows.Count - 1]["TimeStamp"];
+                        MyTemp3DataTable = MyTemp3DataTable.AsEnumerable().Where(r => Equals(r["TimeStamp"], lastTimeStamp)).CopyToDataTable();
                         dt.Merge(MyTemp3DataTable);
                         dt.AcceptChanges();
                     }
