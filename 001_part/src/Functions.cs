@@ -75,7 +75,7 @@ public class Functions
 
     /// <summary>
     /// Formats a date-time with strDateFormat. A format with more than three parts is date and time, one that starts
-    /// with the day is a date, any other a time; with no format, strType decides (DT date, TT time, DTT both) and the
+    /// with the day, month or year is a date, any other a time; with no format, strType decides (DT date, TT time, DTT both) and the
     /// parts are written as yyyy-MM-dd HH:mm:ss.
     /// </summary>
     public string FormatDateTime(object strValue, string strDateFormat = "", string strType = "DTT")
@@ -92,7 +92,7 @@ public class Functions
         string[] strSplit = strDateFormat.Split('/', ' ', '-', '.', ':');
         if (strSplit.Length > 3)
             strType = "DTT";
-        else if (strSplit[0].Contains("DD") || strSplit[0].Contains("dd"))
+        else if (strSplit[0].Contains("DD") || strSplit[0].Contains("dd") || strSplit[0].Contains("M") || strSplit[0].Contains("y") || strSplit[0].Contains("Y"))
             strType = "DT";
         else
             strType = "TT";
