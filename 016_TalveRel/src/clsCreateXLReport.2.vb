@@ -174,6 +174,8 @@ Partial Public Class clsCreateXLReport
             Return objImage
         Catch ex As Exception
             WriteErrorLogFile("Graph_Create_Bar_Chart" & vbNewLine & ex.Message)
+        Finally
+            If objChart IsNot Nothing Then objChart.Dispose()
         End Try
 
     End Function

@@ -384,6 +384,8 @@ Partial Public Class clsCreateXLReport
         Catch ex As Exception
             WriteErrorLogFile("Graph_Create_Line_Chart:-" & ex.Message)
             Return Nothing
+        Finally
+            If objChart IsNot Nothing Then objChart.Dispose()
         End Try
     End Function
 

@@ -499,6 +499,8 @@ Partial Public Class clsiTextSharpClass
             ' Errors are logged, and callers must handle a Nothing image.
             WriteErrorLogFile("Graph_Create_Line_Chart:-" & ex.Message)
             Return Nothing
+        Finally
+            If objChart IsNot Nothing Then objChart.Dispose()
         End Try
 
     End Function

@@ -216,6 +216,8 @@ Partial Public Class clsiTextSharpClass
         Catch ex As Exception
             modReportFunctions.WriteErrorLogFile("Graph_Create_Bar_Chart" & vbCrLf & ex.Message)
             Graph_Create_Bar_Chart = Nothing
+        Finally
+            If objChart IsNot Nothing Then objChart.Dispose()
         End Try
 
     End Function
