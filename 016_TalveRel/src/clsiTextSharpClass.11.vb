@@ -356,6 +356,7 @@ Partial Public Class clsiTextSharpClass
                                 dtFirsDateTime = CDate(MyDataTable_1.Rows(intTemp).Item(0))
                                 dtLastDateTime = CDate(MyDataTable_1.Rows(MyDataTable_1.Rows.Count - 1).Item(0))
                                 strDateTimeFormat = GetGraphXAxsisDateFromat(dtFirsDateTime, dtLastDateTime)
+                                If DatetimeMode = "A" Then .ChartAreas(0).AxisX.LabelStyle.Format = strDateTimeFormat
                                 .Series(0).XValueType = GraphChartValueType
                             End If
                         Else
