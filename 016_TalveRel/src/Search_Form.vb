@@ -119,7 +119,7 @@ Public Class Search_Form
             MsgBox("PLEASE SELECT RECORD", MsgBoxStyle.Information)
             Exit Sub
         End If
-        Dim intIndex As Integer = grdSearch.CurrentRow.Index
+        Dim intIndex As Integer = MySearchDataSet.Tables(0).Rows.IndexOf(CType(grdSearch.CurrentRow.DataBoundItem, DataRowView).Row)
         frmActiveForm.DisplayOperation(CLng(MySearchDataSet.Tables(0).Rows(intIndex)(0)), MySearchDataSet, intIndex)
         Me.Close()
     End Sub
@@ -138,7 +138,7 @@ Public Class Search_Form
             Exit Sub
         End If
         If MsgBox("ARE YOU SURE YOU WANT TO DELETE RECORD", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
-        Dim lngId As Long = CLng(MySearchDataSet.Tables(0).Rows(grdSearch.CurrentRow.Index)(0))
+        Dim lngId As Long = CLng(CType(grdSearch.CurrentRow.DataBoundItem, DataRowView).Row(0))
         If UpdateSQLLiteTabelQuery(strDeleteQuery & lngId, strConfigDBName, True) = 1 Then SearchRecords()
     End Sub
 
