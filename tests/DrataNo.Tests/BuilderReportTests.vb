@@ -146,6 +146,32 @@ Public Class BuilderReportTests
         Assert.Equal(strLoginName, dtPrintLog.Rows(0)("LoginName"))
     End Sub
 
+    <Fact>
+    Public Sub PrintIsCancelledWhenThePrintLogCannotBeWritten()
+        ' The print log on, into a log database without the Log_Print table, so the log row cannot be written.
+        Exec("UPDATE ApplicationSetup SET PrintLog='Y', SourceServer='127.0.0.1', SourceDataBase=@p0, SourceUserName='sa', SourcePassword='StandIn#2026'", NewSqlDatabase("DrataNoAudit_"))
+        Dim lngReportId = AddReport("Boiler Daily Log", "PDF")
+        Dim frmBuilder = DrataNoTests.StartBuilder()
+        DrataNoTests.PickReport(frmBuilder, lngReportId, Now.AddHours(-2), Now)
+        Dim frmViewer = DrataNoTests.GenerateInViewer(frmBuilder)
+        Dim intJobs As Integer = PrintJobs()
+
+        DrataNoTests.ClickToolbar(frmViewer, "Print")
+
+        Assert.Equal(intJobs, PrintJobs())
+        Assert.NotEmpty(Messages)
+    End Sub
+
+    ''' <summary>Jobs the printer stand-in has taken, done ones included (CUPS's lpstat).</summary>
+    Private Shared Function PrintJobs() As Integer
+        Dim objInfo As New ProcessStartInfo("lpstat", "-W all -o") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using objProcess = Process.Start(objInfo)
+            Dim intJobs As Integer = objProcess.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length
+            objProcess.WaitForExit()
+            Return intJobs
+        End Using
+    End Function
+
     ''' <summary>Page count of a finished PDF (poppler's pdfinfo), empty while it is still being written.</summary>
     Private Shared Function PdfPages(ByVal strPdf As String) As String
         Dim objInfo As New ProcessStartInfo("pdfinfo", """" & strPdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
