@@ -19,6 +19,7 @@ public class FunctionsTests
 
         Assert.Equal("05/03/2026 09:07:02", functions.FormatDateTime(sample, "dd/MM/yyyy HH:mm:ss", "DTT"));
         Assert.Equal("05-03-2026", functions.FormatDateTime(sample, "dd-MM-yyyy", "DTT"));
+        Assert.Equal("2026-03-05", functions.FormatDateTime(sample, "yyyy-MM-dd", "DTT"));
         Assert.Equal("09:07 AM", functions.FormatDateTime(sample, "hh:mm", "DTT"));
         Assert.Equal("2026-03-05 09:07:02", functions.FormatDateTime(sample, "", "DTT"));
         Assert.Equal(1.5, functions.DateTime_Difference("2026-01-01 08:00:00", "2026-01-01 09:30:00", "H"));
