@@ -89,6 +89,25 @@ Public Class ReportEngineTests
     End Sub
 
     <Fact>
+    Public Sub MktTableGivesTheMeanKineticTemperatureOfTheLoggedValues()
+        ' An MKT table: the heading, the MKT row (RowNo 1) and the record row. The logged 21.5, 22.75 and 24.25 °C
+        ' with 83.144 kJ/mol (10000 K) give 22.90 °C.
+        Dim lngReportId = objFixture.AddReport("Reactor MKT", "PDF")
+        Dim lngTable = objFixture.AddTable(lngReportId, "DS", 1, "MKT", 3, 2)
+        objFixture.AddCell(lngReportId, lngTable, 0, 0, 50, Control_Type.TextLabel, "Time")
+        objFixture.AddCell(lngReportId, lngTable, 0, 1, 50, Control_Type.TextLabel, "Temperature")
+        objFixture.AddCell(lngReportId, lngTable, 1, 0, 50, Control_Type.TextLabel, "MKT")
+        objFixture.AddCell(lngReportId, lngTable, 1, 1, 50, Control_Type.ReportTag, "", objFixture.lngTagTT101, "2")
+        objFixture.AddCell(lngReportId, lngTable, 2, 0, 50, Control_Type.LogDateTime, "", 0, "HH:mm")
+        objFixture.AddCell(lngReportId, lngTable, 2, 1, 50, Control_Type.ReportTag, "", objFixture.lngTagTT101, "2")
+        Dim strPdf = objFixture.RunReport(lngReportId, ReportFixture.LogDay.AddHours(10), ReportFixture.LogDay.AddHours(10).AddMinutes(2))
+
+        Dim strText = ReportFixture.PdfText(strPdf)
+        Assert.Contains("24.25", strText)
+        Assert.Contains("22.90", strText)
+    End Sub
+
+    <Fact>
     Public Sub LineChartOfTwoTagsIsDrawnIntoThePdf()
         Dim lngReportId = objFixture.AddReport("Reactor Trend", "PDF")
         Dim lngTable = objFixture.AddTable(lngReportId, "DS", 1, "STD", 1, 1)
