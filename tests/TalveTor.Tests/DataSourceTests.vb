@@ -274,6 +274,21 @@ Public Class DataSourceTests
             frmTags.frmtoolBar.cmdFind.PerformClick()
             Assert.Equal("Imp.Flow", frmTags.txtTagPath.Text)
             Assert.True(frmTags.optActive.Checked)
+
+            ' With the list sorted on a column header, the row picked is the tag that opens.
+            d.Handler = Function(frmOpen As Form)
+                            Dim frmSearch As Search_Form = TryCast(frmOpen, Search_Form)
+                            If frmSearch Is Nothing OrElse frmSearch.Timer1.Enabled Then Return False
+                            frmSearch.cmbFilter.SelectedIndex = 2
+                            frmSearch.txtFilter.Text = "Imp."
+                            frmSearch.cmdSearch.PerformClick()
+                            frmSearch.grdSearch.Sort(frmSearch.grdSearch.Columns("Tag Path"), System.ComponentModel.ListSortDirection.Descending)
+                            frmSearch.grdSearch.CurrentCell = frmSearch.grdSearch.Rows(0).Cells(2)
+                            frmSearch.cmdSelect.PerformClick()
+                            Return True
+                        End Function
+            frmTags.frmtoolBar.cmdFind.PerformClick()
+            Assert.Equal("Imp.Speed", frmTags.txtTagPath.Text)
             frmTags.Close()
         End Using
     End Sub
