@@ -162,6 +162,25 @@ Public Class BuilderReportTests
         Assert.NotEmpty(Messages)
     End Sub
 
+    <Fact>
+    Public Sub SignedReportKeepsTheSetupsSaveRestriction()
+        ' E-signature at one level and saving not allowed; the report of the period is already signed at that level.
+        Dim strDatabase = NewSqlDatabase("DrataNoAudit_")
+        UpdateSQLTabelQuery("CREATE TABLE [dbo].[E_Signature_Log]([ESignatureLogId] [bigint] IDENTITY(1,1) NOT NULL, [ReportId] [bigint] NULL, [UnitId] [bigint] NULL, [Sub_UnitId] [bigint] NULL, [ProductId] [bigint] NULL, [ShiftId] [bigint] NULL, " &
+            "[LogInterval] [nvarchar](4000) NULL, [FromDateTime] [datetime] NULL, [ToDateTime] [datetime] NULL, [LoginName_L1] [nvarchar](100) NULL, [LoginName_L2] [nvarchar](100) NULL, [LoginName_L3] [nvarchar](100) NULL)", strConn & strDatabase, False)
+        Exec("UPDATE ApplicationSetup SET ESignature=@p1, ValidateESiganture='Y', ESignatureLevel=1, AllowSave='N', SourceServer='127.0.0.1', SourceDataBase=@p0, SourceUserName='sa', SourcePassword='StandIn#2026'", strDatabase, clsCryptography.Encrypt("Y"))
+        Dim lngReportId = AddReport("Boiler Daily Log", "PDF")
+        Dim dtFrom As Date = Now.Date.AddHours(6), dtTo As Date = Now.Date.AddHours(8)
+        InsertSQLRecordQuery("INSERT INTO E_Signature_Log (ReportId,FromDateTime,ToDateTime,LoginName_L1) VALUES (" & lngReportId & ",'" & TranslateDateTime(dtFrom) & "','" & TranslateDateTime(dtTo) & "','admin')", strConn & strDatabase, False)
+        Dim frmBuilder = DrataNoTests.StartBuilder()
+        DrataNoTests.PickReport(frmBuilder, lngReportId, dtFrom, dtTo)
+
+        Dim frmViewer = DrataNoTests.GenerateInViewer(frmBuilder)
+
+        Assert.False(frmViewer.PdfViewerControl1.ToolbarSettings.SaveButton.IsVisible)
+        Assert.True(frmViewer.PdfViewerControl1.ToolbarSettings.PrintButton.IsVisible)
+    End Sub
+
     ''' <summary>Jobs the printer stand-in has taken, done ones included (CUPS's lpstat).</summary>
     Private Shared Function PrintJobs() As Integer
         Dim objInfo As New ProcessStartInfo("lpstat", "-W all -o") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
