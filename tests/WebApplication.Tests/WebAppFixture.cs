@@ -87,7 +87,7 @@ public class WebAppFixture : IDisposable
     /// <summary>The log database (EsignDatabase, also the audit source 21) with the tables TalveTor's Report_Module_Setup makes in it.</summary>
     public static readonly Lazy<bool> LogDatabase = new Lazy<bool>(() =>
     {
-        string vb = File.ReadAllText(Path.Combine(RepoRoot, "011_TalveTor", "src", "Report_Module_Setup.4.vb")) + File.ReadAllText(Path.Combine(RepoRoot, "011_TalveTor", "src", "Report_Module_Setup.6.vb"));
+        string vb = File.ReadAllText(Path.Combine(RepoRoot, "011_TalveTor", "src", "Report_Module_Setup.ESignatureTable.vb")) + File.ReadAllText(Path.Combine(RepoRoot, "011_TalveTor", "src", "Report_Module_Setup.LogServer.vb"));
         using (var master = new SqlConnection(SqlConn("master")))
         {
             master.Open();
