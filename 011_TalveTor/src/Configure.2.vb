@@ -1,4 +1,0 @@
-Partial Class Configure
-    Inherits System.Windows.Forms.Form
-
-End Class

@@ -1,4 +1,0 @@
-Partial Public Class Report_Module_Setup
-    Inherits System.Windows.Forms.Form
-
-End Class
