@@ -34,6 +34,8 @@ Public Module TestEnv
         Dim strSaveFolder As String = Path.Combine(BaseDir, "Saved_" & Guid.NewGuid().ToString("N").Substring(0, 8))
         ' Five client installations (not "NA", which would end other processes of the test host's name).
         Exec("UPDATE ApplicationSetup SET ClientInstallation=@p0, FilePath=@p1, Display_DateTime='N'", clsCryptography.Encrypt("5"), strSaveFolder)
+        ' As at a program start, no e-signature record is loaded yet.
+        Reports_ESignature_Log = Nothing
         Messages.Clear()
         Return strSaveFolder
     End Function
