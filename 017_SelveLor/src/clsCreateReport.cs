@@ -1463,7 +1463,7 @@ namespace SelveLor
                                 strTagNames = strTagNames + ",";
                             strTagNames = strTagNames + "'" + Source_DT.Rows[intIndexLoop]["TagPath"].ToString() + "'";
                         }
-                        if (!strColumn_Maxs.Contains(Source_DT.Rows[intIndexLoop]["TagPath"].ToString()))
+                        if (!strColumn_Maxs.Contains("[" + Source_DT.Rows[intIndexLoop]["TagPath"].ToString() + "]"))
                         {
                             if (strColumn_Maxs != string.Empty)
                                 strColumn_Maxs = strColumn_Maxs + ",";
