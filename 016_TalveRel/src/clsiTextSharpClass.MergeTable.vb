@@ -158,11 +158,11 @@ Partial Public Class clsiTextSharpClass
                                     MyMKTDataTable.Rows(MyMKTDataTable.Rows.Count - 1).Item("LogDateTime") = TableDataTable.Rows(LoopIndex1).Item("LogDateTime")
                                 Else
                                     Try
-                                        ' This stores exp(-1000 / (reading + 273)). For a reading
-                                        ' of 25: 25 + 273 = 298, -1000 / 298 ≈ -3.356, and exp
-                                        ' gives ≈ 0.0349.
-                                        dblTempValue = Val(TableDataTable.Rows(LoopIndex1).Item(CellLoopIndex)) + 273.0
-                                        dblTempValue = (-1000) / dblTempValue
+                                        ' This stores exp(-10000 / (reading + 273.15)). For a reading
+                                        ' of 25: 25 + 273.15 = 298.15, -10000 / 298.15 ≈ -33.54, and exp
+                                        ' gives ≈ 2.7E-15.
+                                        dblTempValue = Val(TableDataTable.Rows(LoopIndex1).Item(CellLoopIndex)) + 273.15
+                                        dblTempValue = (-10000) / dblTempValue
                                         MyMKTDataTable.Rows(MyMKTDataTable.Rows.Count - 1).Item(CellLoopIndex) = Math.Exp(dblTempValue)
                                     Catch ex As Exception
                                         ' A reading that cannot be converted is stored as 0.
