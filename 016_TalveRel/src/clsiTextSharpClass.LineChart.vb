@@ -91,8 +91,8 @@ Partial Public Class clsiTextSharpClass
             '****************************************************************************************
             Dim DatetimeMode As String
             ' A non-empty ControlFormat selects custom mode "C"; otherwise mode "A" derives
-            ' the format from the first and last times. The mode letter is used only in the
-            ' error log.
+            ' the format from the first and last times. The mode letter is logged on errors, and
+            ' in preview mode "A" lets the first series' range reset the axis label format.
             If CStr(MyControlDataRow.Item("ControlFormat").ToString) <> String.Empty Then
                 strDateTimeFormat = CStr(MyControlDataRow.Item("ControlFormat").ToString)
                 DatetimeMode = "C"
