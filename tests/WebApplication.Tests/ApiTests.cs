@@ -15,7 +15,8 @@ public class ApiTests
     private static List<Dictionary<string, object>> Rows(JObject result) =>
         JsonConvert.DeserializeObject<List<Dictionary<string, object>>>((string)result["Data"]);
 
-    private static object Control(string sqlQuery) => new { name = "ControlData", value = JsonConvert.SerializeObject(new { SqlQuery = sqlQuery, SourceId = "", ControlDropdownValue = "" }) };
+    // The page posts the control's whole row; the API runs the SqlQuery stored for its ConfigSettingId, not the posted one.
+    private static object Control(long configSettingId) => new { name = "ControlData", value = JsonConvert.SerializeObject(new { ConfigSettingId = configSettingId, SqlQuery = "SELECT 'posted' AS UnitName", SourceId = "", ControlDropdownValue = "" }) };
 
     [Fact]
     public void CallsWithoutTheApiCredentials_AreRefused()
@@ -32,18 +33,18 @@ public class ApiTests
     public void SqlRoutes_FillPlaceholdersFromTheForm_AndReportQueryErrors()
     {
         using var api = app.NewApiClient();
-        var form = new[] { Control("SELECT UnitCode, UnitName FROM Units WHERE UnitGroupId={unitid} ORDER BY UnitId"), new { name = "UnitId", value = "2" } };
+        var form = new[] { Control(101), new { name = "UnitName", value = "Mixer's Bay" } };
 
         var table = WebAppFixture.Api(api, "GetDataTable", form);
         Assert.Equal("", (string)table["Message"]);
-        Assert.Equal("D1", Rows(table).Single()["UnitCode"]);
+        Assert.Equal("MB", Rows(table).Single()["UnitCode"]);
 
         // GetTextData renames the columns Col0..n.
         var text = WebAppFixture.Api(api, "GetTextData", form);
         Assert.Equal(new[] { "Col0", "Col1" }, Rows(text).Single().Keys);
-        Assert.Equal("Dryer D1", Rows(text).Single()["Col1"]);
+        Assert.Equal("Mixer's Bay", Rows(text).Single()["Col1"]);
 
-        var error = WebAppFixture.Api(api, "PopulateDropdown", new[] { Control("SELECT UnitName FROM NoSuchTable") });
+        var error = WebAppFixture.Api(api, "PopulateDropdown", new[] { Control(102) });
         Assert.Contains("no such table: NoSuchTable", (string)error["Message"]);
         Assert.Equal("", (string)error["Data"]);
     }

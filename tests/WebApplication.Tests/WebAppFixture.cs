@@ -132,7 +132,8 @@ INSERT INTO Groups (GroupId, GroupSrno, GroupLevel, ParentGroupId, GroupName, Gr
   (1, 1, 0, 0, 'Production', 'PRD', 'fa fa-industry'), (2, 1, 1, 1, 'Batch Reports', 'BRP', 'fa fa-file'), (3, 2, 0, 0, 'Utilities', 'UTL', 'fa fa-bolt');
 INSERT INTO Units (UnitId, GroupLevel, UnitGroupId, UnitName, UnitCode, UnitDesc) VALUES
   (1, 0, 0, 'Reactor Hall', 'RH', 'Reactor hall'), (2, 0, 0, 'Dryer Hall', 'DH', 'Dryer hall'),
-  (3, 1, 1, 'Reactor R1', 'R1', 'Reactor one'), (4, 1, 1, 'Reactor R2', 'R2', 'Reactor two'), (5, 1, 2, 'Dryer D1', 'D1', 'Dryer one');
+  (3, 1, 1, 'Reactor R1', 'R1', 'Reactor one'), (4, 1, 1, 'Reactor R2', 'R2', 'Reactor two'), (5, 1, 2, 'Dryer D1', 'D1', 'Dryer one'),
+  (6, 1, 9, 'Mixer''s Bay', 'MB', 'Mixer bay');
 INSERT INTO Products (ProductId, ProductName, ProductCode) VALUES (1, 'Aspirin', 'ASP-01');
 INSERT INTO Reports (ReportId, ReportName, ESignatureLevel) VALUES (1, 'Batch Summary', 2);
 INSERT INTO Configuration_Setting (GroupId, SettingGroupCode, SettingCode, SrNo, ControlType, ControlText, DisplayControl, SqlQuery, Webmethod, PopluateOnload, ControlDropDownValue, DisplayEsignHeader) VALUES
@@ -142,6 +143,8 @@ INSERT INTO Configuration_Setting (GroupId, SettingGroupCode, SettingCode, SrNo,
   (2, 'A', 'ToDate', 4, 'DTT', 'To', 'Y', '', '', 'N', 'dd-MM-yyyy HH:mm', 'N'),
   (2, 'A', 'AddonText1', 5, 'TT', 'Operator note', 'Y', '', '', 'N', '', 'Y'),
   (3, 'A', 'ReportName', 1, 'TD', 'Report', 'Y', 'SELECT ReportId, ReportName FROM Reports', 'PopulateDropdown', 'Y', '', 'N');
+INSERT INTO Configuration_Setting (ConfigSettingId, GroupId, SettingCode, ControlType, SqlQuery) VALUES
+  (101, 4, 'UnitCode', 'TT', 'SELECT UnitCode, UnitName FROM Units WHERE UnitName=''{UnitName}'''), (102, 4, 'Broken', 'TD', 'SELECT UnitName FROM NoSuchTable');
 INSERT INTO Esignature_Comment (Comment, Esignature_Group) VALUES ('Reviewed', '1'), ('Approved', '1,2'), ('Rejected', '2');
 INSERT INTO Source_Config (SourceId, SourceType, SourceAuthentication, SourceServer, SourcePort, SourceDataBase, SourceUserName, SourcePassword)
   VALUES (21, 'SQL', 'S', '127.0.0.1', '1433', @db, @user, @password);

@@ -42,7 +42,7 @@ namespace MelviRel.Controllers
                 FormFields Item = entityData.Where(x => x.name == "ControlData").FirstOrDefault();
                 if (Item != null)
                 {
-                    DT_ControlData = JsonConvert.DeserializeObject<DataTable>("[" + Item.value + "]");
+                    DT_ControlData = StoredControlData(JsonConvert.DeserializeObject<DataTable>("[" + Item.value + "]"));
                     if (DT_ControlData == null)
                     {
                         strResult = "ControlData is null";
@@ -70,12 +70,14 @@ namespace MelviRel.Controllers
                     {
                         blncontrol = true;
                         List<string> lstControls = DalroVex.GetvaluebetweenCurlybrace(strSqlQuery);
+                        List<SQLiteParameter> lstParams = new List<SQLiteParameter>();
                         for (int i = 0; i < lstControls.Count; i++)
                         {
                             FormFields Control = entityData.Where(x => x.name.ToUpper() == lstControls[i].ToUpper()).FirstOrDefault();
-                            strSqlQuery = strSqlQuery.Replace("{" + lstControls[i] + "}", Control.value);
+                            strSqlQuery = strSqlQuery.Replace("'{" + lstControls[i] + "}'", "@p" + i).Replace("{" + lstControls[i] + "}", "@p" + i);
+                            lstParams.Add(new SQLiteParameter("@p" + i, Control.value));
                         }
-                        dt = clsSQLite.GetSQLiteDataTable(strSqlQuery, null, ref exception, strDBPath, strConfigDBName, strDBPassword);
+                        dt = clsSQLite.GetSQLiteDataTable(strSqlQuery, lstParams.ToArray(), ref exception, strDBPath, strConfigDBName, strDBPassword);
                     }
                    else if (!blncontrol && DT_ControlData.Rows[0]["ControlDropdownValue"].ToString() == "")
                     {
@@ -109,6 +111,16 @@ namespace MelviRel.Controllers
             }
         }
 
+        // The control's row as stored in the configuration database: its SqlQuery and SourceId are run, so they are
+        // not taken from the request, which names the control by its ConfigSettingId.
+        private DataTable StoredControlData(DataTable PostedControlData)
+        {
+            Exception exception = null;
+            if (PostedControlData == null || PostedControlData.Rows.Count == 0 || !PostedControlData.Columns.Contains("ConfigSettingId")) return PostedControlData?.Clone();
+            SQLiteParameter[] sqlParams = { new SQLiteParameter("@ConfigSettingId", PostedControlData.Rows[0]["ConfigSettingId"].ToString()) };
+            return clsSQLite.GetSQLiteDataTable("Select SourceId, SqlQuery, ControlDropdownValue from Configuration_Setting Where ConfigSettingId=@ConfigSettingId", sqlParams, ref exception, strDBPath, strConfigDBName, strDBPassword);
+        }
+
         [Route("ReportBuiderApi/GetTextData")]
         [HttpPost]
         public ActionResult GetTextData([FromBody] List<FormFields> entityData)
@@ -126,7 +138,7 @@ namespace MelviRel.Controllers
                 FormFields Item = entityData.Where(x => x.name == "ControlData").FirstOrDefault();
                 if (Item != null)
                 {
-                    DT_ControlData = JsonConvert.DeserializeObject<DataTable>("[" + Item.value + "]");
+                    DT_ControlData = StoredControlData(JsonConvert.DeserializeObject<DataTable>("[" + Item.value + "]"));
                     if (DT_ControlData == null)
                     {
                         strResult = "ControlData is null";
@@ -152,12 +164,14 @@ namespace MelviRel.Controllers
                     else if (strSqlQuery != "" && DT_ControlData.Rows[0]["SourceId"].ToString() == "")
                     {
                         List<string> lstControls = DalroVex.GetvaluebetweenCurlybrace(strSqlQuery);
+                        List<SQLiteParameter> lstParams = new List<SQLiteParameter>();
                         for (int i = 0; i < lstControls.Count; i++)
                         {
                             FormFields Control = entityData.Where(x => x.name.ToUpper() == lstControls[i].ToUpper()).FirstOrDefault();
-                            strSqlQuery = strSqlQuery.Replace("{" + lstControls[i] + "}", Control.value);
+                            strSqlQuery = strSqlQuery.Replace("'{" + lstControls[i] + "}'", "@p" + i).Replace("{" + lstControls[i] + "}", "@p" + i);
+                            lstParams.Add(new SQLiteParameter("@p" + i, Control.value));
                         }
-                        dt = clsSQLite.GetSQLiteDataTable(strSqlQuery, null, ref exception, strDBPath, strConfigDBName, strDBPassword);
+                        dt = clsSQLite.GetSQLiteDataTable(strSqlQuery, lstParams.ToArray(), ref exception, strDBPath, strConfigDBName, strDBPassword);
                     }
                 }
                 if (dt == null && exception != null)
@@ -206,7 +220,7 @@ namespace MelviRel.Controllers
                 FormFields Item = entityData.Where(x => x.name == "ControlData").FirstOrDefault();
                 if (Item != null)
                 {
-                    DT_ControlData = JsonConvert.DeserializeObject<DataTable>("[" + Item.value + "]");
+                    DT_ControlData = StoredControlData(JsonConvert.DeserializeObject<DataTable>("[" + Item.value + "]"));
                     if (DT_ControlData == null)
                     {
                         strResult = "ControlData is null";
@@ -232,12 +246,14 @@ namespace MelviRel.Controllers
                     else if (strSqlQuery != "" && DT_ControlData.Rows[0]["SourceId"].ToString() == "")
                     {
                         List<string> lstControls = DalroVex.GetvaluebetweenCurlybrace(strSqlQuery);
+                        List<SQLiteParameter> lstParams = new List<SQLiteParameter>();
                         for (int i = 0; i < lstControls.Count; i++)
                         {
                             FormFields Control = entityData.Where(x => x.name.ToUpper() == lstControls[i].ToUpper()).FirstOrDefault();
-                            strSqlQuery = strSqlQuery.Replace("{" + lstControls[i] + "}", Control.value);
+                            strSqlQuery = strSqlQuery.Replace("'{" + lstControls[i] + "}'", "@p" + i).Replace("{" + lstControls[i] + "}", "@p" + i);
+                            lstParams.Add(new SQLiteParameter("@p" + i, Control.value));
                         }
-                        dt = clsSQLite.GetSQLiteDataTable(strSqlQuery, null, ref exception, strDBPath, strConfigDBName, strDBPassword);
+                        dt = clsSQLite.GetSQLiteDataTable(strSqlQuery, lstParams.ToArray(), ref exception, strDBPath, strConfigDBName, strDBPassword);
                     }
                 }
                 if (dt == null && exception != null)
@@ -821,7 +837,7 @@ namespace MelviRel.Controllers
                                     if (dt.Rows[0]["CommentSelectedValue"].ToString().Trim() != string.Empty)
                                         strQuery = strQuery + ",'" + Functions.ReplaceStr1(dt.Rows[0]["CommentSelectedText"].ToString()) + "'";
                                     else strQuery += ",''";
-                                    strQuery = strQuery + ",'" + Functions.ReplaceStr1(strJSONString) + "','1'," + ds.Tables[3].Rows[0]["ESignatureLevel"] + "," + DalroVex.Report_Filter_Params_Value(dt_ReportData, Report_Parameters.EsignGroup.ToString()) + ")";
+                                    strQuery = strQuery + ",'" + Functions.ReplaceStr1(strJSONString) + "','1'," + ds.Tables[3].Rows[0]["ESignatureLevel"] + "," + Convert.ToInt64(DalroVex.Report_Filter_Params_Value(dt_ReportData, Report_Parameters.EsignGroup.ToString())) + ")";
                                     if (clsSQL.SQL_ExcuteQuery(strSQLConn, strQuery, ref exception) == 1)
                                     {
                                         if (exception == null)
