@@ -89,7 +89,7 @@ public class clsSQL
         SqlParameter[] Params=null;
 
         int j = 0;
-        int startPos = 0;
+        int startPos = -1;
         exception = null;
 
         if (SQLConnection != null) SQLConn = SQLConnection;
@@ -133,16 +133,16 @@ public class clsSQL
                     // parameters do not set startPos or add to the count.
                     if (Param.Direction == ParameterDirection.Output)
                     {
-                        if ( startPos == 0) startPos = i;
+                        if ( startPos == -1) startPos = i;
                         j++;
                     }
                     // The caller's SqlParameter objects are added to this command, so an array
                     // passed again to another command while this one still holds them is rejected
                     // by SqlClient.
                     SQLcmd.Parameters.Add(Param);
-                    // Builds a text list of the parameter values to attach to the error message; a
-                    // parameter whose Value is null makes this line throw before the command runs.
-                    strParam += "'" + Param.Value.ToString() + "',";
+                    // Builds a text list of the parameter values to attach to the error message; an
+                    // output parameter declared without a value adds an empty one.
+                    strParam += "'" + Convert.ToString(Param.Value) + "',";
                     i++;
                 }
             }
@@ -150,10 +150,8 @@ public class clsSQL
 
             //execute the command
             SQLcmd.ExecuteNonQuery();
-            // startPos is zero both when no parameter is Output and when the first parameter is
-            // Output, so output values come back only if at least one input parameter precedes the
-            // first Output parameter.
-            if (startPos > 0)
+            // startPos stays -1 when no parameter is Output.
+            if (startPos >= 0)
             {
                 // The array is sized by the count of Output parameters, so any non-output
                 // parameter after the first Output one leaves it too short for the copy below.
@@ -208,9 +206,7 @@ public class clsSQL
             SQLConn = SQL_Connection(SQlConnectionString, ref exception);
             if (exception != null)
             {
-                // The connection string is written into the error message, so any password it
-                // holds goes wherever the message is logged.
-                exception = new Exception("SQL_Connection:- " + SQlConnectionString + Environment.NewLine+ exception.Message);
+                exception = new Exception("SQL_Connection:- " + exception.Message);
                 return status;
             }
         }
@@ -273,7 +269,7 @@ public class clsSQL
                 SQLConn = SQL_Connection(SQlConnectionString, ref exception);
                 if (exception!=null)
                 {
-                    exception = new Exception("SQL_Connection:- " + SQlConnectionString + Environment.NewLine + exception.Message);
+                    exception = new Exception("SQL_Connection:- " + exception.Message);
                     return null;
                 }
             }
@@ -338,7 +334,7 @@ public class clsSQL
                 SQLConn = SQL_Connection(SQlConnectionString, ref exception);
                 if (exception != null)
                 {
-                    exception = new Exception("SQL_Connection:- " + SQlConnectionString + Environment.NewLine + exception.Message);
+                    exception = new Exception("SQL_Connection:- " + exception.Message);
                     return null;
                 }
             }
@@ -407,7 +403,7 @@ public class clsSQL
                 SQLConn = SQL_Connection(SQlConnectionString, ref exception);
                 if (exception != null)
                 {
-                    exception = new Exception("SQL_Connection:- " + SQlConnectionString + Environment.NewLine + exception.Message);
+                    exception = new Exception("SQL_Connection:- " + exception.Message);
                     return null;
                 }
             }
@@ -469,7 +465,7 @@ public class clsSQL
                 SQLConn = SQL_Connection(SQlConnectionString, ref exception);
                 if (exception != null)
                 {
-                    exception = new Exception("SQL_Connection:- " + SQlConnectionString + Environment.NewLine + exception.Message);
+                    exception = new Exception("SQL_Connection:- " + exception.Message);
                     return null;
                 }
             }

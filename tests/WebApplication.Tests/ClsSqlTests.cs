@@ -54,5 +54,10 @@ public class ClsSqlTests
 
         Assert.False(sql.SQL_Connection_Check(ConnString("master", "wrong"), ref ex));
         Assert.Equal(18456, Assert.IsType<SqlException>(ex).Number);
+
+        // A query's failed connection is reported without the connection string and its password.
+        Assert.Null(sql.SQL_DataTable(ConnString("master", "Wrong#Pw1"), "SELECT 1", ref ex));
+        Assert.StartsWith("SQL_Connection:- Login failed", ex.Message);
+        Assert.DoesNotContain("Wrong#Pw1", ex.Message);
     }
 }
