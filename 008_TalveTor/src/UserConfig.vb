@@ -124,8 +124,8 @@ Public Class UserConfig
         If txtRecordId.Text = String.Empty Then
             Try
                 strQuery = " INSERT INTO Users (UserName,LoginName,UserPassword,CompanyId,UserGroupId,PasswordFrequency,UserStatus) " &
-                            "Values ('" & ReplaceStr(txtUserName.Text.Trim) & "','" & ReplaceStr(txtLoginName.Text.Trim) & "','" & clsCryptography.Encrypt(ReplaceStr(txtUserPassword.Text.Trim)) & "','1','" &
-                            cmbUserGroupId.SelectedValue & "'," & "'" & txtPwdFrequency.Text.Trim & "'," & "'" & strFlag.ToString & "')"
+                            "Values ('" & ReplaceStr(txtUserName.Text.Trim) & "','" & ReplaceStr(txtLoginName.Text.Trim) & "','" & clsCryptography.Encrypt(txtUserPassword.Text.Trim) & "','1','" &
+                            cmbUserGroupId.SelectedValue & "'," & "'" & Val(txtPwdFrequency.Text) & "'," & "'" & strFlag.ToString & "')"
                 txtRecordId.Text = modSQLite.InsertSQLLiteRecordQuery(strQuery, strConfigDBName, True)
                 If Val(txtRecordId.Text) > 0 Then
                     Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "User Config", "", ReplaceStr1(txtUserName.Text.Trim) & " New Record Added Successfully", String.Empty)
@@ -140,15 +140,15 @@ Public Class UserConfig
         Else
             Try
                 strQuery = "Update Users Set UserName='" & ReplaceStr(txtUserName.Text.Trim) & "',LoginName='" & ReplaceStr(txtLoginName.Text.Trim) &
-                           "',UserPassword='" & clsCryptography.Encrypt(ReplaceStr(txtUserPassword.Text.Trim)) & "',UserGroupId='" & cmbUserGroupId.SelectedValue & "'," &
+                           "',UserPassword='" & clsCryptography.Encrypt(txtUserPassword.Text.Trim) & "',UserGroupId='" & cmbUserGroupId.SelectedValue & "'," &
                            "UserStatus='" & strFlag & "'," &
-                           "PasswordFrequency='" & txtPwdFrequency.Text & "' " &
+                           "PasswordFrequency='" & Val(txtPwdFrequency.Text) & "' " &
                             " Where UserId=" & txtRecordId.Text
                 If (modSQLite.UpdateSQLLiteTabelQuery(strQuery, strConfigDBName, True) = 1) Then ''call audit trail function on UserConfig_frm
 
                     If ReplaceStr1(txtUserName.Text.Trim) <> myDisplayDataSet.Tables(0).Rows(0)("UserName") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "User Name", myDisplayDataSet.Tables(0).Rows(0)("UserName") & "", ReplaceStr1(txtUserName.Text.Trim), String.Empty)
                     If ReplaceStr1(txtLoginName.Text.Trim) <> myDisplayDataSet.Tables(0).Rows(0)("LoginName") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Login Name", myDisplayDataSet.Tables(0).Rows(0)("LoginName") & "", ReplaceStr1(txtLoginName.Text.Trim), String.Empty)
-                    If clsCryptography.Encrypt(ReplaceStr(txtUserPassword.Text.Trim)) <> myDisplayDataSet.Tables(0).Rows(0)("UserPassword") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Password", "", ReplaceStr(txtUserName.Text.Trim) & "   Password Has Been Changed Successfully.", String.Empty)
+                    If clsCryptography.Encrypt(txtUserPassword.Text.Trim) <> myDisplayDataSet.Tables(0).Rows(0)("UserPassword") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Password", "", ReplaceStr(txtUserName.Text.Trim) & "   Password Has Been Changed Successfully.", String.Empty)
                     If cmbUserGroupId.Text <> myDisplayDataSet.Tables(0).Rows(0)("GroupName") Then Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "User Group", myDisplayDataSet.Tables(0).Rows(0)("GroupName") & "", cmbUserGroupId.Text, String.Empty)
                     If myDisplayDataSet.Tables(0).Rows(0)("UserStatus") <> strFlag Then
                         Dim strPreviousVal As String = String.Empty

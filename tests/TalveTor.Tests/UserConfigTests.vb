@@ -51,4 +51,33 @@ Public Class UserConfigTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PastedFrequencyIsStoredAsItsNumberAndAPasswordWithAQuoteLogsIn()
+        Using d As New Dialogs
+            Dim frm As UserConfig = OpenFromMenu(Of UserConfig)(LogIn("admin", "admin"), "UserConfig")
+
+            frm.frmtoolBar.cmdAdd.PerformClick()
+            frm.txtUserName.Text = "OPERATOR TWO"
+            frm.txtLoginName.Text = "oper2"
+            frm.txtUserPassword.Text = "it's2"
+            frm.cmbUserGroupId.SelectedValue = 2L
+            ' Pasted text passes the key filter; the number it starts with is what is stored.
+            frm.txtPwdFrequency.Text = "7x"
+            frm.optActive.Checked = True
+            frm.frmtoolBar.cmdSave.PerformClick()
+            Assert.Contains("NEW RECORD SAVED SUCESSFULLY", d.Messages)
+            Assert.Equal("7", Rows("SELECT CAST(PasswordFrequency AS TEXT) FROM Users WHERE LoginName='oper2'").Rows(0)(0))
+
+            d.Handler = PickInSearch("OPERATOR TWO", 0)
+            frm.frmtoolBar.cmdFind.PerformClick()
+            Assert.Equal("it's2", frm.txtUserPassword.Text)
+            frm.txtPwdFrequency.Text = "8y"
+            frm.frmtoolBar.cmdSave.PerformClick()
+            Assert.Contains("RECORD UPDATED SUCESSFULLY", d.Messages)
+            Assert.Equal("8", Rows("SELECT CAST(PasswordFrequency AS TEXT) FROM Users WHERE LoginName='oper2'").Rows(0)(0))
+
+            Assert.NotNull(LogIn("oper2", "it's2"))
+        End Using
+    End Sub
+
 End Class
