@@ -54,7 +54,7 @@ Public Class SubGroups
         cmbImageClass.SelectedIndex = 0
     End Sub
 
-    Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles MyBase.Click
+    Private Sub cmdAdd_Click(sender As Object, e As EventArgs)
         ClearControls(Me)
         cmbGroup.SelectedIndex = 0
         frmtoolBar.strMode = "A"
@@ -70,7 +70,7 @@ Public Class SubGroups
         End If
     End Sub
 
-    Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles MyBase.Click
+    Private Sub cmdSave_Click(sender As Object, e As EventArgs)
         Try
             If cmbGroup.SelectedIndex <= 0 Then
                 MsgBox("PLEASE SELECT GROUP NAME FROM LIST", vbInformation)
@@ -202,7 +202,7 @@ Public Class SubGroups
         End Try
     End Sub
 
-    Private Sub cmdDelete_Click(sender As Object, e As EventArgs) Handles MyBase.Click
+    Private Sub cmdDelete_Click(sender As Object, e As EventArgs)
         Try
             If txtRecordId.Text.Trim = String.Empty Then
                 MsgBox("SELECT RECORD TO DELETE", vbInformation)
@@ -246,7 +246,7 @@ Public Class SubGroups
         End Try
     End Sub
 
-    Private Sub cmdFind_Click(sender As Object, e As EventArgs) Handles MyBase.Click
+    Private Sub cmdFind_Click(sender As Object, e As EventArgs)
         If MsgBox("ARE YOU SURE YOU WANT TO CHANGE TO FIND RECORDS MODE ", vbYesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
@@ -289,7 +289,7 @@ Public Class SubGroups
 
         frmtoolBar.EditOperation()
     End Sub
-    Private Sub Navigation_Click(sender As Object, e As EventArgs) Handles MyBase.Click
+    Private Sub Navigation_Click(sender As Object, e As EventArgs)
         DisplayOperation(frmtoolBar.myDataSet.Tables(0).Rows(frmtoolBar.lngRecordIndex).Item(0), frmtoolBar.myDataSet, frmtoolBar.lngRecordIndex)
     End Sub
 
