@@ -714,6 +714,8 @@ Public NotInheritable Class Report_Schedule
                 strReportIds = Reports_Schedule_DT.Rows(0)("ReportIds").ToString.Split(",")
                 If Reports_Schedule_DT.Rows(0)("LastScheduleExecDate") & "" <> String.Empty Then
                     strLastScheduleExecDate = TranslateDate(Reports_Schedule_DT.Rows(0)("LastScheduleExecDate")) + " " + TranslateTime(Reports_Schedule_DT.Rows(0)("ScheduleDateTime"))
+                Else
+                    strLastScheduleExecDate = TranslateDate(Reports_Schedule_DT.Rows(0)("CreateDate")) + " " + TranslateTime(Reports_Schedule_DT.Rows(0)("ScheduleDateTime"))
                 End If
                 UpdateScheduleLog("GET LastScheduleExecDate:- " & strLastScheduleExecDate.ToString, "Schedule")
                 If Reports_Schedule_DT.Rows(0)("ScheduleType") = "D" Then
@@ -757,9 +759,9 @@ Public NotInheritable Class Report_Schedule
                                 strReportFilterToDateTime = TranslateDateTime(DateAdd(DateInterval.Day, 7, Convert.ToDateTime(strReportFilterFromDateTime)))
                             ElseIf Reports_Schedule_DT.Rows(0)("ScheduleType") = "M" Then
                                 If Not Reports_Schedule_DT.Rows(0)("ReportType").ToString.Contains("DB") Then
-                                    strReportFilterToDateTime = TranslateDateTime(DateAdd(DateInterval.Month, -1, Convert.ToDateTime(strReportFilterFromDateTime)))
+                                    strReportFilterToDateTime = TranslateDateTime(strReportFilterFromDateTime)
                                     strReportFilterFromDateTime = TranslateDateTime(New Date(Convert.ToDateTime(strReportFilterToDateTime).Year, Convert.ToDateTime(strReportFilterToDateTime).Month, 1))
-                                    strReportFilterToDateTime = TranslateDateTime(New Date(Convert.ToDateTime(strReportFilterToDateTime).Year, Convert.ToDateTime(strReportFilterToDateTime).Month, Date.DaysInMonth(Convert.ToDateTime(strReportFilterToDateTime).Year, Convert.ToDateTime(strReportFilterToDateTime).Month)))
+                                    strReportFilterToDateTime = TranslateDateTime(New Date(Convert.ToDateTime(strReportFilterToDateTime).Year, Convert.ToDateTime(strReportFilterToDateTime).Month, Date.DaysInMonth(Convert.ToDateTime(strReportFilterToDateTime).Year, Convert.ToDateTime(strReportFilterToDateTime).Month), 23, 59, 59))
                                 Else
                                     strReportFilterToDateTime = TranslateDateTime(strReportFilterFromDateTime)
                                 End If

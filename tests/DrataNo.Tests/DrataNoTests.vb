@@ -164,6 +164,36 @@ Public Class DrataNoTests
     End Sub
 
     <Fact>
+    Public Sub SchedulerThatNeverRanStartsFromItsCreateDate()
+        Dim lngReportId = AddReport("Boiler Daily Log", "PDF")
+        Dim strFolder = Path.Combine(BaseDir, "Scheduled_" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Dim lngScheduleId = Exec("INSERT INTO Reports_Schedule (ScheduleName, ScheduleType, ScheduleDateTime, ReportType, ReportIds, DataDays, FolderPath, EmailOption, CreateDate) VALUES ('Boiler Daily','D','06:00:00','DL',@p0,1,@p1,'0',@p2)",
+                    lngReportId.ToString, strFolder, TranslateDateTime(Now.AddDays(-1)))
+
+        RunScheduler(lngScheduleId, Path.Combine(BaseDir, "Tasks"))
+
+        Assert.EndsWith("Boiler Daily Log_" & Now.AddDays(-1).ToString("yyyyMMdd") & "_0600_" & Now.ToString("yyyyMMdd") & "_0600.pdf", Directory.GetFiles(strFolder, "*.pdf").Single)
+        Assert.Equal(CDate(Now.ToString("yyyy-MM-dd") & " 06:00:00"), CDate(GetSQLiteDataTable("SELECT LastScheduleExecDate FROM Reports_Schedule", strConfigDBName, False).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub MonthlySchedulerMakesTheReportOfEachMonthSinceTheLastRun()
+        Dim lngReportId = AddReport("Boiler Monthly Log", "PDF")
+        Dim strFolder = Path.Combine(BaseDir, "Scheduled_" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Dim dtMonth As New Date(Now.Year, Now.Month, 1)
+        Dim lngScheduleId = Exec("INSERT INTO Reports_Schedule (ScheduleName, ScheduleType, ScheduleDateTime, ReportType, ReportIds, DataDays, FolderPath, EmailOption, LastScheduleExecDate, CreateDate) VALUES ('Boiler Monthly','M','06:00:00','DL',@p0,1,@p1,'0',@p2,@p3)",
+                    lngReportId.ToString, strFolder, TranslateDate(dtMonth.AddMonths(-2)), TranslateDateTime(Now))
+
+        RunScheduler(lngScheduleId, Path.Combine(BaseDir, "Tasks"))
+
+        Dim strFiles = Directory.GetFiles(strFolder, "*.pdf").OrderBy(Function(f) f).ToArray
+        Assert.Equal(2, strFiles.Length)
+        Assert.EndsWith("Boiler Monthly Log_" & dtMonth.AddMonths(-2).ToString("yyyyMMdd") & "_0000_" & dtMonth.AddMonths(-1).AddDays(-1).ToString("yyyyMMdd") & "_2359.pdf", strFiles(0))
+        Assert.EndsWith("Boiler Monthly Log_" & dtMonth.AddMonths(-1).ToString("yyyyMMdd") & "_0000_" & dtMonth.AddDays(-1).ToString("yyyyMMdd") & "_2359.pdf", strFiles(1))
+        Assert.Equal(CDate(dtMonth.ToString("yyyy-MM-dd") & " 06:00:00"), CDate(GetSQLiteDataTable("SELECT LastScheduleExecDate FROM Reports_Schedule", strConfigDBName, False).Rows(0)(0)))
+    End Sub
+
+    <Fact>
     Public Sub UnlicensedScheduleOlderThanSevenDaysIsDeleted()
         Dim lngReportId = AddReport("Boiler Daily Log", "PDF")
         Dim strFolder = Path.Combine(BaseDir, "Scheduled_" & Guid.NewGuid().ToString("N").Substring(0, 8))
