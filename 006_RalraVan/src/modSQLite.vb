@@ -369,7 +369,7 @@ Public Module modSQLite
         Return sqlConnectionString
     End Function
 
-    Public Function CheckSQLiteDatbaseConnectivity(strDBPath As String, strDBPassword As String, OutEx As Exception) As Boolean
+    Public Function CheckSQLiteDatbaseConnectivity(strDBPath As String, strDBPassword As String, ByRef OutEx As Exception) As Boolean
         Try
 
             Dim SQLiteConn As SQLiteConnection

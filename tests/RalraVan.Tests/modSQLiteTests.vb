@@ -57,6 +57,15 @@ Public Class modSQLiteTests
     End Sub
 
     <Fact>
+    Public Sub ConnectivityCheckHandsBackItsError()
+        Dim objEx As Exception = Nothing
+
+        Assert.False(CheckSQLiteDatbaseConnectivity(Path.Combine(strDBPath, "NoSuchFolder", strConfigDBName), strDBPassword, objEx))
+        Assert.NotNull(objEx)
+        Assert.True(CheckSQLiteDatbaseConnectivity(strDBPath & strConfigDBName, strDBPassword, objEx))
+    End Sub
+
+    <Fact>
     Public Sub AdministratorPasswordMatchesTheLoginCheck()
         ' LoginForm compares Users.UserPassword with clsCryptography.Encrypt of the typed password.
         Dim dtUser As DataTable = GetSQLiteDataTable("Select * from Users Where LoginName='admin'", strConfigDBName, False)
