@@ -198,9 +198,9 @@ Partial Public Class clsCreateReport_1_1
         Finally
 
             ''//replace with original data if data is nothing
-            If MyTemp3DataTable Is Nothing Then
+            If MyTemp3DataTable Is Nothing AndAlso dtTableData IsNot Nothing Then
                 ' Every path that built no result, including exceptions and the custom-query exit,
-                ' returns the input unchanged as a copy.
+                ' returns the input unchanged as a copy (an input of Nothing stays Nothing).
                 MyTemp3DataTable = dtTableData.Copy()
             End If
 
