@@ -186,8 +186,8 @@ public class clsCustomizeFunction
     public void CustomizeAudit(DataTable Report_Para_DT, string AuditTagName, ref Exception exception)
     {
 
-        // The exception slot is cleared first, and it stays null on every
-        // path shown here.
+        // The exception slot is cleared first; afterwards it holds what the audit routine
+        // set in its own exception slot.
         exception = null;
         try
         {
@@ -214,13 +214,15 @@ public class clsCustomizeFunction
                 }
                 // No return value is read here, so an audit routine cannot replace data.
                 MethodInfoAudit.Invoke(this, parametersAudit);
+                if (parametersAudit.Length == 3) exception = parametersAudit[2] as Exception;
+                else if (parametersAudit.Length == 1) exception = parametersAudit[0] as Exception;
                 
 
             }
         }
         catch (Exception ex)
         {
-            // Failures are only logged and are not passed back through the exception parameter.
+            // A thrown failure is only logged and is not passed back through the exception parameter.
             Functions.WriteErrorLogFile("Report Processing", "Customize Audit" + Environment.NewLine + ex.Message.ToString(), ref ex, ErrorFileName, string.Empty, "clsCustomizeFunction");            
         }
     }

@@ -28,6 +28,11 @@ class ReportCustomFunctions : clsCustomizeFunction
         AuditText = AuditTagName + "|" + strCustomFuncParameter;
     }
 
+    private void AuditDatabaseOffline(DataTable Report_Para_DT, string AuditTagName, ref Exception exception)
+    {
+        exception = new Exception("audit database offline");
+    }
+
 }
 
 class EsignCustomFunctions : clsCustomizeFunction
@@ -100,5 +105,14 @@ public class CustomizeFunctionTests
         hooks.strCustomFuncParameter = "QA,guest";
         hooks.EsignValidation(ref pLevel, ref eLevel, ref exception);
         Assert.False(pLevel || eLevel);
+    }
+
+    [Fact]
+    public void AuditRoutinesFailureReachesTheCaller()
+    {
+        ReportCustomFunctions hooks = new ReportCustomFunctions { strCustomFuncName = "AuditDatabaseOffline" };
+        Exception exception = null;
+        hooks.CustomizeAudit(null, "View Report", ref exception);
+        Assert.Equal("audit database offline", exception?.Message);
     }
 }
