@@ -68,7 +68,7 @@ public class ReportTests
         conn.Open();
         string sql = @"
 INSERT INTO Configuration_Setting (GroupId, SettingGroupCode, SettingCode, SrNo, ControlType, ControlText, DisplayControl, ControlDropDownValue) VALUES
-  (11, 'A', 'ReportId', 1, 'TD', 'Report', 'Y', '11,12,13'),
+  (11, 'A', 'ReportId', 1, 'TD', 'Report', 'Y', '11,12,13,14'),
   (11, 'A', 'FromDateTime', 2, 'DTT', 'From', 'Y', 'yyyy-MM-ddTHH:mm'),
   (11, 'A', 'ToDateTime', 3, 'DTT', 'To', 'Y', 'yyyy-MM-ddTHH:mm'),
   (11, 'B', 'btnShow', 1, 'BTN', 'Show report', 'Y', '');
@@ -80,11 +80,11 @@ INSERT INTO Tag_Configuration (TagConfigId, SourceId, TagGroup, TagName, TagPath
   (13, 13, 'B', 'TT101', 'TT101', 'TT101');
 INSERT INTO Reports (ReportId, ReportName, ReportCode, ReportType, PaperOrientation, PageMarigns, PageSize, ESignatureLevel) VALUES
   (11, 'BOILER DAILY LOG', 'BDL', 'DL', 'P', '20,20,20,20', 'A4', 0), (12, 'BOILER TREND', 'BTR', 'DL', 'L', '20,20,20,20', 'Letter', 0),
-  (13, 'BOILER ARCHIVE', 'BAR', 'DL', 'P', '20,20,20,20', 'A4', 0);
+  (13, 'BOILER ARCHIVE', 'BAR', 'DL', 'P', '20,20,20,20', 'A4', 0), (14, 'BOILER STATUS', 'BST', 'DL', 'P', '20,20,20,20', 'A4', 0);
 INSERT INTO Reports_Tables (TableId, ReportId, ReportSection, TableSrNo, TableType, TableRows, TableCols, TableTitle, TitleFonts, TitleColor, TitleBgColor, TitleBorder, TtitleAlignment, SpacingBefore) VALUES
   (11, 11, 'PH', 1, 'STD', 1, 3, '', '', '', '', 0, 0, 0), (12, 11, 'DS', 1, 'DAT', 2, 3, 'READINGS', 'Arial, 10', 'Black', 'LightGray', 15, 32, 5),
   (13, 11, 'DS', 2, 'STD', 3, 2, '', '', '', '', 0, 0, 10), (14, 12, 'DS', 1, 'STD', 1, 1, '', '', '', '', 0, 0, 0),
-  (15, 13, 'DS', 1, 'DAT', 2, 2, '', '', '', '', 0, 0, 0);
+  (15, 13, 'DS', 1, 'DAT', 2, 2, '', '', '', '', 0, 0, 0), (16, 14, 'DS', 1, 'STD', 1, 2, '', '', '', '', 0, 0, 0);
 INSERT INTO Reports_Tables_Cells (CellId, TableId, ReportId, RowNo, ColumnNo, RowType, CellWidth, CellHeight, CellAlignment, CellBorder, ColSpan, RowSpan, CellPadding) VALUES
   (101, 11, 11, 0, 0, 'H', 30, 20, 16, 15, 0, 0, ''), (102, 11, 11, 0, 1, 'H', 40, 20, 32, 15, 0, 0, ''), (103, 11, 11, 0, 2, 'H', 30, 20, 64, 15, 0, 0, ''),
   (104, 12, 11, 0, 0, 'H', 40, 0, 32, 15, 0, 0, ''), (105, 12, 11, 0, 1, 'H', 30, 0, 32, 15, 0, 0, ''), (106, 12, 11, 0, 2, 'H', 30, 0, 32, 15, 0, 0, ''),
@@ -92,13 +92,14 @@ INSERT INTO Reports_Tables_Cells (CellId, TableId, ReportId, RowNo, ColumnNo, Ro
   (110, 13, 11, 0, 0, 'H', 50, 0, 16, 15, 0, 0, ''), (111, 13, 11, 0, 1, 'H', 50, 0, 64, 15, 0, 0, ''), (112, 13, 11, 1, 0, 'H', 50, 0, 16, 15, 0, 0, ''),
   (113, 13, 11, 1, 1, 'H', 50, 0, 64, 15, 0, 0, ''), (114, 13, 11, 2, 0, 'H', 50, 0, 16, 15, 0, 0, ''), (115, 13, 11, 2, 1, 'H', 50, 0, 64, 15, 0, 0, ''),
   (116, 14, 12, 0, 0, 'H', 100, 300, 32, 15, 0, 0, ''), (117, 15, 13, 0, 0, 'H', 50, 0, 32, 15, 0, 0, ''), (118, 15, 13, 0, 1, 'H', 50, 0, 32, 15, 0, 0, ''),
-  (119, 15, 13, 1, 0, 'D', 50, 0, 32, 15, 0, 0, ''), (120, 15, 13, 1, 1, 'D', 50, 0, 64, 15, 0, 0, '');
+  (119, 15, 13, 1, 0, 'D', 50, 0, 32, 15, 0, 0, ''), (120, 15, 13, 1, 1, 'D', 50, 0, 64, 15, 0, 0, ''),
+  (121, 16, 14, 0, 0, 'H', 50, 0, 16, 15, 0, 0, ''), (122, 16, 14, 0, 1, 'H', 50, 0, 16, 15, 0, 0, '');
 -- control types: 40 company name, 340 report name, 300 page number, 382 tag name text, 221 log date-time, 342 tag value, 120 graph
 INSERT INTO Reports_Tables_Cells_Controls (ControlId, CellId, ReportId, ControlType) VALUES
   (101, 101, 11, 40), (102, 102, 11, 340), (103, 103, 11, 300), (104, 104, 11, 382), (105, 105, 11, 382), (106, 106, 11, 382),
   (107, 107, 11, 221), (108, 108, 11, 342), (109, 109, 11, 342), (110, 110, 11, 382), (111, 111, 11, 342), (112, 112, 11, 382),
   (113, 113, 11, 342), (114, 114, 11, 382), (115, 115, 11, 342), (116, 116, 12, 120), (117, 117, 13, 382), (118, 118, 13, 382),
-  (119, 119, 13, 221), (120, 120, 13, 342);
+  (119, 119, 13, 221), (120, 120, 13, 342), (121, 121, 14, 342), (122, 122, 14, 342);
 -- ControlFormat of a number: decimals; ControlDataPosition: 23 row value, 21 average, 20 maximum, 22 count
 INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportId, TagConfigId, TagType, ControlText, ControlFonts, ControlColor, ControlFormat, ControlVisibility, ControlDataPosition) VALUES
   (101, 101, 11, NULL, '', '', 'Arial, 9', 'Black', '', '1', 0), (102, 102, 11, NULL, '', '', 'Arial, 12, style=Bold', 'Black', '', '1', 0),
@@ -114,7 +115,11 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportI
 INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportId, TagConfigId, ControlFonts, ControlColor, ControlFormat, ControlVisibility, GraphType, GraphTitle, Display_Legends, Axis_X_Title, Axis_X_Label_Angle, Axis_Y_P_Title, Axis_Y_S_Title) VALUES
   (116, 116, 12, NULL, 'Arial, 9', 'Black', 'HH:mm', '1', 'L', 'BOILER TREND', '1', 'TIME', 0, 'DEG C', 'BAR');
 INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, ReportId, TagConfigId, Series_Title, Series_Axsis, Series_Color) VALUES
-  (11, 116, 12, 11, 'TT101', 'P', '#FF0000'), (12, 116, 12, 12, 'PT101', 'S', '#0000FF');";
+  (11, 116, 12, 11, 'TT101', 'P', '#FF0000'), (12, 116, 12, 12, 'PT101', 'S', '#0000FF');
+-- Report 14: the readings count (4) under not-equal replacements: <> 4 first, then <> 0
+INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportId, TagConfigId, TagType, ControlText, ControlFonts, ControlColor, ControlFormat, ControlVisibility, ControlDataPosition, ReplaceTextCondition) VALUES
+  (121, 121, 14, 11, 'N', '', 'Arial, 9', 'Black', '0', '1', 22, '^ReportTag^.^{121}^ ^<>^ ^4^,^ODD^,^FieldValue^|^ReportTag^.^{121}^ ^<>^ ^0^,^COUNTED^,^FieldValue^'),
+  (122, 122, 14, 11, 'N', '', 'Arial, 9', 'Black', '0', '1', 22, '^ReportTag^.^{122}^ ^<>^ ^0^,^NOT EMPTY^,^FieldValue^');";
         using var cmd = new SQLiteCommand(sql, conn);
         cmd.Parameters.AddWithValue("@db", sourceDb);
         cmd.Parameters.AddWithValue("@archive", Archive(sourceDb));
@@ -167,6 +172,14 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, 
         Assert.Matches(@"AVERAGE TEMPERATURE\s+74\.000", text);
         Assert.Matches(@"MAXIMUM TEMPERATURE\s+78\.00", text);
         Assert.Matches(@"READINGS COUNT\s+4\n", text);
+    }
+
+    [Fact]
+    public void NotEqualReplacement_ReplacesOnlyAValueThatDiffers()
+    {
+        string text = Run("pdftotext", "-layout", SavePdf(SubmitForm("14", "2026-01-01T09:59", "2026-01-01T11:00")), "-");
+        Assert.Matches(@"COUNTED\s+NOT EMPTY", text);
+        Assert.DoesNotContain("ODD", text);
     }
 
     [Fact]

@@ -535,8 +535,9 @@ namespace DalviTor
             try
             {
                 // Returns at once unless the condition text could match: it must hold an exact
-                // "^value^," entry, a tag reference ending "}^,", or a BETWEEN clause.
-                if (!ReplaceCondition.Contains("^" + Control_Value + "^,") && !ReplaceCondition.ToUpper().Contains("}^,") && !ReplaceCondition.ToUpper().Contains("BETWEEN"))
+                // "^value^," entry, a tag reference ending "}^,", a BETWEEN clause, or a condition
+                // whose operator is not "=".
+                if (!ReplaceCondition.Contains("^" + Control_Value + "^,") && !ReplaceCondition.ToUpper().Contains("}^,") && !ReplaceCondition.ToUpper().Contains("BETWEEN") && ReplaceCondition.Split('|').All(c => c == string.Empty || c.Contains("^=^")))
                     return _strFValue;
 
                 // Conditions are separated by '|'; within each, '^'-split fields are read with
@@ -580,9 +581,9 @@ namespace DalviTor
                                 }
                             }
 
-                            // "=" and "<>" both match on equality here, and the first matching
+                            // "=" matches on equality and "<>" on inequality, and the first matching
                             // condition wins because each match breaks the loop.
-                            if ((_strsTemps2[4] == "=" || _strsTemps2[4] == "<>") && Control_Value.ToUpper().Equals(_strsTemps2[6].ToUpper()))
+                            if ((_strsTemps2[4] == "=" && Control_Value.ToUpper().Equals(_strsTemps2[6].ToUpper())) || (_strsTemps2[4] == "<>" && !Control_Value.ToUpper().Equals(_strsTemps2[6].ToUpper())))
                             {
                                 _strFValue = _strsTemps2[8];
                                 ConditionMatch = true;
