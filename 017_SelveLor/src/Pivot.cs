@@ -11,7 +11,7 @@ namespace SelveLor
         private long intCurrentRow;
         private DataTable _SourceTable = new DataTable();
         private int _intOffSet;
-        private Exception _FuncEx;
+        public Exception _FuncEx;
         private Functions Functions = new Functions();
         public Pivot(DataTable sourceTable, int intOffSet, ref Exception funcEx)
         {

@@ -1151,6 +1151,7 @@ namespace SelveLor
                                 nCount = 0 - Convert.ToInt32(Source_DT.Rows[0]["TimeOffset"].ToString());
                                 clsPivot = new Pivot(dt, nCount, ref exception);
                                 dt = clsPivot.PivotData("LogDateTime", "TagValue", "TagId");
+                                exception = clsPivot._FuncEx;
                             }
                         }
                         try
