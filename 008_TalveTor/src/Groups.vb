@@ -108,6 +108,7 @@ Public Class Groups
                 txtSrNo.Focus()
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -153,6 +154,7 @@ Public Class Groups
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
 
