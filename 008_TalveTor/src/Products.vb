@@ -115,6 +115,7 @@ Public Class Products
             If frmtoolBar.strMode = "A" Then ClearControls(Me)
             txtName.Focus()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
     Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -150,6 +151,7 @@ Public Class Products
             End If
             lblProductId.Text = ""
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
     Private Sub cmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
