@@ -142,7 +142,7 @@ Public Class Units
             txtSrNo.Focus()
             '
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -193,7 +193,7 @@ Public Class Units
             lblUnitId.Text = ""
             '
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
 
