@@ -152,11 +152,14 @@ Public Class Units_Sub
             End If
             txtSrNo.Focus()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
 
     Private Sub cmdDelete_Click(sender As Object, e As EventArgs)
         Try
+            ' The reference count has its own table, so the record that save compares with stays loaded.
+            Dim myDataTable As DataTable
             If txtRecordId.Text.Trim = String.Empty Then
                 MsgBox("SELECT RECORD TO DELETE", MsgBoxStyle.Information)
                 Exit Sub
@@ -193,6 +196,7 @@ Public Class Units_Sub
             End If
             lblSubUnitId.Text = ""
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
     Private Sub cmdFind_Click(sender As Object, e As EventArgs)
