@@ -130,6 +130,10 @@ Public Class UserConfig
                 If Val(txtRecordId.Text) > 0 Then
                     Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "User Config", "", ReplaceStr1(txtUserName.Text.Trim) & " New Record Added Successfully", String.Empty)
                     MsgBox("NEW RECORD SAVED SUCESSFULLY", MsgBoxStyle.Information)
+                Else
+                    ' Nothing was inserted, so the next save inserts again.
+                    txtRecordId.Text = String.Empty
+                    Exit Sub
                 End If
 
 
@@ -170,6 +174,8 @@ Public Class UserConfig
                         Call UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "User Group", strPreviousVal & "", strCurrentVal, String.Empty)
                     End If
                     MsgBox("RECORD UPDATED SUCESSFULLY", MsgBoxStyle.Information)
+                Else
+                    Exit Sub
                 End If
 
 
