@@ -184,12 +184,14 @@ Public Class SubGroups
             End If
             txtSrNo.Focus()
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
 
     Private Sub cmdDelete_Click(sender As Object, e As EventArgs)
         Try
+            ' The reference count has its own table, so the record that save compares with stays loaded.
+            Dim myDataTable As DataTable
 
             If txtRecordId.Text.Trim = String.Empty Then
                 MsgBox("SELECT RECORD TO DELETE", MsgBoxStyle.Information)
@@ -231,7 +233,7 @@ Public Class SubGroups
                 txtSrNo.Focus()
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
 

@@ -95,6 +95,15 @@ Public Class MasterDataTests
             Assert.Contains("RECORD UPDATED SUCCESSFULLY", d.Messages)
             Assert.Equal("SG2", Rows("SELECT GroupCode FROM Groups WHERE GroupName='SUB_GRP'").Rows(0)(0))
 
+            ' A delete answered No leaves the loaded record for the next save's comparison.
+            d.Answer = DialogResult.No
+            frm.frmtoolBar.cmdDelete.PerformClick()
+            d.Answer = DialogResult.Yes
+            d.Messages.Clear()
+            frm.txtCode.Text = "SG3"
+            frm.frmtoolBar.cmdSave.PerformClick()
+            Assert.Equal({"RECORD UPDATED SUCCESSFULLY"}, d.Messages)
+
             frm.frmtoolBar.cmdDelete.PerformClick()
             Assert.Contains("RECORD TO DELETED SUCCESSFULLY", d.Messages)
             Assert.Equal(0, Count("SELECT GroupId FROM Groups WHERE GroupName='SUB_GRP'"))
