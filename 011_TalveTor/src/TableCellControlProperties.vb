@@ -236,7 +236,7 @@ Public Class TableCellControlProperties
                     Exit Sub
                 End If
             End If
-            SaveTableProperties()
+            If Not SaveTableProperties() Then Exit Sub
         ElseIf PropertyType = "CellProperties" Or PropertyType = "AddControl" Or PropertyType = "TableCell" Then
             ' A width of 0 is the unset value, since CellControlProperties only loads a stored
             ' width when it reads the cell row.
@@ -322,8 +322,8 @@ Public Class TableCellControlProperties
         ElseIf PropertyType.ToString.Contains("ctl_") Then
             SaveControlProperties(Nothing)
         End If
-        ' This is reached after every save path that does not Exit Sub before it, including a save
-        ' that SaveTableProperties stopped on a duplicate alias.
+        ' This is reached after every save path that does not Exit Sub before it. A table alias
+        ' that another table uses keeps the dialog open.
         frmProps.Close()
         frmProps = Nothing
     End Sub
@@ -332,7 +332,7 @@ Public Class TableCellControlProperties
     ''' ProcessStep records how far the save got. It appears as "PS-n" in the error box title, which
     ''' points to the step that failed.
     ''' </summary>
-    Private Sub SaveTableProperties()
+    Private Function SaveTableProperties() As Boolean
         ProcessStep = 0
 
         If TypeOf (objControl) Is TableLayoutPanel Then
@@ -396,9 +396,9 @@ Public Class TableCellControlProperties
                             End If
                             MsgBox(strQuery, vbInformation)
                             ChkTable.Dispose()
-                            ' Returning here skips the database update. The row and column changes
-                            ' above have already been applied to the panel.
-                            Exit Sub
+                            ' Returning here skips the database update and keeps the dialog open. The
+                            ' row and column changes above have already been applied to the panel.
+                            Return False
                         End If
                         ChkTable.Dispose()
                     End If
@@ -440,7 +440,8 @@ Public Class TableCellControlProperties
             End Try
         End If
 
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' A CellId of 0 inserts a new cell and panel and then its control. Any other CellId updates

@@ -86,7 +86,7 @@ Public Class ReportDesignTests
 
             ' A standard table in the report header, one label with text in its first cell.
             frm.tbReport.SelectedTab = frm.tpRH
-            d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 1}, {"ColumnCount", 1}, {"Text", "HEADER TABLE"}})
+            d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 1}, {"ColumnCount", 1}, {"Text", "HEADER TABLE"}, {"TableAlias", "HDR"}})
             frm.cmdTable.PerformClick()
             AssertOne(d, "SELECT * FROM Reports_Tables WHERE ReportId=" & lngReportId & " AND ReportSection='RH' AND TableType='STD' AND TableCols=1 AND TableTitle='HEADER TABLE'")
             AddControl(d, frm, Table(frm.flpRH, "STD"), Control_Type.TextLabel, "HELLO REPORT", 100)
@@ -106,8 +106,26 @@ Public Class ReportDesignTests
             Dim lngTag1 As Long = InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId, TagName, TagPath) VALUES (0, 'RD_TAG1', 'P1')", strConfigDBName, False)
             Dim lngTag2 As Long = InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId, TagName, TagPath) VALUES (0, 'RD_TAG2', 'P2')", strConfigDBName, False)
             frm.tbReport.SelectedTab = frm.tpDS
-            d.Handler = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 2}, {"ColumnCount", 2}})
+            ' The header table's alias is refused and the dialog stays open for another one.
+            Dim blnOpenAfterRefusal As Boolean
+            Dim objDataTableProps As Func(Of Form, Boolean) = SetProperties(New Dictionary(Of String, Object) From {{"RowCount", 2}, {"ColumnCount", 2}, {"TableAlias", "DATA"}})
+            Dim blnTried As Boolean
+            d.Handler = Function(frmProps As Form)
+                            Dim grdProps As PropertyGrid = frmProps.Controls.OfType(Of PropertyGrid).FirstOrDefault
+                            If grdProps Is Nothing Then Return False
+                            If Not blnTried Then
+                                blnTried = True
+                                grdProps.SelectedObject.GetType.GetProperty("TableAlias").SetValue(grdProps.SelectedObject, "HDR")
+                                frmProps.BeginInvoke(New MethodInvoker(Sub() frmProps.Controls.OfType(Of Button).First.PerformClick()))
+                                Return False
+                            End If
+                            If Not d.Messages.Any(Function(m) m.StartsWith("TABLE ALIAS ALREADY EXIST")) Then Return False
+                            blnOpenAfterRefusal = frmProps.Visible
+                            Return objDataTableProps(frmProps)
+                        End Function
             frm.cmdDataTable.PerformClick()
+            Assert.True(blnOpenAfterRefusal)
+            AssertOne(d, "SELECT * FROM Reports_Tables WHERE ReportId=" & lngReportId & " AND TableType='DAT' AND TableAlias='DATA' AND TableRows=2")
             Assert.Equal(4, Rows("SELECT C.* FROM Reports_Tables_Cells C JOIN Reports_Tables T ON T.TableId=C.TableId WHERE T.ReportId=" & lngReportId & " AND T.TableType='DAT'").Rows.Count)
             AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(0, 1), Control_Type.ReportTag, "", 50)
             AddControl(d, frm, Table(frm.flpDS, "DAT").GetControlFromPosition(1, 1), Control_Type.Graph, "", 50)
