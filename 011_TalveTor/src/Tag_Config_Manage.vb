@@ -175,8 +175,8 @@ Public Class Tag_Config_Manage
                     UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Source ID", myDataTable.Rows(0)("SourceID") & "", cmbSourceType.SelectedValue, String.Empty)
                 End If
 
-                If ReplaceStr1(cmbSourceType.Text.Trim) <> myDataTable.Rows(0)("SourceType").ToString Then
-                    UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Source Type", myDataTable.Rows(0)("SourceType") & "", ReplaceStr1(cmbSourceType.Text.Trim), String.Empty)
+                If txtSourceType.Text <> myDataTable.Rows(0)("SourceType").ToString Then
+                    UpdateUserAuditTrail(intUserId, strLoginName, strUserName, "Source Type", myDataTable.Rows(0)("SourceType") & "", txtSourceType.Text, String.Empty)
                 End If
 
                 If cmbReportType.SelectedValue <> myDataTable.Rows(0)("TagGroup") Then

@@ -38,6 +38,25 @@ Public Class AuditTrailTests
                     Assert.Equal("ADMINISTRATOR", drUnit("UserName"))
                     Assert.Contains("AUDITED_UNIT", drUnit("NewValue").ToString)
                 End Using
+
+                ' A tag saved again on the same source writes its changed field and no Source Type row.
+                Dim lngSource As Long = InsertSQLLiteRecordQuery("INSERT INTO Source_Config (SourceType,SourceAlias) VALUES ('SQL','AUDIT_SOURCE')", strConfigDBName, False)
+                Dim frmTags As Tag_Config_Manage = OpenFromMenu(Of Tag_Config_Manage)(mdi, "Tag_Config_Manage")
+                frmTags.cmbSourceType.SelectedValue = CStr(lngSource)
+                frmTags.cmbReportType.SelectedValue = "DL"
+                frmTags.txtTagName.Text = "AUDITED_TAG" : frmTags.txtTagPath.Text = "Audit.Tag" : frmTags.txtTagID.Text = "1"
+                frmTags.frmtoolBar.cmdSave.PerformClick()
+                d.Handler = PickInSearch("AUDITED_TAG", 0, 1)
+                frmTags.frmtoolBar.cmdFind.PerformClick()
+                frmTags.txtTagDesc.Text = "audited"
+                frmTags.frmtoolBar.cmdSave.PerformClick()
+                Assert.Equal("RECORD UPDATED SUCCESSFULLY", d.Messages.Last)
+                Using objConn As New SqlConnection(strServer & "Initial Catalog=" & strDatabase)
+                    objConn.Open()
+                    Dim dt As New DataTable
+                    Call New SqlDataAdapter("SELECT Parameter FROM Log_Audit WHERE Parameter IN ('Source Type','Tag Description')", objConn).Fill(dt)
+                    Assert.Equal({"Tag Description"}, dt.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
+                End Using
             Finally
                 UpdateSQLLiteTabelQuery("UPDATE ApplicationSetup SET AuditLog='N'", strConfigDBName, False)
                 GetApplicationSetup()

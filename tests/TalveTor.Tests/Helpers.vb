@@ -96,11 +96,12 @@ Public Module Ui
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Search form handler: filter on the first filter column, pick row intRow.</summary>
-    Public Function PickInSearch(ByVal strFilter As String, ByVal intRow As Integer) As Func(Of Form, Boolean)
+    ''' <summary>Search form handler: filter on the filter column (the first unless told), pick row intRow.</summary>
+    Public Function PickInSearch(ByVal strFilter As String, ByVal intRow As Integer, Optional ByVal intFilterColumn As Integer = 0) As Func(Of Form, Boolean)
         Return Function(frm As Form)
                    Dim frmSearch As Search_Form = TryCast(frm, Search_Form)
                    If frmSearch Is Nothing OrElse frmSearch.Timer1.Enabled Then Return False
+                   If intFilterColumn > 0 Then frmSearch.cmbFilter.SelectedIndex = intFilterColumn
                    frmSearch.txtFilter.Text = strFilter
                    frmSearch.cmdSearch.PerformClick()
                    frmSearch.grdSearch.CurrentCell = frmSearch.grdSearch.Rows(intRow).Cells(1)
