@@ -187,7 +187,7 @@ public class clsCustomizeFunction
     {
 
         // The exception slot is cleared first; afterwards it holds what the audit routine
-        // set in its own exception slot.
+        // set in its own exception slot, or the failure thrown here.
         exception = null;
         try
         {
@@ -222,7 +222,8 @@ public class clsCustomizeFunction
         }
         catch (Exception ex)
         {
-            // A thrown failure is only logged and is not passed back through the exception parameter.
+            // A thrown failure is logged and passed back through the exception parameter.
+            exception = ex;
             Functions.WriteErrorLogFile("Report Processing", "Customize Audit" + Environment.NewLine + ex.Message.ToString(), ref ex, ErrorFileName, string.Empty, "clsCustomizeFunction");            
         }
     }
@@ -282,7 +283,7 @@ public class clsCustomizeFunction
     /// UpdateUserAuditTrail writes) on the SQL source whose SourceId is the first part of strCustomFuncParameter, written only
     /// when ApplicationSetup.AuditLog is "Y". The user is the parameter's second part ("AuditSourceId,UserName"), else the
     /// parameter table's ApplicationUserName; the new value is the table's rows as "name=value", but for those holding a
-    /// whole table as JSON (the form's Form_Data, the signer's Esigndata with the password). CustomizeAudit logs a failure.
+    /// whole table as JSON (the form's Form_Data, the signer's Esigndata with the password). CustomizeAudit logs a failure and returns it.
     /// </summary>
     private void ManageAuditLog(DataTable Report_Para_DT, string AuditTagName, Exception exception)
     {

@@ -33,6 +33,11 @@ class ReportCustomFunctions : clsCustomizeFunction
         exception = new Exception("audit database offline");
     }
 
+    private void AuditShareMissing(DataTable Report_Para_DT, string AuditTagName, Exception exception)
+    {
+        throw new IOException("audit share missing");
+    }
+
 }
 
 class EsignCustomFunctions : clsCustomizeFunction
@@ -114,5 +119,9 @@ public class CustomizeFunctionTests
         Exception exception = null;
         hooks.CustomizeAudit(null, "View Report", ref exception);
         Assert.Equal("audit database offline", exception?.Message);
+
+        hooks.strCustomFuncName = "AuditShareMissing";
+        hooks.CustomizeAudit(null, "View Report", ref exception);
+        Assert.Equal("audit share missing", exception?.InnerException?.Message);
     }
 }
