@@ -153,9 +153,8 @@ public class clsSQL
             // startPos stays -1 when no parameter is Output.
             if (startPos >= 0)
             {
-                // The array is sized by the count of Output parameters, so any non-output
-                // parameter after the first Output one leaves it too short for the copy below.
-                Params = new SqlParameter[j];
+                // The array holds every parameter from the first Output one to the end.
+                Params = new SqlParameter[SQLcmd.Parameters.Count - startPos];
                 i = 0;
                 // Copies from the first Output parameter to the end of the list, so the output
                 // parameters are expected to come last; with eight parameters starting at index 5,
