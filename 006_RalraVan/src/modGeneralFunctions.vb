@@ -292,11 +292,10 @@ Public Module modGeneralFunctions
                     End If
 
                     ' "S" selects a SQL login with the stored user name and password; any other
-                    ' value uses Windows integrated security. Connect Timeout=0 makes the open
-                    ' wait without limit.
+                    ' value uses Windows integrated security.
                     If dtSourceConfig.Rows(0)("SourceAuthentication").ToString = "S" Then
 
-                        strSQlConnString = "Data Source=" & strQuery & ";Initial Catalog=" & strDatabasename & ";Persist Security Info=True;User ID=" & dtSourceConfig.Rows(0)("SourceUserName").ToString & ";password=" & dtSourceConfig.Rows(0)("SourcePassword").ToString & ";Connect Timeout=0;"
+                        strSQlConnString = "Data Source=" & strQuery & ";Initial Catalog=" & strDatabasename & ";Persist Security Info=True;User ID=" & dtSourceConfig.Rows(0)("SourceUserName").ToString & ";password=" & dtSourceConfig.Rows(0)("SourcePassword").ToString & ";Connect Timeout=30;"
 
                     Else
 

@@ -335,9 +335,7 @@ Public Module modSQLite
                 ' "S" selects a SQL login with the stored user name and password; any other value
                 ' uses Windows authentication.
                 If DS.Rows(0).Item("SourceAuthentication").ToString = "S" Then
-                    ' Connect Timeout=0 means no limit, so the test open below can wait
-                    ' indefinitely on an unreachable server.
-                    strSQlConnectionString = "Data Source=" & strServer & ";Initial Catalog=" & strDatabaseName & ";Persist Security Info=True;User ID=" & DS.Rows(0).Item("SourceUserName").ToString & ";password=" & DS.Rows(0).Item("SourcePassword").ToString & ";Connect Timeout=0;"
+                    strSQlConnectionString = "Data Source=" & strServer & ";Initial Catalog=" & strDatabaseName & ";Persist Security Info=True;User ID=" & DS.Rows(0).Item("SourceUserName").ToString & ";password=" & DS.Rows(0).Item("SourcePassword").ToString & ";Connect Timeout=30;"
                 Else
                     strSQlConnectionString = "Data Source=" & strServer & ";Initial Catalog=" & strDatabaseName & ";Integrated Security=SSPI;persist security info=False;Trusted_Connection=Yes;"
 

@@ -66,6 +66,20 @@ Public Class modSQLiteTests
     End Sub
 
     <Fact>
+    Public Sub SourceThatNeverAnswersEndsTheConnectionTest()
+        ' A server that takes the connection and never answers.
+        Dim objListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        objListener.Start()
+        Dim intPort As Integer = CType(objListener.LocalEndpoint, Net.IPEndPoint).Port
+        Dim lngSourceId As Long = InsertSQLLiteRecordQuery("INSERT INTO Source_Config (SourceType,SourceAlias,SourceAuthentication,SourceServer,SourcePort,SourceDataBase,SourceUserName,SourcePassword) VALUES ('SQL','Silent','S','127.0.0.1','" & intPort & "','Plant','sa','x')", strConfigDBName, False)
+
+        Dim objTest As Task(Of String) = Task.Run(Function() GetSqlconnectionString(lngSourceId, False))
+        Assert.True(objTest.Wait(TimeSpan.FromSeconds(90)))
+        Assert.Equal("", objTest.Result)
+        objListener.Stop()
+    End Sub
+
+    <Fact>
     Public Sub AdministratorPasswordMatchesTheLoginCheck()
         ' LoginForm compares Users.UserPassword with clsCryptography.Encrypt of the typed password.
         Dim dtUser As DataTable = GetSQLiteDataTable("Select * from Users Where LoginName='admin'", strConfigDBName, False)
