@@ -29,7 +29,7 @@ public class ReportTests
     }
 
     /// <summary>
-    /// A stand-in database with four readings of TT101 and PT101, one a minute from 2026-01-01 10:00. Its Archive_ table
+    /// A stand-in database with four readings of TT101, PT101 and FT101, one a minute from 2026-01-01 10:00. Its Archive_ table
     /// holds the 10:00 reading, and a second database (the name with "_B") holds the same table with the 10:05 reading.
     /// </summary>
     private static string CreateSourceDatabase()
@@ -43,9 +43,9 @@ public class ReportTests
         }
         using var db = new SqlConnection(conn + ";Initial Catalog=" + name);
         db.Open();
-        new SqlCommand("CREATE TABLE Readings (LogDateTime DATETIME, TT101 FLOAT, PT101 FLOAT)", db).ExecuteNonQuery();
-        new SqlCommand("INSERT INTO Readings VALUES ('2026-01-01 10:00:00', 70.5, 1.2), ('2026-01-01 10:01:00', 72.5, 1.4), " +
-            "('2026-01-01 10:02:00', 75, 1.6), ('2026-01-01 10:03:00', 78, 1.8)", db).ExecuteNonQuery();
+        new SqlCommand("CREATE TABLE Readings (LogDateTime DATETIME, TT101 FLOAT, PT101 FLOAT, FT101 FLOAT)", db).ExecuteNonQuery();
+        new SqlCommand("INSERT INTO Readings VALUES ('2026-01-01 10:00:00', 70.5, 1.2, 5), ('2026-01-01 10:01:00', 72.5, 1.4, 6), " +
+            "('2026-01-01 10:02:00', 75, 1.6, 7), ('2026-01-01 10:03:00', 78, 1.8, 8)", db).ExecuteNonQuery();
         new SqlCommand("CREATE TABLE [" + Archive(name) + "] (LogDateTime DATETIME, TT101 FLOAT); INSERT INTO [" + Archive(name) + "] VALUES ('2026-01-01 10:00:00', 70.5)", db).ExecuteNonQuery();
         using (var other = new SqlConnection(conn + ";Initial Catalog=" + name + "_B"))
         {
@@ -59,7 +59,7 @@ public class ReportTests
 
     /// <summary>
     /// Report 11: page header (company, report name, page number), a data table of the readings and a summary table
-    /// (average, maximum, count of TT101). Report 12: a line chart of both tags on Letter paper. Report 13: the archive
+    /// (average, maximum, count of TT101). Report 12: a line chart of the three tags (primary axes P and P2 and the secondary one) on Letter paper. Report 13: the archive
     /// table of source 13, which polls every database holding it. All on the form of group 11.
     /// </summary>
     private static void AddReports(string configDb, string sourceDb)
@@ -77,7 +77,7 @@ INSERT INTO Source_Config (SourceId, SourceType, SourceAuthentication, SourceSer
   VALUES (11, 'SQL', 'S', '127.0.0.1', '1433', @db, '', @user, @password, 'C', 'Readings', 'LogDateTime', '', 0, 1, 'S', '', 'N'),
   (13, 'SQL', 'S', '127.0.0.1', '1433', @db, '', @user, @password, 'C', @archive, 'LogDateTime', '', 0, 0, 'S', '', 'N');
 INSERT INTO Tag_Configuration (TagConfigId, SourceId, TagGroup, TagName, TagPath, TagId) VALUES (11, 11, 'B', 'TT101', 'TT101', 'TT101'), (12, 11, 'B', 'PT101', 'PT101', 'PT101'),
-  (13, 13, 'B', 'TT101', 'TT101', 'TT101');
+  (13, 13, 'B', 'TT101', 'TT101', 'TT101'), (14, 11, 'B', 'FT101', 'FT101', 'FT101');
 INSERT INTO Reports (ReportId, ReportName, ReportCode, ReportType, PaperOrientation, PageMarigns, PageSize, ESignatureLevel) VALUES
   (11, 'BOILER DAILY LOG', 'BDL', 'DL', 'P', '20,20,20,20', 'A4', 0), (12, 'BOILER TREND', 'BTR', 'DL', 'L', '20,20,20,20', 'Letter', 0),
   (13, 'BOILER ARCHIVE', 'BAR', 'DL', 'P', '20,20,20,20', 'A4', 0), (14, 'BOILER STATUS', 'BST', 'DL', 'P', '20,20,20,20', 'A4', 0);
@@ -115,7 +115,7 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportI
 INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportId, TagConfigId, ControlFonts, ControlColor, ControlFormat, ControlVisibility, GraphType, GraphTitle, Display_Legends, Axis_X_Title, Axis_X_Label_Angle, Axis_Y_P_Title, Axis_Y_S_Title) VALUES
   (116, 116, 12, NULL, 'Arial, 9', 'Black', 'HH:mm', '1', 'L', 'BOILER TREND', '1', 'TIME', 0, 'DEG C', 'BAR');
 INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, ReportId, TagConfigId, Series_Title, Series_Axsis, Series_Color) VALUES
-  (11, 116, 12, 11, 'TT101', 'P', '#FF0000'), (12, 116, 12, 12, 'PT101', 'S', '#0000FF');
+  (11, 116, 12, 11, 'TT101', 'P', '#FF0000'), (12, 116, 12, 12, 'PT101', 'S', '#0000FF'), (13, 116, 12, 14, 'FT101', 'P2', '#00A000');
 -- Report 14: the readings count (4) under not-equal replacements: <> 4 first, then <> 0
 INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportId, TagConfigId, TagType, ControlText, ControlFonts, ControlColor, ControlFormat, ControlVisibility, ControlDataPosition, ReplaceTextCondition) VALUES
   (121, 121, 14, 11, 'N', '', 'Arial, 9', 'Black', '0', '1', 22, '^ReportTag^.^{121}^ ^<>^ ^4^,^ODD^,^FieldValue^|^ReportTag^.^{121}^ ^<>^ ^0^,^COUNTED^,^FieldValue^'),

@@ -283,8 +283,8 @@ public partial class Report_Generation
                         }
                     }
 
-                    // The fixed secondary axis is written to slot 1 on the right. This assumes a
-                    // single primary axis took slot 0.
+                    // The fixed secondary axis is written to the first slot after the primary ones,
+                    // on the right.
                     if (bY2)
                     {
                         if (Tables_Cells_Controls_Tags_DR != null && (Tables_Cells_Controls_Tags_DR["Axis_Y_S_Title_Font"]?.ToString() ?? "") != string.Empty)
@@ -302,7 +302,7 @@ public partial class Report_Generation
                         SolidColorPaint = ChartPaintHelper.CreatePaint(strY_axisTitleFonts);
                         SolidColorPaint1 = ChartPaintHelper.CreatePaint(strY_axisLabelFonts);
 
-                        axes[1] =
+                        axes[iY1axis_Count] =
                         new Axis
                         {
 
@@ -321,9 +321,9 @@ public partial class Report_Generation
                         if ((Tables_Cells_Controls_Tags_DR["Axis_Y_S_Upper_Limt"]?.ToString() ?? "").ToString() != (Tables_Cells_Controls_Tags_DR["Axis_Y_S_Lower_Limt"]?.ToString() ?? "").ToString())
                         {
                             if ((Tables_Cells_Controls_Tags_DR["Axis_Y_S_Lower_Limt"]?.ToString() ?? "") != string.Empty)
-                                axes[1].MinLimit = Convert.ToDouble(Tables_Cells_Controls_Tags_DR["Axis_Y_S_Lower_Limt"]);
+                                axes[iY1axis_Count].MinLimit = Convert.ToDouble(Tables_Cells_Controls_Tags_DR["Axis_Y_S_Lower_Limt"]);
                             if ((Tables_Cells_Controls_Tags_DR["Axis_Y_S_Upper_Limt"]?.ToString() ?? "") != string.Empty)
-                                axes[1].MaxLimit = Convert.ToDouble(Tables_Cells_Controls_Tags_DR["Axis_Y_S_Upper_Limt"]);
+                                axes[iY1axis_Count].MaxLimit = Convert.ToDouble(Tables_Cells_Controls_Tags_DR["Axis_Y_S_Upper_Limt"]);
                         }
                     }
 
@@ -417,8 +417,8 @@ public partial class Report_Generation
                                 if (strTemp == string.Empty)
                                 {
                                     // Secondary slots are placed after all primary ones. With two
-                                    // primary axes, "S2" lands in slot 2 + 2 - 1 = 3.
-                                    iYAxis_index = iYaxis_Count - iY1axis_Count;
+                                    // primary axes, plain "S" takes slot 2 and "S2" slot 2 + 2 - 1 = 3.
+                                    iYAxis_index = iY1axis_Count;
                                     strTemp1 = Tables_Cells_Controls_Tags_DR["Axis_Y_S_Title"]?.ToString() ?? "";
                                 }
                                 else
