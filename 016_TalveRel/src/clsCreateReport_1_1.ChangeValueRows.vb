@@ -31,6 +31,8 @@ Partial Public Class clsCreateReport_1_1
     ''' <param name="strCustomPara">Custom Parameters for Insert Change Value function</param>
     Private Function Insert_ChangeValue_Rows(ByVal lngTableId As Long, ByVal dtTableData As DataTable, ByVal strCustomPara As String) As DataTable
         Dim MyTemp3DataTable As DataTable = Nothing
+        ' The T-prefix renaming changes the passed table itself, so the input is kept as it came.
+        Dim dtInputData As DataTable = If(dtTableData Is Nothing, Nothing, dtTableData.Copy())
         Try
 
             Dim strTagValue As String
@@ -102,7 +104,8 @@ Partial Public Class clsCreateReport_1_1
 
                         ' Each logged row is paired with the next one. The next row's first-column
                         ' time ends the raw-data window, both bounds are inclusive, and the last
-                        ' row is imported with no window after it.
+                        ' row is imported with no window after it. A raw row at the window's end
+                        ' is left to the logged row of that time.
                         For Each dr In dtTableData.Rows
 
                             MyTemp5DataTable.ImportRow(dr) ''//general insert 
@@ -160,8 +163,8 @@ Partial Public Class clsCreateReport_1_1
                                             ' strTagValue follows the last inserted value, so only
                                             ' transitions are added. Example: logged 10:00=5 and
                                             ' 11:00=7 with raw 10:00=5, 10:20=6, 10:40=6, 11:00=7
-                                            ' inserts 10:20 and 11:00.
-                                            If Not strTagValue = dr1(strTagColName).ToString Then
+                                            ' inserts 10:20; 11:00 is the next logged row.
+                                            If Not strTagValue = dr1(strTagColName).ToString AndAlso TranslateDateTime(dr1("LogDateTime").ToString()) <> TranslateDateTime(dtTableData.Rows(lngPrevious).Item(0).ToString()) Then
                                                 MyTemp5DataTable.ImportRow(dr1)
                                                 strTagValue = dr1(strTagColName).ToString
                                             End If
@@ -198,10 +201,10 @@ Partial Public Class clsCreateReport_1_1
         Finally
 
             ''//replace with original data if data is nothing
-            If MyTemp3DataTable Is Nothing AndAlso dtTableData IsNot Nothing Then
+            If MyTemp3DataTable Is Nothing AndAlso dtInputData IsNot Nothing Then
                 ' Every path that built no result, including exceptions and the custom-query exit,
                 ' returns the input unchanged as a copy (an input of Nothing stays Nothing).
-                MyTemp3DataTable = dtTableData.Copy()
+                MyTemp3DataTable = dtInputData
             End If
 
             ''//dispose thread data tables
@@ -246,12 +249,12 @@ Partial Public Class clsCreateReport_1_1
         ''//get inputunit productwise
         For Z As Integer = 0 To strInputArray.Length - 1
 
-            ' Val turns a non-numeric UnitId or ProductId into 0. The whole entry goes into the IN
-            ' list, so each of its comma-separated ids is matched against TagConfigId.
+            ' Val turns a non-numeric UnitId or ProductId into 0. An entry is "SourceId,TagConfigId",
+            ' and its TagConfigId is matched.
             strQuery = "Select UnitId, ProductId, TagConfigId FROM Reports_Tables_Cells_Controls_Tags " & _
                 "WHERE UnitId=" & Val(ReportFormDataTable.Rows(0)("UnitId")) & " And ProductId=" & _
                 Val(ReportFormDataTable.Rows(0)("ProductId")) & " And ReportId=" & _
-                ReportFormDataTable.Rows(0)("ReportId") & " And TagConfigId In (" & strInputArray(Z) & ")"
+                ReportFormDataTable.Rows(0)("ReportId") & " And TagConfigId In (" & strInputArray(Z).Split(",")(1) & ")"
             MyTemp2DataTable = GetSQLiteDataTable(strQuery, strConfigDBName, True, Nothing)
             ' Entries are checked in order, so the first with any configured row wins.
             If MyTemp2DataTable.Rows.Count > 0 Then
