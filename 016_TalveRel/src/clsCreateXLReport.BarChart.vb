@@ -30,11 +30,11 @@ Partial Public Class clsCreateXLReport
 #Region "Graph Create Bar Chart"
 
     ''' <summary>
-    ''' Builds one column chart image for a report cell, one series per graph row configured for
+    ''' Builds one column chart image (PNG stream) for a report cell, one series per graph row configured for
     ''' the control. It returns Nothing when the graph rows can't be read, a y column lookup
     ''' fails, or any later step throws.
     ''' </summary>
-    Private Function Graph_Create_Bar_Chart(ByVal MyControlDataRow As DataRow, ByVal MyCellDataRow As DataRow, ByVal TableDataTable As DataTable) As iTextSharp.text.Image
+    Private Function Graph_Create_Bar_Chart(ByVal MyControlDataRow As DataRow, ByVal MyCellDataRow As DataRow, ByVal TableDataTable As DataTable) As MemoryStream
         Try
 
             objChart = New System.Windows.Forms.DataVisualization.Charting.Chart()
@@ -158,20 +158,16 @@ Partial Public Class clsCreateXLReport
             End With
 
             objChart.BorderlineColor = System.Drawing.Color.White
-            ' The width is the usable page width less 50, scaled by the cell's percentage. For
-            ' example, a 595 wide page with 36 margins and CellWidth 40 gives (595 - 72 - 50)
-            ' * 0.4 = 189.2, stored as 189.
-            objChart.Width = (objdocument.PageSize.Width - objdocument.LeftMargin - objdocument.RightMargin - 50) * (MyCellDataRow.Item("CellWidth") / 100)
+            ' As the line chart, CellWidth is a percentage of 450, so a width of 40 gives 180.
+            objChart.Width = 450 * (MyCellDataRow.Item("CellWidth") / 100)
             ' The height is 80% of the cell height, so a CellHeight of 200 gives 160.
             objChart.Height = (MyCellDataRow.Item("CellHeight") * 0.8)
 
             Dim MyChartStreamImage As New MemoryStream
             objChart.SaveImage(MyChartStreamImage, System.Windows.Forms.DataVisualization.Charting.ChartImageFormat.Png)
-            Dim objImage As iTextSharp.text.Image = iTextSharp.text.Image.GetInstance(MyChartStreamImage.GetBuffer())
-            objImage.ScalePercent(100)
 
 
-            Return objImage
+            Return MyChartStreamImage
         Catch ex As Exception
             WriteErrorLogFile("Graph_Create_Bar_Chart" & vbNewLine & ex.Message)
         Finally

@@ -184,12 +184,16 @@ Partial Public Class clsCreateXLReport
                             Else
                             End If
                         Else
-                            ' Non-line graphs are added to the PDF cell objects rather than to the
-                            ' worksheet.
+                            ' Other graphs are drawn as a column chart, placed as the line chart is.
                             If MyControlDataTable.Rows.Count = 1 Then
-                                objPdfCell.AddElement(Graph_Create_Bar_Chart(MyControlTagDataTable.Rows(0), MyCellDataRow, TableDataTable))
-                            Else
-                                TempPdfCell = New PdfPCell(Graph_Create_Bar_Chart(MyControlTagDataTable.Rows(0), MyCellDataRow, TableDataTable))
+                                Dim imageStream As MemoryStream = Graph_Create_Bar_Chart(MyControlTagDataTable.Rows(0), MyCellDataRow, TableDataTable)
+                                If imageStream IsNot Nothing Then
+                                    imageStream.Position = 0
+                                    Dim bmp = CType(System.Drawing.Image.FromStream(imageStream), Bitmap)
+                                    Worksheet.AddPicture(bmp).MoveTo(Worksheet.Cell(intLastRowNumber + 1, intTempLastCellNumber)).ScaleHeight(1.5, True).ScaleWidth(1.5, True)
+                                    bmp.Dispose()
+                                    imageStream.Dispose()
+                                End If
                             End If
                         End If
                     Else

@@ -966,7 +966,8 @@ Public Module modReportFunctions
 
     End Function
     Public Function ColumnToNumberArray(ByVal dataTable As DataTable, ByVal columnIndex As Integer) As String()
-        Dim query = From row In dataTable Let autoComplete = row.Field(Of String)(columnIndex) Select autoComplete
+        ' A number column (a logged Double) is read as its text, as DoubleConverter parses it.
+        Dim query = From row In dataTable Let autoComplete = Convert.ToString(row(columnIndex)) Select autoComplete
         Return query.ToArray
     End Function
 

@@ -89,6 +89,20 @@ Public Class ReportEngineTests
     End Sub
 
     <Fact>
+    Public Sub BarChartIsPlacedOnTheXlsSheet()
+        Dim lngReportId = objFixture.AddReport("Reactor Bars XLS", "XLS")
+        Dim lngTable = objFixture.AddTable(lngReportId, "DS", 1, "STD", 1, 1)
+        objFixture.AddGraphCell(lngReportId, lngTable, "B", objFixture.lngTagTT101, objFixture.lngTagPT201)
+        ' The categories (uc_Graph's X axis tag): the shifts.
+        UpdateSQLLiteTabelQuery("UPDATE Reports_Tables_Cells_Controls_Tags SET TagConfigId=" & objFixture.lngTagShift & " WHERE GraphType='B' AND ReportId=" & lngReportId, strConfigDBName, False)
+        Dim strFile = objFixture.RunReport(lngReportId, ReportFixture.LogDay.AddHours(10), ReportFixture.LogDay.AddHours(10).AddMinutes(2))
+
+        Using wb As New ClosedXML.Excel.XLWorkbook(strFile)
+            Assert.Single(wb.Worksheet("Sheet1").Pictures)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MktTableGivesTheMeanKineticTemperatureOfTheLoggedValues()
         ' An MKT table: the heading, the MKT row (RowNo 1) and the record row. The logged 21.5, 22.75 and 24.25 °C
         ' with 83.144 kJ/mol (10000 K) give 22.90 °C.

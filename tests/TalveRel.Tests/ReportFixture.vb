@@ -15,6 +15,7 @@ Public Class ReportFixture
     Public ReadOnly lngSourceId As Long
     Public ReadOnly lngTagTT101 As Long
     Public ReadOnly lngTagPT201 As Long
+    Public ReadOnly lngTagShift As Long
     Public Shared ReadOnly LogDay As New DateTime(2026, 12, 14)
 
     Public Sub New()
@@ -40,12 +41,12 @@ Public Class ReportFixture
         End Using
         UpdateSQLLiteTabelQuery("UPDATE ApplicationSetup SET CompanyName='Sunrise Pharma Ltd', ApplicationName='Plant Reports'", strConfigDBName, False)
 
-        ' The logged values: three one-minute rows of two tags.
+        ' The logged values: three one-minute rows of two tags and the shift.
         strLogDatabase = "TalveRelLog_" & Guid.NewGuid().ToString("N").Substring(0, 8)
         UpdateSQLTabelQuery("CREATE DATABASE [" & strLogDatabase & "]", SqlConn("master"), False)
-        UpdateSQLTabelQuery("CREATE TABLE [dbo].[ProcessLog]([LogDateTime] [datetime] NULL, [TT101] [float] NULL, [PT201] [float] NULL)", SqlConn(strLogDatabase), False)
-        For Each strRow In {"'2026-12-14 10:00:00',21.5,1.15", "'2026-12-14 10:01:00',22.75,1.5", "'2026-12-14 10:02:00',24.25,1.75"}
-            InsertSQLRecordQuery("INSERT INTO ProcessLog (LogDateTime,TT101,PT201) VALUES (" & strRow & ")", SqlConn(strLogDatabase), False)
+        UpdateSQLTabelQuery("CREATE TABLE [dbo].[ProcessLog]([LogDateTime] [datetime] NULL, [TT101] [float] NULL, [PT201] [float] NULL, [SHIFT] [nvarchar](10) NULL)", SqlConn(strLogDatabase), False)
+        For Each strRow In {"'2026-12-14 10:00:00',21.5,1.15,'A'", "'2026-12-14 10:01:00',22.75,1.5,'B'", "'2026-12-14 10:02:00',24.25,1.75,'C'"}
+            InsertSQLRecordQuery("INSERT INTO ProcessLog (LogDateTime,TT101,PT201,SHIFT) VALUES (" & strRow & ")", SqlConn(strLogDatabase), False)
         Next
 
         lngSourceId = InsertSQLLiteRecordQuery("INSERT INTO Source_Config (SourceType,SourceAlias,SourceAuthentication,SourceServer,SourcePort,SourceDataBase,SourceUserName,SourcePassword,TableType,DataTable,DateTimeCol,CustomQuery,TimeOffset,PollSimilarDB,SourceFilter) VALUES ('SQL','Process Log','S','" &
@@ -53,6 +54,7 @@ Public Class ReportFixture
                                                ConfigurationManager.AppSettings("SqlUser") & "','" & ConfigurationManager.AppSettings("SqlPassword") & "','C','ProcessLog','LogDateTime','',0,1,'')", strConfigDBName, False)
         lngTagTT101 = InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId,SourceType,TagName,TagPath,TagId) VALUES (" & lngSourceId & ",'SQL','Reactor Temperature','TT101','TT101')", strConfigDBName, False)
         lngTagPT201 = InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId,SourceType,TagName,TagPath,TagId) VALUES (" & lngSourceId & ",'SQL','Reactor Pressure','PT201','PT201')", strConfigDBName, False)
+        lngTagShift = InsertSQLLiteRecordQuery("INSERT INTO Tag_Configuration (SourceId,SourceType,TagName,TagPath,TagId) VALUES (" & lngSourceId & ",'SQL','Shift','SHIFT','SHIFT')", strConfigDBName, False)
     End Sub
 
     Public Function SqlConn(ByVal strDatabase As String) As String
