@@ -614,6 +614,8 @@ Public NotInheritable Class Report_Schedule
                                 Reports_Schedule_Details_DT = GetSQLiteDataTable(strQuery, strConfigDBName, True)
                                 If Reports_Schedule_Details_DT.Rows.Count = 0 Then
                                     Reports_Schedule_Details_DT = GetSQLDataTable("SELECT name as UnitId FROM sys.Tables Order By name", strSQlConnectionString, False)
+                                    ' Without details every table is cut by the source's date-time column.
+                                    Reports_Schedule_Details_DT.Columns.Add("Sub_UnitId", GetType(String), "'" & Source_Config_DT.Rows(0)("DateTimeCol").ToString.Replace("'", "''") & "'")
 
                                 End If
                                 If Source_Config_DT.Rows(0)("CustomQuery").ToString <> String.Empty Then
