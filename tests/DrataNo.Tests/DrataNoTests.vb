@@ -143,9 +143,9 @@ Public Class DrataNoTests
         End Using
     End Sub
 
-    Private Function AddSchedule(ByVal lngReportId As Long, ByVal strFolder As String, ByVal dtLastRun As DateTime, ByVal dtCreated As DateTime) As Long
-        Return Exec("INSERT INTO Reports_Schedule (ScheduleName, ScheduleType, ScheduleDateTime, ReportType, ReportIds, DataDays, FolderPath, EmailOption, LastScheduleExecDate, CreateDate) VALUES ('Boiler Daily','D','06:00:00','DL',@p0,1,@p1,'0',@p2,@p3)",
-                    lngReportId.ToString, strFolder, TranslateDate(dtLastRun), TranslateDateTime(dtCreated))
+    Private Function AddSchedule(ByVal lngReportId As Long, ByVal strFolder As String, ByVal dtLastRun As DateTime, ByVal dtCreated As DateTime, Optional ByVal strScheduleType As String = "D") As Long
+        Return Exec("INSERT INTO Reports_Schedule (ScheduleName, ScheduleType, ScheduleDateTime, ReportType, ReportIds, DataDays, FolderPath, EmailOption, LastScheduleExecDate, CreateDate) VALUES ('Boiler Daily',@p4,'06:00:00','DL',@p0,1,@p1,'0',@p2,@p3)",
+                    lngReportId.ToString, strFolder, TranslateDate(dtLastRun), TranslateDateTime(dtCreated), strScheduleType)
     End Function
 
     <Fact>
@@ -181,8 +181,7 @@ Public Class DrataNoTests
         Dim lngReportId = AddReport("Boiler Monthly Log", "PDF")
         Dim strFolder = Path.Combine(BaseDir, "Scheduled_" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Dim dtMonth As New Date(Now.Year, Now.Month, 1)
-        Dim lngScheduleId = Exec("INSERT INTO Reports_Schedule (ScheduleName, ScheduleType, ScheduleDateTime, ReportType, ReportIds, DataDays, FolderPath, EmailOption, LastScheduleExecDate, CreateDate) VALUES ('Boiler Monthly','M','06:00:00','DL',@p0,1,@p1,'0',@p2,@p3)",
-                    lngReportId.ToString, strFolder, TranslateDate(dtMonth.AddMonths(-2)), TranslateDateTime(Now))
+        Dim lngScheduleId = AddSchedule(lngReportId, strFolder, dtMonth.AddMonths(-2), Now, "M")
 
         RunScheduler(lngScheduleId, Path.Combine(BaseDir, "Tasks"))
 
