@@ -701,7 +701,8 @@ Public Class TableCellControlProperties
         intRowHeight = 100 / Table.RowCount
 
         For RowLoop = 0 To Table.RowCount - 1
-            objRowStyle = Table.RowStyles(RowLoop)
+            ' A row past the table's row styles has none yet, and one is added for it.
+            objRowStyle = If(RowLoop < Table.RowStyles.Count, Table.RowStyles(RowLoop), Nothing)
 
             If objRowStyle Is Nothing Then
                 objRowStyle = New RowStyle
