@@ -140,14 +140,17 @@ Public NotInheritable Class Report_Schedule
             End If
 
             Dim strFinalQuery As String = strQuery + Cond + " UNION ALL " + strGQuery + CondGraph + " ORDER BY TableSrNo,RowNo,ColumnNo"
-            Reports_Tag_DataTable = GetSQLiteDataTable(strFinalQuery, strConfigDBName, True)
+            Reports_Tag_DataTable = GetSQLiteDataTable(strFinalQuery, strConfigDBName, intApplicationType <> 1)
             If Reports_Tag_DataTable.Rows.Count = 0 Then
                 Cond = " AND (RTCCT.UnitId  IS NULL OR RTCCT.UnitId='0' or RTCCT.UnitId='')"
                 CondGraph = " AND (RTCCT.UnitId  IS NULL OR RTCCT.UnitId='0' or RTCCT.UnitId='')"
                 strFinalQuery = strQuery + Cond + " UNION ALL " + strGQuery + CondGraph + " ORDER BY TableSrNo,RowNo,ColumnNo"
-                Reports_Tag_DataTable = GetSQLiteDataTable(strFinalQuery, strConfigDBName, True)
+                Reports_Tag_DataTable = GetSQLiteDataTable(strFinalQuery, strConfigDBName, intApplicationType <> 1)
             End If
         Catch ex As Exception
+            ' The scheduler (mode 1) runs unattended and shows no message: GenerateReport logs the failure and
+            ' skips that report instead of building it without its tags.
+            If intApplicationType = 1 Then Throw
             MsgBox(ex.Message, MsgBoxStyle.Information, "GETTING TAG DETAILS")
         End Try
     End Sub
