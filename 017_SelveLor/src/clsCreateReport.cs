@@ -1652,7 +1652,7 @@ namespace SelveLor
                     if (Source_DT?.Rows[0]["TagIdValueCol"].ToString() == string.Empty)
                     {
                         i = Report_Filter_Params_DT.Rows.IndexOf(Report_Filter_Params_DT.Select("name='" + Peltetra_Enum.Report_Parameters.BatchId.ToString() + "'").FirstOrDefault());
-                        strQuery = strQuery + " WHERE [" + Source_DT.Rows[0]["TagIdValueCol"]?.ToString() + "] = '" + Report_Filter_Params_DT.Rows[i]["Value"]?.ToString().Replace("'", "''") + "'";
+                        strQuery = strQuery + " WHERE [" + Source_DT.Rows[0]["TagValueCol"]?.ToString() + "] = '" + Report_Filter_Params_DT.Rows[i]["Value"]?.ToString().Replace("'", "''") + "'";
                     }
                     else
                     {
@@ -1713,7 +1713,7 @@ namespace SelveLor
                     if (Source_DT?.Rows[0]["TagIdValueCol"].ToString() == string.Empty)
                     {
                         nRows = Report_Filter_Params_DT.Rows.IndexOf(Report_Filter_Params_DT.Select("name='" + Peltetra_Enum.Report_Parameters.BatchId.ToString() + "'").FirstOrDefault());
-                        strQuery = strQuery + " WHERE [" + Source_DT.Rows[0]["TagIdValueCol"]?.ToString() + "] = '" + Report_Filter_Params_DT.Rows[nRows]["Value"]?.ToString().Replace("'", "''") + "'";
+                        strQuery = strQuery + " WHERE [" + Source_DT.Rows[0]["TagValueCol"]?.ToString() + "] = '" + Report_Filter_Params_DT.Rows[nRows]["Value"]?.ToString().Replace("'", "''") + "'";
                     }
                     else
                     {
