@@ -508,7 +508,9 @@ Public Module modReportFunctions
             End If
 
         Catch ex As Exception
-            objPdfCell = Nothing
+            ' The cell keeps what was built before the failure (a cell without controls stays empty), so
+            ' CreateTable still gets a cell for its place.
+            WriteErrorLogFile("CreatePDFCell" & vbCrLf & ex.Message)
         End Try
 
         ' Return Pdf Cell
