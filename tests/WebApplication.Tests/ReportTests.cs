@@ -47,6 +47,8 @@ public class ReportTests
         new SqlCommand("INSERT INTO Readings VALUES ('2026-01-01 10:00:00', 70.5, 1.2, 5), ('2026-01-01 10:01:00', 72.5, 1.4, 6), " +
             "('2026-01-01 10:02:00', 75, 1.6, 7), ('2026-01-01 10:03:00', 78, 1.8, 8)", db).ExecuteNonQuery();
         new SqlCommand("CREATE TABLE [" + Archive(name) + "] (LogDateTime DATETIME, TT101 FLOAT); INSERT INTO [" + Archive(name) + "] VALUES ('2026-01-01 10:00:00', 70.5)", db).ExecuteNonQuery();
+        new SqlCommand("CREATE TABLE Batches (LogDateTime DATETIME, BatchNo NVARCHAR(20)); INSERT INTO Batches VALUES ('2026-01-01 10:00:00', 'B-1'), " +
+            "('2026-01-01 10:01:00', 'B-1'), ('2026-01-01 10:02:00', 'B-2'), ('2026-01-01 10:03:00', 'B-2')", db).ExecuteNonQuery();
         using (var other = new SqlConnection(conn + ";Initial Catalog=" + name + "_B"))
         {
             other.Open();
@@ -71,20 +73,27 @@ INSERT INTO Configuration_Setting (GroupId, SettingGroupCode, SettingCode, SrNo,
   (11, 'A', 'ReportId', 1, 'TD', 'Report', 'Y', '11,12,13,14'),
   (11, 'A', 'FromDateTime', 2, 'DTT', 'From', 'Y', 'yyyy-MM-ddTHH:mm'),
   (11, 'A', 'ToDateTime', 3, 'DTT', 'To', 'Y', 'yyyy-MM-ddTHH:mm'),
-  (11, 'B', 'btnShow', 1, 'BTN', 'Show report', 'Y', '');
+  (11, 'B', 'btnShow', 1, 'BTN', 'Show report', 'Y', ''),
+  (12, 'A', 'ReportId', 1, 'TD', 'Report', 'Y', '15'), (12, 'A', 'BatchId', 2, 'TXT', 'Batch', 'Y', ''), (12, 'A', 'BatchTime', 3, 'TXT', 'Batch time', 'Y', '');
 INSERT INTO Source_Config (SourceId, SourceType, SourceAuthentication, SourceServer, SourcePort, SourceDataBase, SourceDataBase_Suffix, SourceUserName, SourcePassword,
   TableType, DataTable, DateTimeCol, CustomQuery, TimeOffset, PollSimilarDB, LogInterval, SourceFilter, RawData)
   VALUES (11, 'SQL', 'S', '127.0.0.1', '1433', @db, '', @user, @password, 'C', 'Readings', 'LogDateTime', '', 0, 1, 'S', '', 'N'),
   (13, 'SQL', 'S', '127.0.0.1', '1433', @db, '', @user, @password, 'C', @archive, 'LogDateTime', '', 0, 0, 'S', '', 'N');
+-- Source 15: a batch table with a batch-number column and no batch-id column
+INSERT INTO Source_Config (SourceId, SourceType, SourceAuthentication, SourceServer, SourcePort, SourceDataBase, SourceDataBase_Suffix, SourceUserName, SourcePassword,
+  TableType, DataTable, DateTimeCol, TagValueCol, TagIdValueCol, CustomQuery, TimeOffset, PollSimilarDB, LogInterval, SourceFilter, RawData)
+  VALUES (15, 'SQL', 'S', '127.0.0.1', '1433', @db, '', @user, @password, 'B', 'Batches', 'LogDateTime', 'BatchNo', '', '', 0, 1, 'S', '', 'N');
 INSERT INTO Tag_Configuration (TagConfigId, SourceId, TagGroup, TagName, TagPath, TagId) VALUES (11, 11, 'B', 'TT101', 'TT101', 'TT101'), (12, 11, 'B', 'PT101', 'PT101', 'PT101'),
-  (13, 13, 'B', 'TT101', 'TT101', 'TT101'), (14, 11, 'B', 'FT101', 'FT101', 'FT101');
+  (13, 13, 'B', 'TT101', 'TT101', 'TT101'), (14, 11, 'B', 'FT101', 'FT101', 'FT101'), (15, 15, 'B', 'BatchNo', 'BatchNo', 'BatchNo');
 INSERT INTO Reports (ReportId, ReportName, ReportCode, ReportType, PaperOrientation, PageMarigns, PageSize, ESignatureLevel) VALUES
   (11, 'BOILER DAILY LOG', 'BDL', 'DL', 'P', '20,20,20,20', 'A4', 0), (12, 'BOILER TREND', 'BTR', 'DL', 'L', '20,20,20,20', 'Letter', 0),
-  (13, 'BOILER ARCHIVE', 'BAR', 'DL', 'P', '20,20,20,20', 'A4', 0), (14, 'BOILER STATUS', 'BST', 'DL', 'P', '20,20,20,20', 'A4', 0);
+  (13, 'BOILER ARCHIVE', 'BAR', 'DL', 'P', '20,20,20,20', 'A4', 0), (14, 'BOILER STATUS', 'BST', 'DL', 'P', '20,20,20,20', 'A4', 0),
+  (15, 'BOILER BATCH', 'BBT', 'BH', 'P', '20,20,20,20', 'A4', 0);
 INSERT INTO Reports_Tables (TableId, ReportId, ReportSection, TableSrNo, TableType, TableRows, TableCols, TableTitle, TitleFonts, TitleColor, TitleBgColor, TitleBorder, TtitleAlignment, SpacingBefore) VALUES
   (11, 11, 'PH', 1, 'STD', 1, 3, '', '', '', '', 0, 0, 0), (12, 11, 'DS', 1, 'DAT', 2, 3, 'READINGS', 'Arial, 10', 'Black', 'LightGray', 15, 32, 5),
   (13, 11, 'DS', 2, 'STD', 3, 2, '', '', '', '', 0, 0, 10), (14, 12, 'DS', 1, 'STD', 1, 1, '', '', '', '', 0, 0, 0),
-  (15, 13, 'DS', 1, 'DAT', 2, 2, '', '', '', '', 0, 0, 0), (16, 14, 'DS', 1, 'STD', 1, 2, '', '', '', '', 0, 0, 0);
+  (15, 13, 'DS', 1, 'DAT', 2, 2, '', '', '', '', 0, 0, 0), (16, 14, 'DS', 1, 'STD', 1, 2, '', '', '', '', 0, 0, 0),
+  (17, 15, 'DS', 1, 'DAT', 2, 2, '', '', '', '', 0, 0, 0);
 INSERT INTO Reports_Tables_Cells (CellId, TableId, ReportId, RowNo, ColumnNo, RowType, CellWidth, CellHeight, CellAlignment, CellBorder, ColSpan, RowSpan, CellPadding) VALUES
   (101, 11, 11, 0, 0, 'H', 30, 20, 16, 15, 0, 0, ''), (102, 11, 11, 0, 1, 'H', 40, 20, 32, 15, 0, 0, ''), (103, 11, 11, 0, 2, 'H', 30, 20, 64, 15, 0, 0, ''),
   (104, 12, 11, 0, 0, 'H', 40, 0, 32, 15, 0, 0, ''), (105, 12, 11, 0, 1, 'H', 30, 0, 32, 15, 0, 0, ''), (106, 12, 11, 0, 2, 'H', 30, 0, 32, 15, 0, 0, ''),
@@ -93,13 +102,15 @@ INSERT INTO Reports_Tables_Cells (CellId, TableId, ReportId, RowNo, ColumnNo, Ro
   (113, 13, 11, 1, 1, 'H', 50, 0, 64, 15, 0, 0, ''), (114, 13, 11, 2, 0, 'H', 50, 0, 16, 15, 0, 0, ''), (115, 13, 11, 2, 1, 'H', 50, 0, 64, 15, 0, 0, ''),
   (116, 14, 12, 0, 0, 'H', 100, 300, 32, 15, 0, 0, ''), (117, 15, 13, 0, 0, 'H', 50, 0, 32, 15, 0, 0, ''), (118, 15, 13, 0, 1, 'H', 50, 0, 32, 15, 0, 0, ''),
   (119, 15, 13, 1, 0, 'D', 50, 0, 32, 15, 0, 0, ''), (120, 15, 13, 1, 1, 'D', 50, 0, 64, 15, 0, 0, ''),
-  (121, 16, 14, 0, 0, 'H', 50, 0, 16, 15, 0, 0, ''), (122, 16, 14, 0, 1, 'H', 50, 0, 16, 15, 0, 0, '');
+  (121, 16, 14, 0, 0, 'H', 50, 0, 16, 15, 0, 0, ''), (122, 16, 14, 0, 1, 'H', 50, 0, 16, 15, 0, 0, ''),
+  (123, 17, 15, 0, 0, 'H', 50, 0, 32, 15, 0, 0, ''), (124, 17, 15, 0, 1, 'H', 50, 0, 32, 15, 0, 0, ''),
+  (125, 17, 15, 1, 0, 'D', 50, 0, 32, 15, 0, 0, ''), (126, 17, 15, 1, 1, 'D', 50, 0, 32, 15, 0, 0, '');
 -- control types: 40 company name, 340 report name, 300 page number, 382 tag name text, 221 log date-time, 342 tag value, 120 graph
 INSERT INTO Reports_Tables_Cells_Controls (ControlId, CellId, ReportId, ControlType) VALUES
   (101, 101, 11, 40), (102, 102, 11, 340), (103, 103, 11, 300), (104, 104, 11, 382), (105, 105, 11, 382), (106, 106, 11, 382),
   (107, 107, 11, 221), (108, 108, 11, 342), (109, 109, 11, 342), (110, 110, 11, 382), (111, 111, 11, 342), (112, 112, 11, 382),
   (113, 113, 11, 342), (114, 114, 11, 382), (115, 115, 11, 342), (116, 116, 12, 120), (117, 117, 13, 382), (118, 118, 13, 382),
-  (119, 119, 13, 221), (120, 120, 13, 342), (121, 121, 14, 342), (122, 122, 14, 342);
+  (119, 119, 13, 221), (120, 120, 13, 342), (121, 121, 14, 342), (122, 122, 14, 342), (123, 123, 15, 382), (124, 124, 15, 382), (125, 125, 15, 221), (126, 126, 15, 342);
 -- ControlFormat of a number: decimals; ControlDataPosition: 23 row value, 21 average, 20 maximum, 22 count
 INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportId, TagConfigId, TagType, ControlText, ControlFonts, ControlColor, ControlFormat, ControlVisibility, ControlDataPosition) VALUES
   (101, 101, 11, NULL, '', '', 'Arial, 9', 'Black', '', '1', 0), (102, 102, 11, NULL, '', '', 'Arial, 12, style=Bold', 'Black', '', '1', 0),
@@ -111,7 +122,9 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportI
   (113, 113, 11, 11, 'N', '', 'Arial, 9', 'Black', '2', '1', 20), (114, 114, 11, NULL, '', 'READINGS COUNT', 'Arial, 9', 'Black', '', '1', 0),
   (115, 115, 11, 11, 'N', '', 'Arial, 9', 'Black', '0', '1', 22), (117, 117, 13, NULL, '', 'ARCHIVED AT', 'Arial, 9', 'Black', '', '1', 0),
   (118, 118, 13, NULL, '', 'TEMPERATURE', 'Arial, 9', 'Black', '', '1', 0), (119, 119, 13, NULL, '', '', 'Arial, 9', 'Black', 'dd/MM/yyyy HH:mm', '1', 23),
-  (120, 120, 13, 13, 'N', '', 'Arial, 9', 'Black', '2', '1', 23);
+  (120, 120, 13, 13, 'N', '', 'Arial, 9', 'Black', '2', '1', 23), (123, 123, 15, NULL, '', 'BATCH TIME', 'Arial, 9', 'Black', '', '1', 0),
+  (124, 124, 15, NULL, '', 'BATCH', 'Arial, 9', 'Black', '', '1', 0), (125, 125, 15, NULL, '', '', 'Arial, 9', 'Black', 'dd/MM/yyyy HH:mm', '1', 23),
+  (126, 126, 15, 15, 'S', '', 'Arial, 9', 'Black', '', '1', 23);
 INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportId, TagConfigId, ControlFonts, ControlColor, ControlFormat, ControlVisibility, GraphType, GraphTitle, Display_Legends, Axis_X_Title, Axis_X_Label_Angle, Axis_Y_P_Title, Axis_Y_S_Title) VALUES
   (116, 116, 12, NULL, 'Arial, 9', 'Black', 'HH:mm', '1', 'L', 'BOILER TREND', '1', 'TIME', 0, 'DEG C', 'BAR');
 INSERT INTO Reports_Tables_Cells_Controls_Tags_Graph (GraphTagId, ControlTagId, ReportId, TagConfigId, Series_Title, Series_Axsis, Series_Color) VALUES
@@ -128,17 +141,18 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportI
         cmd.ExecuteNonQuery();
     }
 
-    /// <summary>Opens the report-builder page of group 11 as the menu links it (or takes the page given), fills the form and submits it ("" = no report chosen).</summary>
-    private HttpResponseMessage SubmitForm(string reportId, string from, string to, HttpClient browser = null, string page = null)
+    /// <summary>Opens the report-builder page of group 11 as the menu links it (or takes the page given), fills the form and submits it ("" = no report chosen); with a batch number, group 12's batch form.</summary>
+    private HttpResponseMessage SubmitForm(string reportId, string from, string to, HttpClient browser = null, string page = null, string batch = null)
     {
         browser ??= app.NewBrowser();
-        page ??= browser.GetStringAsync("/Home/ReportBuilder?para=" + clsCryptography.Encrypt("GP=" + GroupId + "#PGP=0#PGNM=Boiler")).Result;
+        page ??= browser.GetStringAsync("/Home/ReportBuilder?para=" + clsCryptography.Encrypt("GP=" + (batch == null ? GroupId : GroupId + 1) + "#PGP=0#PGNM=Boiler")).Result;
         var form = Regex.Matches(page, "<input type=\"hidden\" name=\"([^\"]+)\" value=\"([^\"]*)\"").ToDictionary(m => m.Groups[1].Value, m => WebUtility.HtmlDecode(m.Groups[2].Value));
         form["__RequestVerificationToken"] = Regex.Match(page, "name=\"__RequestVerificationToken\" type=\"hidden\" value=\"([^\"]+)\"").Groups[1].Value;
         if (reportId != "") Assert.Contains("<option value=\"" + reportId + "\">", page);
         form["ReportId"] = reportId;
         form["FromDateTime"] = from;
         form["ToDateTime"] = to;
+        if (batch != null) (form["BatchId"], form["BatchTime"]) = (batch, "");
         return browser.PostAsync("/Home/ReportBuilder?handler=SaveData", new FormUrlEncodedContent(form)).Result;
     }
 
@@ -188,6 +202,15 @@ INSERT INTO Reports_Tables_Cells_Controls_Tags (ControlTagId, ControlId, ReportI
         string text = Run("pdftotext", "-layout", SavePdf(SubmitForm("13", "2026-01-01T09:59", "2026-01-01T11:00")), "-");
         Assert.Matches(@"01/01/2026 10:00\s+70\.50", text);
         Assert.Matches(@"01/01/2026 10:05\s+81\.00", text);
+    }
+
+    [Fact]
+    public void BatchSourceWithoutBatchIdColumn_ReportsTheRowsOfTheBatchNumberTyped()
+    {
+        string text = Run("pdftotext", "-layout", SavePdf(SubmitForm("15", "2026-01-01T09:59", "2026-01-01T11:00", batch: "B-2")), "-");
+        Assert.Matches(@"01/01/2026 10:02\s+B-2", text);
+        Assert.Matches(@"01/01/2026 10:03\s+B-2", text);
+        Assert.DoesNotContain("B-1", text);
     }
 
     [Fact]
